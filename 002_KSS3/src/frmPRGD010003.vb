@@ -1,0 +1,6 @@
+''' <summary>
+''' No logic here; the designer partial sets its 1016 by 734 client area.
+''' </summary>
+Public Class frmPRGD010003
+
+End Class

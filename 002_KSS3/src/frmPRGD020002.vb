@@ -1,0 +1,3 @@
+Public Class frmPRGD020002
+
+End Class

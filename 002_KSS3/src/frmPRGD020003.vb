@@ -1,0 +1,3 @@
+Public Class frmPRGD020003
+
+End Class
