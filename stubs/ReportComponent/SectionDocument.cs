@@ -19,8 +19,8 @@ namespace GrapeCity.ActiveReports.Document.Section
 
         public int Count => List.Count;
         public Page this[int index] => List[index];
-        internal void Add(Page page) => List.Add(page);
-        public void Insert(int index, Page page) => List.Insert(index, page);
+        internal void Add(Page page) { List.Add(page); OnChanged(); }
+        public void Insert(int index, Page page) { List.Insert(index, page); OnChanged(); }
     }
 
     public partial class Page

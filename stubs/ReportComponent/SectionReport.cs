@@ -55,6 +55,7 @@ namespace GrapeCity.ActiveReports
             _pageHeight = Num(root, "PageHeight", 297f);
             _margin = Num(root, "Margin", 10f);
             Sections = new SectionCollection();
+            ReadParameters(root);
             foreach (XmlElement se in root.GetElementsByTagName("Section"))
             {
                 var s = new Section
@@ -78,7 +79,7 @@ namespace GrapeCity.ActiveReports
 
         public void Run()
         {
-            Document = new SectionDocument();
+            RunStarting();
             DataTable table = null;
             if (DataSource is DataSet ds)
                 table = string.IsNullOrEmpty(DataMember) ? (ds.Tables.Count > 0 ? ds.Tables[0] : null) : ds.Tables[DataMember];
@@ -107,6 +108,7 @@ namespace GrapeCity.ActiveReports
             }
             foreach (var s in OfType("ReportFooter")) pager.Band(s, rows.Count > 0 ? rows[rows.Count - 1] : null);
             pager.Finish();
+            RunFinished();
         }
 
         private static bool GroupBreak(Section s, DataRow a, DataRow b)

@@ -67,7 +67,7 @@ namespace GrapeCity.Viewer.Common.ViewModel
                     // cached layer at or past the change point would be keyed to the wrong page;
                     // the whole cache is dropped then. Example: with layers cached for 0 and 3,
                     // adding at index 2 clears both.
-                    if (_cachedViews.Keys.Any(i => i >= args.NewStartingIndex))
+                    if (_cachedViews.Keys.Any(i => i >= Math.Max(args.NewStartingIndex, args.OldStartingIndex)))
                     {
                         ClearAll();
                     }

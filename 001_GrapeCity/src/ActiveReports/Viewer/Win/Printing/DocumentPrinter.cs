@@ -70,7 +70,7 @@ namespace GrapeCity.ActiveReports.Viewer.Win.Printing
 		private IEnumerable<PageViewInfo> GetPageViewsInRange()
 		{
 			// FromPage is 1-based while rendering uses 0-based indexes. Any PrintRange other than
-			// AllPages or SomePages never ends the loop.
+			// AllPages ends at ToPage.
 			int currentPrintingPage = _printer.PrinterSettings.FromPage - 1;
 			while (!IsPageInRange(currentPrintingPage))
 			{
@@ -97,7 +97,7 @@ namespace GrapeCity.ActiveReports.Viewer.Win.Printing
 			{
 				case PrintRange.AllPages: return pageIndex >= _printer.PrinterSettings.MaximumPage;
 				case PrintRange.SomePages: return pageIndex >= _printer.PrinterSettings.ToPage;
-				default: return false;
+				default: return pageIndex >= _printer.PrinterSettings.ToPage;
 			}
 		}
 		private void OnPrintPage(object sender, PrintPageEventArgs ppea)

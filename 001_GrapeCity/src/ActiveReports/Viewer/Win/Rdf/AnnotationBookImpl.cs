@@ -3,6 +3,7 @@ namespace GrapeCity.ActiveReports.Viewer.Win.Rdf
     using System;
     using System.Collections;
     using System.Collections.Generic;
+    using System.Collections.ObjectModel;
     using System.ComponentModel;
     using System.Drawing;
     using System.Linq;

@@ -29,7 +29,7 @@ namespace GrapeCity.ActiveReports.Viewer.Win.Rdf
                     // The source picture is fetched anew on every call and drawn stretched over
                     // the whole bitmap.
                     var picture = record.GetImage().Image;
-                    g.DrawImage(picture, new Rectangle(Point.Empty, size));
+                    g.DrawImage(picture, new Rectangle(default, size));
                 }
                 return bmp;
             };
