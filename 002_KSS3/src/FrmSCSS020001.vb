@@ -88,6 +88,13 @@ Partial Public Class frmSCSS020001
     Friend WithEvents Column37 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents Column44 As System.Windows.Forms.DataGridViewTextBoxColumn
 
+    ''' <summary>
+    ''' コンストラクタ（デザイナーの InitializeComponent を呼ぶ）
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     Private Sub frmSCSS020001_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' The Catch does not stop the load. After any failure in these steps the form still opens,

@@ -559,13 +559,21 @@ Public Class clsCommon
 
     End Sub
 
+    ''' <summary>プログレス表示モード（subProgress の iSyoriMode）</summary>
+    Public Enum C_PROGRESSBAR As Integer
+        ''' <summary>表示（開始）</summary>
+        ST_SHOW = clsDefine.enmProgress.PROGRESS_ON
+        ''' <summary>非表示（解除）</summary>
+        ST_HIDE = clsDefine.enmProgress.PROGRESS_OFF
+    End Enum
+
     ''' <summary>
     ''' プログレス処理(メイン画面)
     ''' </summary>
     ''' <param name="frmForm">フォーム</param>
-    ''' <param name="iSyoriMode">1:開始 2:解除</param>
+    ''' <param name="iSyoriMode">1:開始（省略時） 2:解除</param>
     ''' <remarks></remarks>
-    Public Shared Sub subProgress(ByRef frmForm As Form, ByVal iSyoriMode As Integer)
+    Public Shared Sub subProgress(ByRef frmForm As Form, Optional ByVal iSyoriMode As Integer = 1)
         ' Mode 1 shows the wait cursor and disables the main form, not frmForm; mode 2 undoes
         ' this. Any other value does nothing. frmForm is used only for error reporting.
         Try

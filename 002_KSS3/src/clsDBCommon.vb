@@ -238,7 +238,9 @@ Public Class clsDBCommon
         Dim objCmd As SQLiteCommand = Nothing
         Try
             objCmd = New SQLiteCommand
-            objCmd = New SQLiteCommand(String.Format(STR_ATTACH_STRING, strDBPath), _objConn)
+            ' SQLite opens the path as given, so the "\" the callers join paths with becomes the
+            ' platform's separator (on Windows it already is).
+            objCmd = New SQLiteCommand(String.Format(STR_ATTACH_STRING, strDBPath.Replace("\"c, IO.Path.DirectorySeparatorChar)), _objConn)
             objCmd.ExecuteNonQuery()
         Catch ex As Exception
             Throw ex

@@ -413,6 +413,39 @@ Public Class clsDefine
         Public Const T_SHINSEIINFO_BEF_KINGAKU_DTL As String = "T_SHINSEIINFO_BEF_KINGAKU_DTL"
     End Class
 
+    ''' <summary>テーブル名（clsDbTableName の別名）</summary>
+    Public Const T_SHINSEIINFO As String = clsDbTableName.T_SHINSEIINFO
+    Public Const T_JKSDAITYO_BASE As String = clsDbTableName.T_JKSDAITYO_BASE
+    Public Const T_JKSDAITYO_STATE As String = clsDbTableName.T_JKSDAITYO_STATE
+    Public Const T_JKSDAITYO_KASAN As String = clsDbTableName.T_JKSDAITYO_KASAN
+    Public Const T_JKSDAITYO_DETAIL As String = clsDbTableName.T_JKSDAITYO_DETAIL
+    Public Const T_JKSDAITYO_TEISHI As String = clsDbTableName.T_JKSDAITYO_TEISHI
+    Public Const T_JKSDAITYO_UNITS As String = clsDbTableName.T_JKSDAITYO_UNITS
+    Public Const T_JKSDAITYO_SYUNYU As String = clsDbTableName.T_JKSDAITYO_SYUNYU
+    Public Const T_GROUP_INFO As String = clsDbTableName.T_GROUP_INFO
+
+    ''' <summary>列名</summary>
+    Public Const C_CERTIFICATION_ID As String = "CERTIFICATION_ID"
+    Public Const C_CERTIFICATION_ID_FLG As String = "CERTIFICATION_ID_FLG"
+    Public Const C_CERTIFICATE_STATUS As String = "CERTIFICATE_STATUS"
+    Public Const C_DGV_STATUS As String = "DGV_STATUS"
+    Public Const C_CREDIT_FLAG As String = "CREDIT_FLAG"
+    Public Const C_START_YM As String = "START_YM"
+    Public Const C_BIKOU As String = "BIKOU"
+    Public Const C_NAME As String = "NAME"
+    Public Const C_GUARDIAN_1_KAKUNIN As String = "GUARDIAN_1_KAKUNIN"
+    Public Const C_GUARDIAN_1_INCOME As String = "GUARDIAN_1_INCOME"
+    Public Const C_GUARDIAN_1_INCOME_2 As String = "GUARDIAN_1_INCOME_2"
+    Public Const C_GUARDIAN_2_KAKUNIN As String = "GUARDIAN_2_KAKUNIN"
+    Public Const C_GUARDIAN_2_INCOME As String = "GUARDIAN_2_INCOME"
+    Public Const C_GUARDIAN_2_INCOME_2 As String = "GUARDIAN_2_INCOME_2"
+    Public Const C_SHINSEI_SHINAI_FLG As String = "SHINSEI_SHINAI_FLG"
+    Public Const C_DELETE_FLG As String = "DELETE_FLG"
+    Public Const C_TARGET_YEAR As String = "TARGET_YEAR"
+    Public Const C_KIKAN_KBN As String = "KIKAN_KBN"
+    Public Const C_INCOME_KIKAN As String = "INCOME_KIKAN"
+    Public Const C_KASAN_KBN As String = "KASAN_KBN"
+
     ''' <summary>クレジットフラグ定数値</summary>
     Public MustInherit Class clsCreditFlag
         ''' <summary>年額</summary>
@@ -477,6 +510,10 @@ Public Class clsDefine
         ''' <summary>デバッグログ</summary>
         LOG_DEBUG = 4
 
+        ''' <summary>開始・終了ログ（トレースログに出力）</summary>
+        LOG_ST = LOG_TRACE
+        LOG_END = LOG_TRACE
+
     End Enum
 
     ''' <summary>進捗状況アイコン有り無し</summary>
@@ -489,6 +526,36 @@ Public Class clsDefine
         ''' <summary>無し</summary>
         PROGRESS_OFF = 2
 
+        ''' <summary>開始（有り）・終了（無し）</summary>
+        PROGRESS_START = PROGRESS_ON
+        PROGRESS_END = PROGRESS_OFF
+
+    End Enum
+
+    ''' <summary>
+    ''' 行ステータス（STATUS 列）。値は dgvChangeRowsColor の行ステート（1:正常 2:エラー 3:警告 4:一時）
+    ''' </summary>
+    Public Enum enmStatus As Integer
+        ''' <summary>登録（認定）</summary>
+        Regist = 1
+        ''' <summary>更新（結果表示なし）</summary>
+        Update = 2
+        ''' <summary>削除（申請画面に戻した後）</summary>
+        Delete = 3
+        ''' <summary>不明（不認定）</summary>
+        Fumei = 4
+    End Enum
+
+    ''' <summary>CSV種別（clsCsvCommon.InputCSV の iType）</summary>
+    Public Enum enmCsvType As Integer
+        ''' <summary>交付申請_学校_県</summary>
+        KoufuShinsei = clsCsvCommon.enCsvType.eKoufuSchoolTdfk
+    End Enum
+
+    ''' <summary>CSV区分（clsCsvCommon.InputCSV の iType）</summary>
+    Public Enum enmCSVKbn As Integer
+        ''' <summary>交付決定_県_学校</summary>
+        CSV_KOUFU_KETTEI_TUUCHI = clsCsvCommon.enCsvType.eKoufuTdfkSchool
     End Enum
 
     ''' <summary>ユーザー区分列挙体</summary>

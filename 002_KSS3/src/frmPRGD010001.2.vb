@@ -269,7 +269,7 @@ Partial Public Class frmPRGD010001
             ' OrElse stops at the first failure, so the tab check runs only after chkDispData
             ' passes. Tab characters are checked on the form and on pnlKanendo separately.
             If (chkDispData() = False) OrElse _
-                ((ContainsVbTabInTextControl(Me, False)) OrElse (ContainsVbTabInTextControl(pnlKanendo, False))) Then
+                ((ContainsVbTabInTextControl(Me, False)) OrElse (ContainsVbTabInTextControl(CType(pnlKanendo, Control), False))) Then
                 '入力データに誤りがある場合は処理終了
                 Exit Sub
             End If

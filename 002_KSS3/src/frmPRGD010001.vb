@@ -61,6 +61,11 @@ Partial Public Class frmPRGD010001
     ''帳票
     ''別紙一覧帳票
     Private Const C_REPORT_ID_01 As String = "（別紙）交付決定額一覧"
+    ''表示モード（dispParts の iDispMode）
+    Private Const C_INPUT_MODE As Integer = enDispMode.eDefault     '0:初期
+    Private Const C_ENTRY_MODE As Integer = enDispMode.eCsvIn       '1:CSV取込後（確定可）
+    Private Const C_REPORT_MODE As Integer = enDispMode.eDecide     '2:確定後（ファイル出力可）
+    Private Const C_DISP_MODE As Integer = enDispMode.eDisp         '3:参照
 
 #End Region
 

@@ -8,7 +8,7 @@ Imports KSS3UTIL.clsLogCommon
 Imports KSS3UTIL.clsMsgCommon
 Imports KSS3UTIL.clsCommon
 Imports KSS3UTIL.clsCsvCommon
-Imports KSS3UTIL.clsCalcCommon
+Imports KSS3.clsCalcCommon
 Imports KSS3UTIL.StateChangeDefine
 Imports KSS3UTIL.GroupDefine
 

@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Text
+Imports KSS3.clsCalcCommon
 
 Partial Public Class frmPRPD010001
     Inherits System.Windows.Forms.Form

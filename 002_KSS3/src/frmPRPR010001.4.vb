@@ -10,11 +10,6 @@ Partial Public Class frmPRPR010001
 #Region "定数"
 #End Region
 
-    ''' <summary>
-    ''' DataCancel passes this through CStr to open the database, so it must hold a value that
-    ''' converts to the file string.
-    ''' </summary>
-    Private g_strSchoolFile As Object
 
 #Region "共通処理"
 
@@ -59,13 +54,13 @@ Partial Public Class frmPRPR010001
                     p_strFileName, intInputCsvArray, intErrorValue, strErrorPlace)
 
             ' 申請回数の設定チェック(ゼロ・スペース以外とする)
-            If bErrorFlg AndAlso intInputCsvArray.Count > ConstsVb.INT_ZERO AndAlso clsCommon.CheckSetValue(intInputCsvArray.Item(ConstsVb.INT_ZERO).strSinSeiKai) Then
+            If bErrorFlg AndAlso intInputCsvArray.Count > INT_ZERO AndAlso clsCommon.CheckSetValue(intInputCsvArray.Item(INT_ZERO).strSinSeiKai) Then
                 ' The serial is reset to zero first, so a value that is set but not numeric
                 ' leaves 0 instead of the serial from an earlier screen. A value that parses
                 ' as Long but lies outside the Integer range makes CInt throw, and that
                 ' exception is rethrown to the caller.
-                g_iSchoolSerialNo = ConstsVb.INT_ZERO
-                If Long.TryParse(intInputCsvArray.Item(ConstsVb.INT_ZERO).strSinSeiKai, dblWork) Then
+                g_iSchoolSerialNo = INT_ZERO
+                If Long.TryParse(intInputCsvArray.Item(INT_ZERO).strSinSeiKai, dblWork) Then
                     g_iSchoolSerialNo = CInt(dblWork)
                 End If
             Else

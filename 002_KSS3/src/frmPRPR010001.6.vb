@@ -682,6 +682,102 @@ Partial Public Class frmPRPR010001
 
     End Function
 
+    ''' <summary>
+    ''' 年度給与情報を登録するSQL文を生成する
+    ''' </summary>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Private Function CreateSQL_InsertKanendoSikyuInfo(ByVal drData As DataRow) As String
+
+        Try
+
+            Dim _sbSQL As New System.Text.StringBuilder
+
+            _sbSQL.AppendLine("INSERT INTO ")
+            _sbSQL.AppendLine("  T_KANENDO_SIKYU_INFO")
+            _sbSQL.AppendLine("(")
+            _sbSQL.AppendLine("   TDFK_ID ")
+            _sbSQL.AppendLine(" , SCHOOL_SYU ")
+            _sbSQL.AppendLine(" , SCHOOL_ID ")
+            _sbSQL.AppendLine(" , COURSE ")
+            _sbSQL.AppendLine(" , TARGET_YEAR ")
+            _sbSQL.AppendLine(" , APPLY_TIMES ")
+            _sbSQL.AppendLine(" , CREATE_DATE ")
+            _sbSQL.AppendLine(" , CREATE_USER_ID ")
+            _sbSQL.AppendLine(" , UPDATE_DATE ")
+            _sbSQL.AppendLine(" , UPDATE_USER_ID ")
+            _sbSQL.AppendLine(" , DELETE_FLG ")
+            _sbSQL.AppendLine(" , APPLY_KINGAKU ")
+            _sbSQL.AppendLine(" , DECIDE_KINGAKU ")
+            _sbSQL.AppendLine(" , BIKOU ")
+
+            _sbSQL.AppendLine(" ) ")
+            _sbSQL.AppendLine("VALUES ")
+            _sbSQL.AppendLine(" ( ")
+            _sbSQL.AppendLine("   '" + clsDefine._strTDFKCode + "' ")
+            _sbSQL.AppendLine(" , '" + clsDefine._strSchoolShu + "' ")
+
+            _sbSQL.AppendLine(" , '" + clsDefine._strSchoolCode + "' ")
+
+            _sbSQL.AppendLine(" , '" + clsDefine._strSchoolCource + "' ")
+
+            _sbSQL.AppendLine(" , '" & clsDefine._intShoriNendo & "' ")
+            ' APPLY_TIMES is always 0 on import. CreateSQL_SelectKanendoSikyuInfo reads this same
+            ' slot and CreateSQL_DeleteKanendoSikyuInfo clears it, so rows with any other apply
+            ' count are never read, replaced or removed by those three.
+            _sbSQL.AppendLine(" , 0")
+            _sbSQL.AppendLine(" , datetime('now' , 'localtime') ")
+            _sbSQL.AppendLine(" , '" + clsDefine._strUserID + "' ")
+            _sbSQL.AppendLine(" , datetime('now' , 'localtime') ")
+            _sbSQL.AppendLine(" , '" + clsDefine._strUserID + "' ")
+            '削除フラグは常に0でインポート
+            _sbSQL.AppendLine(" , 0")
+            _sbSQL.AppendLine(" ,  " & clsCommon.funcCnvToDBData(drData("APPLY_KINGAKU")))
+            _sbSQL.AppendLine(" ,  " & clsCommon.funcCnvToDBData(drData("DECIDE_KINGAKU")))
+            ' A DBNull BIKOU becomes an empty string through ToString, so a missing note is stored
+            ' as '' rather than NULL.
+            _sbSQL.AppendLine(" , '" + clsDBCommon.RpKg(drData("BIKOU").ToString()) + "' ")
+
+            _sbSQL.AppendLine(" ) ")
+
+            Return _sbSQL.ToString()
+
+        Catch oExcept As Exception
+            Throw oExcept
+        End Try
+
+    End Function
+
+    ''' <summary>
+    ''' 年度給与情報テーブルを削除するSQL生成
+    ''' </summary>
+    ''' <returns>SQL文</returns>
+    ''' <remarks></remarks>
+    Private Function CreateSQL_DeleteKanendoSikyuInfo() As String
+
+        Try
+            Dim _sbSQL As New System.Text.StringBuilder
+
+            _sbSQL.AppendLine("DELETE FROM ")
+            _sbSQL.AppendLine("  T_KANENDO_SIKYU_INFO")
+            _sbSQL.AppendLine("WHERE ")
+            _sbSQL.AppendLine("     TDFK_ID = '" + clsDefine._strTDFKCode + "' ")
+            _sbSQL.AppendLine("     AND SCHOOL_SYU = '" + clsDefine._strSchoolShu + "' ")
+            _sbSQL.AppendLine("     AND SCHOOL_ID = '" + clsDefine._strSchoolCode + "' ")
+            _sbSQL.AppendLine("     AND COURSE = '" + clsDefine._strSchoolCource + "' ")
+            _sbSQL.AppendLine("     AND TARGET_YEAR = '" & clsDefine._intShoriNendo & "' ")
+            ' Must stay 0 to match the APPLY_TIMES written by CreateSQL_InsertKanendoSikyuInfo;
+            ' otherwise a re-import would leave the previous row in place.
+            _sbSQL.AppendLine("     AND APPLY_TIMES = 0")
+
+            Return _sbSQL.ToString()
+
+        Catch oExcept As Exception
+            Throw oExcept
+        End Try
+
+    End Function
+
 #End Region
 
 End Class

@@ -23,10 +23,7 @@ Partial Public Class frmPRPR010001
     ''' Controls which parts DispParts shows; the buttons set it to 0 or 3.
     ''' </summary>
     Private g_iDispMode As Integer              'データ表示モード、0：初期状態、1：実績のみ、2：確定のみ、3：実績、確定ともあり
-    Private g_arReportID As ArrayList
-    Private g_arReportsParam As ArrayList
 
-    Private g_OutputPath As String              'フォルダパス
     Private g_strOutCsvFileName As String       'CSVファイル名
     Private g_strCsvOutFullFileName As String   'CSVファイル格納パス
     ''' <summary>

@@ -1902,7 +1902,7 @@ Public Class frmPRRA020002
 
         Dim sqlDt As New DataTable
         Try
-            Using _db As New DBCommon.clsDBCommon
+            Using _db As New clsDBCommon
                 '対象コンフィグファイルグループをオープン
                 Try
                     ' Each call opens the school database file and closes it in Finally, even when

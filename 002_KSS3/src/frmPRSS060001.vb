@@ -1,5 +1,6 @@
 Imports System.Text
 Imports KSS3.clsDefine
+Imports KSS3.clsCalcCommon
 
 ''' <summary>
 ''' Search screen for the support recipient ledger. Each search reloads the four ledger tables into

@@ -761,10 +761,10 @@ Partial Public Class frmSCGD010001
                     ''一覧をスキャンし不整合、未申請理由に設定された申請中ＩＤと一致する部分の行色を変更する
                     For k = 0 To dgvRegister.Rows.Count - 1 Step 4
                         If dgvRegister.Rows(k).Cells(1).Value = strCertificationID Then
-                            dgvChangeRowsColor(dgvRegister, k, ColorChange.Align)
-                            dgvChangeRowsColor(dgvRegister, k + 1, ColorChange.Align)
-                            dgvChangeRowsColor(dgvRegister, k + 2, ColorChange.Align)
-                            dgvChangeRowsColor(dgvRegister, k + 3, ColorChange.Align)
+                            dgvChangeRowsColor(dgvRegister, k, clsCommon.DGV_ROWS_STATE_ERROR)
+                            dgvChangeRowsColor(dgvRegister, k + 1, clsCommon.DGV_ROWS_STATE_ERROR)
+                            dgvChangeRowsColor(dgvRegister, k + 2, clsCommon.DGV_ROWS_STATE_ERROR)
+                            dgvChangeRowsColor(dgvRegister, k + 3, clsCommon.DGV_ROWS_STATE_ERROR)
                             Exit For
                         End If
                     Next k

@@ -1,6 +1,7 @@
 Imports System.Text
 Imports System.IO
 Imports Microsoft.VisualBasic.FileIO
+Imports KSS3.clsCalcCommon
 
 ''' <summary>
 ''' Detail screen for one change application at a time from the caller's T_SHINSEIINFO. Every save

@@ -131,7 +131,7 @@ Partial Public Class frmSCRA010001
                 ArrayLst = New ArrayList               'CSV取込データ格納Array
 
                 'CSV取込をして、その取り込まれたデータをArrayに追加
-                bRtn = clsCsvCommon.InputCSV(CsvPlanInseiNum.enm_csv_student, strFileName, ArrayLst, intErrIdx, strErrMsg)
+                bRtn = clsCsvCommon.InputCSV(clsCsvCommon.enCsvType.eStudent, strFileName, ArrayLst, intErrIdx, strErrMsg)
 
                 If bRtn Then
                     'CSVファイルを指定された場合、CSVファイルをテーブルに入れる

@@ -519,7 +519,7 @@ Partial Public Class frmSCRA030001
                 If dstData.Tables(T_JKSDAITYO_BASE).Rows.Count <> 0 Then
 
                     'CSV出力処理
-                    RtnCsvOutStudent = CsvOutTempUnitStudent()
+                    Call CsvOutTempUnitStudent()
 
                 End If
 

@@ -79,6 +79,15 @@ Partial Public Class frmSCRA040001
     'フォームID
     Private Const FRM_ID As String = "frmSCRA040001"
     Private Const FRM_NAME As String = "資格認定通知確認(単位制)"
+    'メッセージID（MSG_006 は clsCsvCommon の区分で使用）
+    Private Const C_MSG_NO_MSG006 As String = "MSG_006"
+    Private Const C_MSG_NO_MSG007 As String = "MSG_007"
+    Private Const C_MSG_NO_MSG008 As String = "MSG_008"
+    Private Const C_MSG_NO_MSG009 As String = "MSG_009"
+    Private Const C_MSG_NO_MSG010 As String = "MSG_010"
+    Private Const C_MSG_NO_MSG011 As String = "MSG_011"
+    Private Const C_MSG_NO_MSG012 As String = "MSG_012"
+    Private Const C_MSG_NO_MSG013 As String = "MSG_013"
 
 #Region "変数宣言"
 

@@ -93,6 +93,17 @@ Partial Public Class frmSCRA050001
     ''' This is kept as a string so the leading zero survives; as an Integer it would become 1.
     ''' </summary>
     Private Const C_REPORT_KBN As String = "01"
+
+    ''' <summary>
+    ''' 表示モード（g_intDispMode：0 は処理無し）
+    ''' </summary>
+    Private Enum C_DispMode As Integer
+        INS = 1         '検索中（検索条件で絞り込む）
+        UPD = 2         '更新中（登録した申請Noで検索）
+        [MOD] = 3       'データ作成中（申請Noを使わず検索）
+        [NEW] = 4       '復元（ワークテーブル参照）
+        MOD_SUP = 5     'CSV取込中（認定番号の一覧で検索）
+    End Enum
 #End Region
 
 #Region "変数定義"

@@ -9,6 +9,7 @@ Partial Public Class frmSCSS020001
     ''' This is the key under which GetMessage looks up this screen's MSG_ texts.
     ''' </summary>
     Private Const FRM_ID As String = "frmSCSS020001"
+    Private Const FRM_NAME As String = "受給実績照会"                            ' 画面名
 
     ''' <summary>
     ''' These strings are category keys for MakeComboCodeMaster and ConvCodeMaster, and they must
@@ -33,6 +34,8 @@ Partial Public Class frmSCSS020001
 
     '　スキーマ情報=漢字制限マスタ用
     Private g_drGendoMaster() As DataRow
+    '　限度額(月)
+    Private g_strGendogaku As String = Nothing
 
     '-- その他変数 --
     '　スキーマ情報=SchoolFile用(2回目以降の「検索条件」を保持する)

@@ -2,7 +2,6 @@ Imports KSS3
 Imports Microsoft.VisualBasic.FileIO
 Imports System.Text
 Imports System.IO
-Namespace Global.LANMELIA
 ''' <summary>
 ''' Imports prefecture, school-founder and school master lists from tab-separated Shift-JIS files in
 ''' the setup folder into MASTER.db. A file is moved to the backup folder only when every table it
@@ -967,4 +966,3 @@ Public Class cls1stDataCommon
     End Function
 
 End Class
-End Namespace

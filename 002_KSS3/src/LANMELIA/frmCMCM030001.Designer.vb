@@ -1,5 +1,4 @@
 Imports KSS3
-Namespace Global.LANMELIA
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmCMCM030001
     Inherits System.Windows.Forms.Form
@@ -49,4 +48,3 @@ Partial Class frmCMCM030001
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
 End Class
-End Namespace

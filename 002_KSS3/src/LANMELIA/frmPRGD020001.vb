@@ -5,38 +5,20 @@ Imports GrapeCity.ActiveReports.Export.Excel.Section
 Imports System.Data.OleDb
 Imports System.Data.SQLite
 Imports Microsoft.VisualBasic.FileIO
-Namespace Global.LANMELIA
 Partial Public Class frmPRGD020001
     Inherits System.Windows.Forms.Form
 
     '↓2016/07/20 高等学校データセットの整理対応
 #Region "固有定数定義"
     '固有定数宣言(FRM_ID)
-    Const FRM_ID As String = "frmPRGD020001"            '画面ID
 #End Region
 #Region "メンバー変数定義..." 
 
-    ''' <summary>
-    ''' This is set to 0 after a successful cancel. The list queries build SQL only for modes 1, 2
-    ''' and 3.
-    ''' </summary>
-    Private g_iDispMode As Integer
 
     '1.1.3 初期処理
-    Private g_strSchoolFile As String                    'データベースパス
 
-    Private g_strCsvFullFileName As String             ' CSVファイル名
 
     '1.2.7 変更交付申請確認情報[CSV取消]
-    Private g_iSchoolSerialNo As Integer                 '画面上学生シリアル番号
-    ''' <summary>
-    ''' This is reset to 0 at the start of each CSV read.
-    ''' </summary>
-    Private g_iCsvSchoolSerialNo As Integer              'csv上学生シリアル番号
-    ''' <summary>
-    ''' This holds the modify count from the first CSV entry, or 0 when that field does not parse.
-    ''' </summary>
-    Private g_iCsvModifyNo As Integer                    'csv上変更回数
 #End Region
 
     Private Function dataCancel(ByVal p_strFileName As String) As Boolean
@@ -690,4 +672,3 @@ Partial Public Class frmPRGD020001
 
 
 End Class
-End Namespace

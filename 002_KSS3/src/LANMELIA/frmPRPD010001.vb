@@ -4,7 +4,6 @@ Imports LANMELIA.clsDBCommon
 Imports System.Text
 
 
-Namespace Global.LANMELIA
 Partial Public Class frmPRPD010001
     Inherits Form
 
@@ -215,4 +214,3 @@ Partial Public Class frmPRPD010001
 
 #End Region
 End Class
-End Namespace

@@ -1,27 +1,17 @@
 Imports KSS3
-Namespace Global.LANMELIA
 Partial Public Class frmSCRA030001
     Inherits System.Windows.Forms.Form
 
 #Region "Constants"
 
 	' フォームID
-    Private Const FRM_ID As String = "frmSCRA030001"
 
 	' テーブル名
-	Private Const T_JKSDAITYO_SYUNYU As String = "T_JKSDAITYO_SYUNYU"      '受給資格情報（収入）
-	Private Const T_JKSDAITYO_BASE As String = "T_JKSDAITYO_BASE"       '受給資格基本情報（生徒本人）
-    Private Const T_GROUP_INFO As String = "T_GROUP_INFO"             'グループ募集情報
 
 #End Region
 
 #Region "Field"
 
-	''' <summary>
-	''' データセット
-	''' </summary>
-	''' <remarks></remarks>
-	Dim dstData As DataSet
 
 #End Region
 
@@ -152,4 +142,3 @@ Partial Public Class frmSCRA030001
     End Sub
 
 End Class
-End Namespace

@@ -15,7 +15,6 @@ Imports QuavariaCmDb
 Imports QuavariaCmFm
 Imports LANMELIA.frmSCRA050001.QuavariaBcUn
 
-Namespace Global.LANMELIA
 Partial Public Class frmSCRA050001
     Inherits Form
 
@@ -96,4 +95,3 @@ Partial Public Class frmSCRA050001
 
 
 End Class
-End Namespace

@@ -5,33 +5,12 @@ Imports GrapeCity.ActiveReports
 
 #End Region
 
-Namespace Global.LANMELIA
 Partial Public Class frmSCRA060001
 
     Inherits System.Windows.Forms.Form
 #Region "定数"
-    ''' <summary>
-    ''' This is compared with pStrCurrentApplyKubun in CreateSQL_UpdateJksBase. Any other kubun
-    ''' leaves the certificate day and document number columns unchanged.
-    ''' </summary>
-    Const C_REPORT_KBN As String = "01"
 #End Region
 
-    ''' <summary>
-    ''' Its text is parsed with CDate when the notice-day statement is built, so it must hold a date
-    ''' readable in the current culture.
-    ''' </summary>
-    Friend WithEvents dtpNoticeDay As System.Windows.Forms.DateTimePicker
-    ''' <summary>
-    ''' This value goes to CBUNSYO_NO_NG when the flag is not 0, and to SETVALUE10 for statuses
-    ''' other than 2 and 11.
-    ''' </summary>
-    Friend WithEvents txtCBunSyoNoNg As System.Windows.Forms.TextBox
-    ''' <summary>
-    ''' This value goes to CBUNSYO_NO_OK when the flag is 0, and to SETVALUE10 for statuses 2 and
-    ''' 11.
-    ''' </summary>
-    Friend WithEvents txtCBunSyoNoOk As System.Windows.Forms.TextBox
 
 #Region "メソッド"
 
@@ -597,4 +576,3 @@ Partial Public Class frmSCRA060001
 #End Region
 
 End Class
-End Namespace

@@ -1,5 +1,4 @@
 Imports KSS3
-Namespace Global.LANMELIA
 Partial Class frmSCSS020001
     Inherits System.Windows.Forms.Form
 
@@ -1006,4 +1005,3 @@ Partial Class frmSCSS020001
 
     End Sub
 End Class
-End Namespace
