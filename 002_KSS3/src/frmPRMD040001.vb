@@ -57,6 +57,7 @@ Public Class frmPRMD040001
     Private g_intStateSerialNo As Integer = 0                       '状態管理シリアル№
     Private g_intModifyNo As Integer = 0                            '修正回数
     Private g_strCreditFlag As String = "0"                         '単位制だったら１、そうでない場合は０
+    Private g_strSyoriKbn As String = C_APPLY_KUBUN_HENKOU          '状態管理の処理区分（取込んだCSVの先頭の申請の変更届）
 #End Region
 
 #Region "イベント"
@@ -506,6 +507,10 @@ Public Class frmPRMD040001
                         Return False
                     End If
 
+                    If i = 3 Then
+                        g_strSyoriKbn = csvInData.strShinseiApplyKubun
+                    End If
+
                     '受給者台帳（変更後の値）
                     drBase(0).Item("CERTIFICATE_STATUS") = csvInData.strCertificateStatus
                     drBase(0).Item("NAME") = csvInData.strName
@@ -536,16 +541,16 @@ Public Class frmPRMD040001
                     drShinsei(0).Item("APPLY_KUBUN") = csvInData.strShinseiApplyKubun
                     drShinsei(0).Item("START_YM") = clsCommon.convNullToDBNull(csvInData.strShinseiStartYm)
                     drShinsei(0).Item("STATUS") = clsDefine.clsShinseiStatus.TOUROKU
-                    drShinsei(0).Item("SETVALUE") = csvInData.strShinseiSetValue
-                    drShinsei(0).Item("SETVALUE2") = csvInData.strShinseiSetValue2
-                    drShinsei(0).Item("SETVALUE3") = csvInData.strShinseiSetValue3
-                    drShinsei(0).Item("SETVALUE4") = csvInData.strShinseiSetValue4
-                    drShinsei(0).Item("SETVALUE5") = csvInData.strShinseiSetValue5
-                    drShinsei(0).Item("SETVALUE6") = csvInData.strShinseiSetValue6
-                    drShinsei(0).Item("SETVALUE7") = csvInData.strShinseiSetValue7
-                    drShinsei(0).Item("SETVALUE8") = csvInData.strShinseiSetValue8
-                    drShinsei(0).Item("SETVALUE9") = csvInData.strShinseiSetValue9
-                    drShinsei(0).Item("SETVALUE10") = csvInData.strShinseiSetValue10
+                    drShinsei(0).Item("SETVALUE") = clsCommon.convNullToDBNull(csvInData.strShinseiSetValue)
+                    drShinsei(0).Item("SETVALUE2") = clsCommon.convNullToDBNull(csvInData.strShinseiSetValue2)
+                    drShinsei(0).Item("SETVALUE3") = clsCommon.convNullToDBNull(csvInData.strShinseiSetValue3)
+                    drShinsei(0).Item("SETVALUE4") = clsCommon.convNullToDBNull(csvInData.strShinseiSetValue4)
+                    drShinsei(0).Item("SETVALUE5") = clsCommon.convNullToDBNull(csvInData.strShinseiSetValue5)
+                    drShinsei(0).Item("SETVALUE6") = clsCommon.convNullToDBNull(csvInData.strShinseiSetValue6)
+                    drShinsei(0).Item("SETVALUE7") = clsCommon.convNullToDBNull(csvInData.strShinseiSetValue7)
+                    drShinsei(0).Item("SETVALUE8") = clsCommon.convNullToDBNull(csvInData.strShinseiSetValue8)
+                    drShinsei(0).Item("SETVALUE9") = clsCommon.convNullToDBNull(csvInData.strShinseiSetValue9)
+                    drShinsei(0).Item("SETVALUE10") = clsCommon.convNullToDBNull(csvInData.strShinseiSetValue10)
                     drShinsei(0).Item("SCHOOL_SERIAL_NUMBER") = csvInData.strShinseiSchoolSerialNumber
                     drShinsei(0).Item("BIKOU") = csvInData.strShinseiBikou
 
@@ -1417,7 +1422,7 @@ Public Class frmPRMD040001
         dicParam("@COURSE") = clsDefine._strSchoolCource
         dicParam("@TARGET_YEAR") = clsDefine._intShoriNendo.ToString
         dicParam("@SERIAL_NUMBER") = g_intStateSerialNo
-        dicParam("@SYORI_KBN") = clsDefine.clsApplyKubun.HENKOU_TODOKE
+        dicParam("@SYORI_KBN") = g_strSyoriKbn
         dicParam("@MODIFY_TIMES") = g_intModifyNo.ToString
         dicParam("@STATUS") = clsDefine.clsShinseiStatus.TOUROKU
         dicParam("@SHINSEI_CSV_FILE_NAME") = g_strInCsvName
