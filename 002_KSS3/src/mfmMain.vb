@@ -15,6 +15,7 @@ Public Class mfmMain
 
     Public Sub New()
         Me.IsMdiContainer = True
+        Me.Bounds = Screen.PrimaryScreen.WorkingArea
         Me.WindowState = FormWindowState.Maximized
     End Sub
 
