@@ -86,6 +86,7 @@ Partial Public Class frmPRSS010002
 
             id = dgvList.CurrentRow.Cells(0).Value.ToString
             g_alCertificationId.Add(id)
+            subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
             Me.Close()
         Catch ex As Exception
             '例外エラー
@@ -114,6 +115,7 @@ Partial Public Class frmPRSS010002
             '画面の状態　処理中
             subScreenProgress(Me, 1)
 
+            subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
             Me.Close()
         Catch ex As Exception
             '例外エラー

@@ -39,7 +39,7 @@ Partial Public Class frmSCSS020001
 
     '-- その他変数 --
     '　スキーマ情報=SchoolFile用(2回目以降の「検索条件」を保持する)
-    Private g_strSchoolFile
+    Private g_strSchoolFile = clsCommon.getSchoolFilePath()
 
 #End Region
 

@@ -97,6 +97,7 @@ Partial Public Class frmSCSS020002
             ''証明書番号
             g_alCertificationId.Add(strAddCertificationId)
 
+            clsCommon.subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
             Me.Close()
             '2013/08/30 END
 
@@ -127,6 +128,7 @@ Partial Public Class frmSCSS020002
             ''プログレス開始
             clsCommon.subScreenProgress(Me, 1)
 
+            clsCommon.subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
             Me.Close()
 
         Catch ex As Exception
