@@ -135,6 +135,7 @@ Public Class frmSCGD010002
 
             ' If saving throws, Close is skipped and the form stays open with the typed remark.
             updateDataRow()
+            clsCommon.subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
             Me.Close()
         Catch ex As Exception
             clsCommon.subException(Me, ex)

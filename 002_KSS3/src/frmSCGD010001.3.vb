@@ -609,7 +609,7 @@ Partial Public Class frmSCGD010001
                         If CheckSetValue(dr("APPLY_DAY").ToString) Then
                             ' dtpApplyDay is not part of the clearing above, so an empty APPLY_DAY
                             ' keeps the date already shown.
-                            Me.dtpApplyDay.Text = dr("APPLY_DAY").ToString
+                            Me.dtpApplyDay.Value = CDate(dr("APPLY_DAY").ToString)
                         End If
 
                     End If

@@ -506,7 +506,7 @@ Partial Public Class frmSCGD020001
                         Me.txtCBunSyoNo.Text = CStr(drSet("APPLY_BUNSYO_NO"))                           'C分掌課
                     End If
                     If clsCommon.CheckSetValue(drSet("APPLY_DAY").ToString) Then
-                        Me.dtpApplyDay.Text = drSet("APPLY_DAY").ToString                               '申請確定日
+                        Me.dtpApplyDay.Value = CDate(drSet("APPLY_DAY").ToString)                              '申請確定日
                     End If
                 End If
 

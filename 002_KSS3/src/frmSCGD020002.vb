@@ -201,6 +201,7 @@ Public Class frmSCGD020002
             updateDataRow()
 
             ' Closes only after the remark has been written to the DataSet.
+            clsCommon.subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
             Close()
         Catch ex As Exception
             '例外が発生した時の処理

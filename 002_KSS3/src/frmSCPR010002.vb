@@ -168,7 +168,8 @@ Public Class frmSCPR010002
 
             'データセット更新
             Me.UpdateDataRow()
-            '画面を閉じる
+            '画面を閉じる（無効のままのフォームは閉じない環境があるため先に戻す）
+            clsCommon.subScreenProgress(Me, 2)
             Me.Close()
 
         Catch ex As Exception

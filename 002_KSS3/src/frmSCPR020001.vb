@@ -589,7 +589,7 @@ Public Class frmSCPR020001
 
 
                         If clsCommon.CheckSetValue(.Item("DECIDE_DAY").ToString) Then
-                            Me.dtpNotifyDay.Text = .Item("DECIDE_DAY").ToString
+                            Me.dtpNotifyDay.Value = CDate(.Item("DECIDE_DAY").ToString)
                         End If
                     End If
 

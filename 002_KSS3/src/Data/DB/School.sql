@@ -480,7 +480,7 @@ CREATE TABLE T_KOUFUINFO (
     KIKAN_START        DATETIME,
     KIKAN_END          DATETIME,
     TARGET_STUDENT_CNT INTEGER,
-    APPLY_KINGAKU      INTEGER,
+    APPLY_KINGAKU,  -- 型なし：画面は未設定を Nothing で入れ、帳票は数値として書式化する
     DECIDE_KINGAKU     INTEGER,
     BIKOU              TEXT
 );
@@ -619,8 +619,8 @@ CREATE TABLE T_KANENDO_SIKYU_INFO (
     DECIDE_KANENDOGAKU_10 INTEGER,
     DECIDE_KANENDOGAKU_11 INTEGER,
     DECIDE_KANENDOGAKU_12 INTEGER,
-    APPLY_KINGAKU         INTEGER,
-    DECIDE_KINGAKU        INTEGER,
+    APPLY_KINGAKU,  -- 型なし：画面は未設定を Nothing で入れ、帳票は数値として書式化する
+    DECIDE_KINGAKU,  -- 型なし：画面は未設定を Nothing で入れ、帳票は数値として書式化する
     BIKOU                 TEXT
 );
 
@@ -640,7 +640,7 @@ CREATE TABLE T_JISSEIKIINFO (
     DECIDE_DAY      DATETIME,
     STATUS          TEXT,
     STUDENT_CNT     INTEGER,
-    JISSEIKI_AMOUNT INTEGER,
+    JISSEIKI_AMOUNT,  -- 型なし：画面は未設定を Nothing で入れ、帳票は数値として書式化する
     BIKOU           TEXT
 );
 
