@@ -41,6 +41,7 @@ Public Class frmSCRA010002
     ''' </summary>
     Private strGendogaku As String = ""          '限度月額
     Private strSchoolFile
+    Private blnCellValidating As Boolean = False  'setCellValidated 実行中
 #End Region
 
     ''' <summary>
@@ -211,6 +212,7 @@ Public Class frmSCRA010002
             Call updateDataRow()
 
             ' After closing, the changes exist only in the caller's DataSet.
+            Call clsCommon.subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
             Me.Close()
 
         Catch ex As Exception
@@ -1003,6 +1005,9 @@ Public Class frmSCRA010002
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub setCellValidated(Optional ByVal flg As Boolean = False)
+        '明細の行を追加している間（dgvEdit5 の行がまだない）と実行中（セル値の設定による再実行）は何もしない
+        If dgvEdit5.Rows.Count = 0 OrElse blnCellValidating Then Exit Sub
+        blnCellValidating = True
         Try
             '道府県民税使用の判定
             Dim IsDofukenminzeiUse As Boolean
@@ -1132,6 +1137,8 @@ Public Class frmSCRA010002
 
         Catch ex As Exception
             Call clsCommon.subException(Me, ex)
+        Finally
+            blnCellValidating = False
         End Try
     End Sub
 

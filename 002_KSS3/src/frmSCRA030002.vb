@@ -22,6 +22,7 @@ Public Class frmSCRA030002
     Private bdspFlg As Boolean
     Private iDesFlg As Integer = 0
     Private strGendogaku As String = ""
+    Private blnCellValidating As Boolean = False  'setCellValidated 実行中
     Private strSchoolFile = clsDefine._strConfDbFolder + "\" + String.Format("{0}{1}{2}.db", clsDefine._strTDFKCode, clsDefine._strSchoolShu, clsDefine._strSchoolCode)
     ''' <summary>
     ''' コンストラクタ（更新処理の場合のみ）
@@ -189,6 +190,7 @@ Public Class frmSCRA030002
             updateDataRow()
 
             ' The screen closes only after the values have been written to the data set.
+            subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
             Me.Close()
 
         Catch ex As Exception
@@ -796,6 +798,9 @@ Public Class frmSCRA030002
         Dim bDofukenUse As Boolean
         Dim alResult As ArrayList
         Dim strYm As String
+        '明細の行を追加している間（dgvEdit5 の行がまだない）と実行中（セル値の設定による再実行）は何もしない
+        If dgvEdit5.Rows.Count = 0 OrElse blnCellValidating Then Exit Sub
+        blnCellValidating = True
         Try
             ' Whether prefectural tax amounts are used depends on the start month. When they are
             ' not, columns 2 and 5 are locked and emptied.
@@ -894,6 +899,8 @@ Public Class frmSCRA030002
 
         Catch ex As Exception
             subException(Me, ex)
+        Finally
+            blnCellValidating = False
         End Try
     End Sub
 

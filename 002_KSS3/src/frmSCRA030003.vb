@@ -171,6 +171,7 @@ Public Class frmSCRA030003
             updateData()
             ' A failure in updateData is shown and the form stays open, because Close is never
             ' reached.
+            Call subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
             Me.Close()
         Catch ex As Exception
             Call subException(Me, ex)
@@ -351,6 +352,8 @@ Public Class frmSCRA030003
             If e.RowIndex < 0 Then
                 Exit Sub
             End If
+            '行の追加中（値がまだ入っていない）は何もしない
+            If dgvEdit3.Rows(e.RowIndex).Cells("GROUP_ID").Value Is Nothing Then Exit Sub
 
             ' Cell positions follow the order of the values in setDataGridView: 0 name, 1 units, 2
             ' start, 3 period and 6 remarks, with the hidden GROUP_ID read by name. Changing that
