@@ -509,6 +509,12 @@ Public Class frmSCMD010001
                         drShinsei("SERIAL_NUMBER") = intSerialNo
                         drShinsei("APPLY_DAY") = p_dtApplyDay
                         drShinsei("SCHOOL_SERIAL_NUMBER") = drState("SERIAL_NUMBER")
+                        '支給再開：直前の支給停止の開始年月（県の支給再開通知の「支給停止」）
+                        If drShinsei("APPLY_KUBUN").ToString = clsDefine.clsApplyKubun.SHIKYUU_SAIKAI Then
+                            Dim dtTeishi As New DataTable
+                            db.FillParam("SELECT START_YM FROM T_SHINSEIINFO WHERE CERTIFICATION_ID = @CERTIFICATION_ID AND APPLY_KUBUN = '02' ORDER BY SERIAL_NUMBER DESC LIMIT 1", dtTeishi, dicId)
+                            If dtTeishi.Rows.Count > 0 Then drShinsei("SETVALUE3") = dtTeishi.Rows(0)(0)
+                        End If
                         SetCreateInfo(drShinsei)
                         InsertRow(db, drShinsei)
 
@@ -698,7 +704,8 @@ Public Class frmSCMD010001
             arrCol.Add(drShinsei("SERIAL_NUMBER"))
             arrCol.Add(clsCommon.cnvDateTime(drShinsei("APPLY_DAY").ToString))
             arrCol.Add(drShinsei("APPLY_KUBUN"))
-            arrCol.Add(clsCommon.cnvDateTime(drShinsei("START_YM").ToString))
+            ' 開始年月は県の取込みで必須。開始年月の無い変更（05 変更届）は変更前の金額と同じく受給開始年月
+            arrCol.Add(clsCommon.cnvDateTime(IIf(clsCommon.CheckSetValue(drShinsei("START_YM")), drShinsei("START_YM"), drBase("START_DT")).ToString))
             arrCol.Add(drShinsei("STATUS"))
             arrCol.Add(clsCommon.cnvDateTime(drShinsei("DECIDE_DAY").ToString))
             arrCol.Add(drShinsei("SETVALUE"))
