@@ -3,7 +3,6 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
-export LANG=ja_JP.UTF-8  # the screens read dates back in the Japanese format
 nuget=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="$nuget/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 out=$(mktemp -d)
