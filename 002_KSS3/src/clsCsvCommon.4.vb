@@ -311,6 +311,8 @@ Partial Public Class clsCsvCommon
                     strRet = "_A-19.csv"
                 Case "04"   '収入状況届出
                     strRet = "_A-15.csv"
+                Case "05", "07"   '変更届・授業料変更（県は frmPRMD040001 で読む）
+                    strRet = "_A-14.csv"
                 Case "06"
                     strRet = "_A-10.csv"
                 Case "08"   '交付申請

@@ -57,6 +57,11 @@ Public Class clsDBCommon
 
     Public Sub Close()
         Try
+            ' 未確定のトランザクションは接続とともに終える（ロールバック）
+            If _objTran IsNot Nothing Then
+                _objTran.Dispose()
+                _objTran = Nothing
+            End If
             If _objConn IsNot Nothing Then
                 If _objConn.State = ConnectionState.Open Then
                     _objConn.Close()

@@ -310,6 +310,7 @@ Public Class frmSCMD010002
             '-----------------------------------------------------
             '   フォームを閉じる
             '-----------------------------------------------------
+            clsCommon.subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
             Close()
 
 
@@ -648,8 +649,9 @@ Public Class frmSCMD010002
     ''' </summary>
     ''' <param name="sender">イベントの発生元オブジェクト</param>
     ''' <param name="e">イベントデータ</param>
+    ' Mono は選択の確定で CurrentCellDirtyStateChanged を起こさないため、確定した値の変更（CellValueChanged）でも設定し直す
     Private Sub dgvEdit1_CurrentCellDirtyStateChanged(ByVal sender As System.Object, _
-                                                      ByVal e As System.EventArgs) Handles dgvEdit1.CurrentCellDirtyStateChanged
+                                                      ByVal e As System.EventArgs) Handles dgvEdit1.CurrentCellDirtyStateChanged, dgvEdit1.CellValueChanged
         Try
             ' Changing the change-kind combo reapplies the read-only columns immediately, then
             ' editing restarts on the combo. Exceptions in this handler are discarded.

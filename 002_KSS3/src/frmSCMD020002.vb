@@ -235,6 +235,7 @@ Public Class frmSCMD020002
 
             ' The form closes only after a successful save; any failure above leaves it open with
             ' the entered values.
+            subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
             Me.Close()
 
         Catch ex As Exception
@@ -476,7 +477,8 @@ Public Class frmSCMD020002
     End Sub
 
     ''' <summary>申請区分コンボボックスの値が変わった場合</summary>
-    Private Sub dgvEdit1_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles dgvEdit1.CurrentCellDirtyStateChanged
+    ' Mono は選択の確定で CurrentCellDirtyStateChanged を起こさないため、確定した値の変更（CellValueChanged）でも設定し直す
+    Private Sub dgvEdit1_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles dgvEdit1.CurrentCellDirtyStateChanged, dgvEdit1.CellValueChanged
         Try
             ' Column 1 is the application type combo. Rebuilding the read-only rules toggles that
             ' column locked and unlocked, so editing is started again afterwards. Any exception

@@ -242,6 +242,7 @@ Public Class frmSCMD020003
             ' Closing happens only after a successful check and reflect; a failure keeps the
             ' dialog open.
             UpdateData()
+            clsCommon.subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
             Me.Close()
 
         Catch ex As Exception

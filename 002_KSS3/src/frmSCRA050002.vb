@@ -48,6 +48,7 @@ Public Class frmSCRA050002
     ''' then reused by every recalculation.
     ''' </summary>
     Private g_drGendoMaster() As DataRow                            '制限金額マスタ検索用
+    Private g_blnCellValidating As Boolean = False                  'setCellValidated 実行中（セル値の設定による再実行をしない）
     ''' <summary>
     ''' Per-school database file, named by folder plus the prefecture code, school type and school
     ''' code concatenated, then ".db". CheckStartYmSeries queries it and the recalculations receive
@@ -399,6 +400,7 @@ Public Class frmSCRA050002
                 updateDataRow()
 
                 '閉じる
+                clsCommon.subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
                 Me.Close()
 
             End If
@@ -1151,6 +1153,8 @@ Public Class frmSCRA050002
 
         ' flg only suppresses the recomputation in the unchecked branch. With the checkbox
         ' checked, the category is emptied and the total refreshed regardless of flg.
+        If g_blnCellValidating Then Exit Sub
+        g_blnCellValidating = True
         Try
 
             '初期設定
@@ -1325,6 +1329,8 @@ Public Class frmSCRA050002
 
         Catch ex As Exception
             Throw ex
+        Finally
+            g_blnCellValidating = False
         End Try
     End Sub
 
@@ -1511,7 +1517,8 @@ Public Class frmSCRA050002
             ' Amount changes recompute only when the new value is empty or within 0 to 9999999, so
             ' an invalid amount does not trigger a recomputation. Changes to the start month or a
             ' confirmation always recompute.
-            If e.RowIndex > -1 Then
+            ' 詳細の行を追加している間（dgvEdit4 の行がまだない）は何もしない
+            If e.RowIndex > -1 AndAlso dgvEdit4.Rows.Count > 0 Then
                 '金額の入力項目
                 If e.ColumnIndex = 2 OrElse e.ColumnIndex = 3 OrElse e.ColumnIndex = 5 OrElse e.ColumnIndex = 6 Then
                     '未入力でないかつ数値かつ数値範囲以外

@@ -167,7 +167,7 @@ CREATE TABLE T_JKSDAITYO_BASE (
     CREDIT_REGISTER_UNITS TEXT,
     FEES                  INTEGER,
     REDUCE_AMOUNT         INTEGER,
-    PLAN_PAY_AMOUNT       INTEGER,
+    PLAN_PAY_AMOUNT       TEXT,     -- 所得制限・申請しない人は空（A-1 の支給額が空のまま取り込まれる）
     ZANKIKAN              INTEGER,
     BIKOU                 TEXT,
     SCHOOL_SYU            TEXT,
@@ -791,7 +791,7 @@ CREATE TABLE W_JKSDAITYO_BASE (
     CREDIT_REGISTER_UNITS TEXT,
     FEES                  INTEGER,
     REDUCE_AMOUNT         INTEGER,
-    PLAN_PAY_AMOUNT       INTEGER,
+    PLAN_PAY_AMOUNT       TEXT,     -- 所得制限・申請しない人は空（A-1 の支給額が空のまま取り込まれる）
     ZANKIKAN              INTEGER,
     BIKOU                 TEXT,
     SCHOOL_SYU            TEXT,
