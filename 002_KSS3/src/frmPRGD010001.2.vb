@@ -681,7 +681,7 @@ Partial Public Class frmPRGD010001
 
                 '決定日
                 If CheckSetValue(dr("DECIDE_DAY").ToString) = True Then
-                    dtpDecideDay.Text = dr("DECIDE_DAY").ToString
+                    dtpDecideDay.Value = CDate(dr("DECIDE_DAY").ToString)
                 End If
 
                 ' T_SHINSEIINFO may be empty, and then the issue date is left unchanged.
@@ -691,7 +691,7 @@ Partial Public Class frmPRGD010001
 
                     '文書発行日
                     If CheckSetValue(drSin("SETVALUE9").ToString) = True Then
-                        dtpNotifyDay.Text = drSin("SETVALUE9").ToString
+                        dtpNotifyDay.Value = CDate(drSin("SETVALUE9").ToString)
                     End If
                 End If
             End If

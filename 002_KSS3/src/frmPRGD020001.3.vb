@@ -225,14 +225,14 @@ Partial Public Class frmPRGD020001
                 ' The decision date is only replaced when stored; otherwise the picker keeps its
                 ' current value.
                 If clsCommon.CheckSetValue(drKoufuInfo.Item("DECIDE_DAY").ToString()) Then
-                    dtpDecideDay.Text = drKoufuInfo.Item("DECIDE_DAY").ToString()
+                    dtpDecideDay.Value = CDate(drKoufuInfo.Item("DECIDE_DAY").ToString())
                 End If
 
                 If g_dstData.Tables("T_SHINSEIINFO").Rows.Count > 0 Then
                     Dim drShinseiInfo As DataRow = g_dstData.Tables("T_SHINSEIINFO").Rows(0)
                     '通知日 NOTIFY_DAY
                     If clsCommon.CheckSetValue(drShinseiInfo.Item("SETVALUE9").ToString()) Then
-                        dtpNotifyDay.Text = drShinseiInfo.Item("SETVALUE9").ToString()
+                        dtpNotifyDay.Value = CDate(drShinseiInfo.Item("SETVALUE9").ToString())
                     End If
                 End If
             End If

@@ -302,6 +302,7 @@ Public Class frmPRPD010002
             ' 変更内容を反映
             updateDataRow()
 
+            clsCommon.subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
             Me.Close()
         Catch ex As Exception
             clsCommon.subException(Me, ex)
@@ -1092,6 +1093,14 @@ Public Class frmPRPD010002
             dgvEdit4.Rows.Clear()
             dgvEdit5.Rows.Clear()
             dgvEdit6.Rows.Clear()
+            ' Mono は Rows.Add で値を入れる前に CellEnter（編集開始）を、値を入れると CellValueChanged を
+            ' 発生させる（空の編集値が確定されて消える）ので、明細を設定する間は外す
+            RemoveHandler dgvEdit3.CellValueChanged, AddressOf dgvEdit3_CellValueChanged
+            RemoveHandler dgvEdit4.CellValueChanged, AddressOf dgvEdit4_CellValueChanged
+            RemoveHandler dgvEdit5.CellValueChanged, AddressOf dgvEdit5_CellValueChanged
+            For Each dgv As DataGridView In {dgvEdit1, dgvEdit2, dgvEdit3, dgvEdit4, dgvEdit5, dgvEdit6}
+                RemoveHandler dgv.CellEnter, AddressOf dgvEdit_CellEnter
+            Next
 
             ' 基本情報（非パラ支給情報含む）
             dgvEdit1.Rows.Add(g_dstData.Tables("T_SHINSEIINFO").Rows(g_intShinseiIndex)("CERTIFICATION_ID"),
@@ -1147,6 +1156,12 @@ Public Class frmPRPD010002
 
             ' 収入状況審査（備考）
             dgvEdit6.Rows.Add(g_dstData.Tables("T_SHINSEIINFO").Rows(g_intShinseiIndex)("BIKOU").ToString())
+            AddHandler dgvEdit3.CellValueChanged, AddressOf dgvEdit3_CellValueChanged
+            AddHandler dgvEdit4.CellValueChanged, AddressOf dgvEdit4_CellValueChanged
+            AddHandler dgvEdit5.CellValueChanged, AddressOf dgvEdit5_CellValueChanged
+            For Each dgv As DataGridView In {dgvEdit1, dgvEdit2, dgvEdit3, dgvEdit4, dgvEdit5, dgvEdit6}
+                AddHandler dgv.CellEnter, AddressOf dgvEdit_CellEnter
+            Next
 
 
             ' 申請しない人（希望しない人）チェックボックス

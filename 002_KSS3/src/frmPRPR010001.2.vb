@@ -574,7 +574,7 @@ Partial Public Class frmPRPR010001
                 If g_dstData.Tables("T_SHINSEIINFO").Rows.Count > 0 Then
                     With g_dstData.Tables("T_SHINSEIINFO").Rows(0)
                         If clsCommon.CheckSetValue(.Item("SETVALUE9").ToString()) = True Then
-                            dtpNotifyDay.Text = .Item("SETVALUE9").ToString()
+                            dtpNotifyDay.Value = CDate(.Item("SETVALUE9").ToString())
                         End If
                     End With
                 End If

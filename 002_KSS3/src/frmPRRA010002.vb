@@ -192,6 +192,7 @@ Public Class frmPRRA010002
                     'データセット更新
                     updateDataRow()
 
+                    clsCommon.subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
                     Me.Close()
                 End If
             End If
@@ -758,6 +759,13 @@ Public Class frmPRRA010002
             dgvEdit5.Rows.Clear()
             dgvEdit6.Rows.Clear()
             dgvEdit7.Rows.Clear()
+            ' Mono は Rows.Add で値を入れる前に CellEnter（編集開始）を、値を入れると CellValueChanged を
+            ' 発生させる（空の編集値が確定されて消える）ので、明細を設定する間は外す
+            RemoveHandler dgvEdit5.CellValueChanged, AddressOf dgvEdit5_CellValueChanged
+            RemoveHandler dgvEdit6.CellValueChanged, AddressOf dgvEdit6_CellValueChanged
+            For Each dgv As DataGridView In {dgvEdit1, dgvEdit2, dgvEdit3, dgvEdit4, dgvEdit5, dgvEdit6, dgvEdit7}
+                RemoveHandler dgv.CellEnter, AddressOf dgvEdit_CellEnter
+            Next
 
             ' 認定番号、生徒氏名、ふりがな、生年月日
             dgvEdit1.Rows.Add(New Object() {dtSet.Tables(T_JKSDAITYO_BASE).Rows(dtIndex).Item("CERTIFICATION_ID").ToString, _
@@ -815,6 +823,11 @@ Public Class frmPRRA010002
             ' 備考
             dgvEdit7.Rows.Add( _
              New Object() {dtSet.Tables(T_JKSDAITYO_BASE).Rows(dtIndex).Item("BIKOU").ToString})
+            AddHandler dgvEdit5.CellValueChanged, AddressOf dgvEdit5_CellValueChanged
+            AddHandler dgvEdit6.CellValueChanged, AddressOf dgvEdit6_CellValueChanged
+            For Each dgv As DataGridView In {dgvEdit1, dgvEdit2, dgvEdit3, dgvEdit4, dgvEdit5, dgvEdit6, dgvEdit7}
+                AddHandler dgv.CellEnter, AddressOf dgvEdit_CellEnter
+            Next
 
             ' チェックボックスON/OFF
             If dtSet.Tables(T_JKSDAITYO_SYUNYU).Rows(dtIndex).Item("SHINSEI_SHINAI_FLG").ToString = clsCommon.ConvCodeMasterValue(C_CATEGORY_SHINSEI_SHINAI_HITO, C_CATEGORY_SHINSEI_SHINAI_HITO).ToString Then

@@ -267,6 +267,7 @@ Public Class frmPRRA020002
             Call updateDataRow()
 
             '閉
+            clsCommon.subScreenProgress(Me, 2)      '無効のままのフォームは閉じない環境があるため先に戻す
             Me.Close()
 
         Catch ex As Exception
@@ -885,6 +886,13 @@ Public Class frmPRRA020002
             dgvEdit5.Rows.Clear()
             dgvEdit6.Rows.Clear()
             dgvEdit7.Rows.Clear()
+            ' Mono は Rows.Add で値を入れる前に CellEnter（編集開始）を、値を入れると CellValueChanged を
+            ' 発生させる（空の編集値が確定されて消える）ので、明細を設定する間は外す
+            RemoveHandler dgvEdit5.CellValueChanged, AddressOf dgvEdit5_CellValueChanged
+            RemoveHandler dgvEdit6.CellValueChanged, AddressOf dgvEdit6_CellValueChanged
+            For Each dgv As DataGridView In {dgvEdit1, dgvEdit2, dgvEdit3, dgvEdit4, dgvEdit5, dgvEdit6, dgvEdit7}
+                RemoveHandler dgv.CellEnter, AddressOf dgvEdit_CellEnter
+            Next
 
             ' dtIndex is used as a position in both T_JKSDAITYO_BASE and T_JKSDAITYO_SYUNYU. The
             ' two tables must hold the same records in the same order. CalcData finds the SYUNYU
@@ -930,6 +938,11 @@ Public Class frmPRRA020002
                               clsCommon.ConvSyotokuGendoName(dtSet.Tables(T_JKSDAITYO_SYUNYU).Rows(dtIndex)("KASAN_KBN").ToString(), clsDefine._strSchoolShu, clsDefine._strSchoolCource))
 
             dgvEdit7.Rows.Add(dtSet.Tables(T_JKSDAITYO_BASE).Rows(dtIndex)("BIKOU").ToString)
+            AddHandler dgvEdit5.CellValueChanged, AddressOf dgvEdit5_CellValueChanged
+            AddHandler dgvEdit6.CellValueChanged, AddressOf dgvEdit6_CellValueChanged
+            For Each dgv As DataGridView In {dgvEdit1, dgvEdit2, dgvEdit3, dgvEdit4, dgvEdit5, dgvEdit6, dgvEdit7}
+                AddHandler dgv.CellEnter, AddressOf dgvEdit_CellEnter
+            Next
 
             '申請しない人
             If dtSet.Tables(T_JKSDAITYO_SYUNYU).Rows(dtIndex)("SHINSEI_SHINAI_FLG").ToString = clsCommon.ConvCodeMasterValue(C_CATEGORY_SHINSEI_SHINAI_HITO, C_CATEGORY_SHINSEI_SHINAI_HITO).ToString Then
