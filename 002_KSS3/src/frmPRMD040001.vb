@@ -773,13 +773,13 @@ Public Class frmPRMD040001
 
             '受給状態・明細・停止フラグを計算結果に置き換え
             DeleteCalcRows(strShinseiId, New String() {"T_JKSDAITYO_STATE", "T_JKSDAITYO_DETAIL", "T_JKSDAITYO_TEISHI"})
-            AddStateRows(htJukyuState, strShinseiId, strRowId)
+            AddMonthRows(htJukyuState, "T_JKSDAITYO_STATE", "JUKYU_STATE_", strShinseiId, strRowId)
             For r As Integer = 0 To dtTarget.Rows.Count - 1
                 dtTarget.Rows(r).Item("ROW_ID") = strRowId
                 dtTarget.Rows(r).Item("CERTIFICATION_ID") = strShinseiId
                 g_dstData.Tables("T_JKSDAITYO_DETAIL").ImportRow(dtTarget.Rows(r))
             Next
-            AddTeishiRows(htHoikuTeishiFlg, strShinseiId, strRowId)
+            AddMonthRows(htHoikuTeishiFlg, "T_JKSDAITYO_TEISHI", "TEISHI_FLG_", strShinseiId, strRowId)
 
             g_dstData.AcceptChanges()
 
@@ -879,7 +879,7 @@ Public Class frmPRMD040001
 
             '受給状態・明細・単位数・停止フラグを計算結果に置き換え
             DeleteCalcRows(strCertificationID, New String() {"T_JKSDAITYO_STATE", "T_JKSDAITYO_DETAIL", "T_JKSDAITYO_UNITS", "T_JKSDAITYO_TEISHI"})
-            AddStateRows(htJukyuState, strCertificationID, strRowId)
+            AddMonthRows(htJukyuState, "T_JKSDAITYO_STATE", "JUKYU_STATE_", strCertificationID, strRowId)
             For r As Integer = 0 To dtTarget_tani.Rows.Count - 1
                 dtTarget_tani.Rows(r).Item("CERTIFICATION_ID") = strCertificationID
                 dtTarget_tani.Rows(r).Item("ROW_ID") = strRowId
@@ -917,7 +917,7 @@ Public Class frmPRMD040001
                 drJksDaityoBase(0).Item("CREDIT_REGISTER_KIKAN") = clsCommon.funcCalcRisyuuKikan(dtTarget_tani)
             End If
 
-            AddTeishiRows(htHoikuTeishiFlg, strCertificationID, strRowId)
+            AddMonthRows(htHoikuTeishiFlg, "T_JKSDAITYO_TEISHI", "TEISHI_FLG_", strCertificationID, strRowId)
 
             g_dstData.AcceptChanges()
 
@@ -940,36 +940,20 @@ Public Class frmPRMD040001
     End Sub
 
     ''' <summary>
-    ''' 受給状態の計算結果（年度→1～12月）を T_JKSDAITYO_STATE に追加する
+    ''' 月別の計算結果（年度→1～12月）を T_JKSDAITYO_STATE（JUKYU_STATE_n）または T_JKSDAITYO_TEISHI（TEISHI_FLG_n）に追加する
     ''' </summary>
-    Private Sub AddStateRows(ByVal p_htJukyuState As Hashtable, ByVal p_strCertificationId As String, ByVal p_strRowId As String)
+    Private Sub AddMonthRows(ByVal p_htMonth As Hashtable, ByVal p_strTableName As String, ByVal p_strColumnPrefix As String, _
+                             ByVal p_strCertificationId As String, ByVal p_strRowId As String)
         Dim drNew As DataRow
-        For Each objYear As Object In p_htJukyuState.Keys
-            drNew = g_dstData.Tables("T_JKSDAITYO_STATE").NewRow()
+        For Each objYear As Object In p_htMonth.Keys
+            drNew = g_dstData.Tables(p_strTableName).NewRow()
             drNew.Item("TARGET_YEAR") = CInt(objYear)
             For intTuki As Integer = 1 To 12
-                drNew.Item("JUKYU_STATE_" & intTuki.ToString()) = p_htJukyuState(objYear)(intTuki)
+                drNew.Item(p_strColumnPrefix & intTuki.ToString()) = p_htMonth(objYear)(intTuki)
             Next
             drNew.Item("ROW_ID") = p_strRowId
             drNew.Item("CERTIFICATION_ID") = p_strCertificationId
-            g_dstData.Tables("T_JKSDAITYO_STATE").Rows.Add(drNew)
-        Next
-    End Sub
-
-    ''' <summary>
-    ''' 停止フラグの計算結果（年度→1～12月）を T_JKSDAITYO_TEISHI に追加する
-    ''' </summary>
-    Private Sub AddTeishiRows(ByVal p_htTeishiFlg As Hashtable, ByVal p_strCertificationId As String, ByVal p_strRowId As String)
-        Dim drNew As DataRow
-        For Each objYear As Object In p_htTeishiFlg.Keys
-            drNew = g_dstData.Tables("T_JKSDAITYO_TEISHI").NewRow()
-            drNew.Item("TARGET_YEAR") = CInt(objYear)
-            For intTuki As Integer = 1 To 12
-                drNew.Item("TEISHI_FLG_" & intTuki.ToString()) = p_htTeishiFlg(objYear)(intTuki)
-            Next
-            drNew.Item("ROW_ID") = p_strRowId
-            drNew.Item("CERTIFICATION_ID") = p_strCertificationId
-            g_dstData.Tables("T_JKSDAITYO_TEISHI").Rows.Add(drNew)
+            g_dstData.Tables(p_strTableName).Rows.Add(drNew)
         Next
     End Sub
 
