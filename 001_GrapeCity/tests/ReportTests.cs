@@ -19,21 +19,27 @@ public class ReportTests
 {
     // Two 100 mm detail bands fit on an A4 page, so five rows give three pages.
     private const string Layout = @"<Report>
-  <Parameter Key=""Year"" Prompt=""年度"" DefaultValue=""2024"" PromptUser=""True"" />
+  <Parameter Key=""Year"" Prompt=""年度"" DefaultValue=""'2026'"" PromptUser=""True"" />
+  <Parameter Key=""Final"" Type=""Boolean"" DefaultValue=""1"" PromptUser=""True"" />
   <Section Name=""Detail"" Type=""Detail"" Height=""100""><TextBox Name=""TextBox1"" Width=""40"" Height=""7"" DataField=""NAME"" /></Section>
 </Report>";
 
     [Fact]
-    public void RpxReportLoadsLayoutStreamAndRunsIntoDocument()
+    public void RpxReportLoadsLayoutStreamRefreshesItsParametersAndRunsIntoDocument()
     {
         var viewer = new ViewerModel();
         var rpx = new RpxReport(null, viewer);
         ((ILoadableFromFileAndStream)rpx).LoadFromStream(new MemoryStream(Encoding.UTF8.GetBytes(Layout)));
         Assert.False(rpx.AutoRun); // a prompt parameter waits for the user
-        Assert.Equal("年度", rpx.Parameters.Single().Prompt);
+        Assert.Equal("年度", rpx.Parameters[0].Prompt);
+        rpx.Parameters[0].Value = "2027";
+        rpx.Parameters[1].Value = false;
 
+        rpx.Refresh();
         rpx.Run();
 
+        Assert.Equal(new object[] { "2026", true }, rpx.Parameters.Select(p => p.Value));
+        Assert.Equal(new[] { "'2026'", "1" }, rpx.Report.Parameters.Select(p => p.Value));
         Assert.Equal(1, rpx.Document.Pages.Count);
         Assert.Same(rpx.Document, ((RdfDocumentModel)viewer.Document).Document);
     }

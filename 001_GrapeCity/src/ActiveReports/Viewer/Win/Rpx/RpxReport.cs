@@ -44,10 +44,10 @@ namespace GrapeCity.ActiveReports.Viewer.Win.Rpx
                 .Cast<IReportParameter>()
                 .ToList()
                 .AsReadOnly();
-            // Defaults are captured in the same order as the adapters, so Refresh can pair them by
-            // index.
+            // Defaults are captured as the adapters parsed them, in their order, so Refresh can pair
+            // them by index.
             _parametersDefaultValues = new List<object>();
-            parameters.ForEach(p => { _parametersDefaultValues.Add(p.DefaultValue); });
+            readOnlyCollection.ToList().ForEach(p => { _parametersDefaultValues.Add(p.Value); });
             // The viewer shows its own parameter panel from the list returned here, so the
             // report's built-in prompt is turned off.
             report.ShowParameterUI = false;
