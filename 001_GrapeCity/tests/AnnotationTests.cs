@@ -88,4 +88,15 @@ public class AnnotationTests
         Assert.Equal(new System.Windows.Rect(1, 1, 3, 2), layer.Items.Single().Bounds);
         Assert.Equal(AdornerHandleType.BottomRight, adorner.HitTest(4, 3));
     }
+
+    [Fact]
+    public void ArrowCapsWidenALinesPaintBoundsByTheirHeight()
+    {
+        var item = Book(1).Create(AnnotationKind.Line, new Rect(1, 1, 2, 0));
+
+        ((AnnotationLine)item.NativeItem).ShowArrowCaps = AnnotationLine.ShowArrowCap.Both;
+
+        // caps 3 line widths of 1 pixel high at the screen's 96 dpi, above and below the line
+        Assert.Equal(2 * 3 / 96.0, item.PaintBounds.Height, 6);
+    }
 }

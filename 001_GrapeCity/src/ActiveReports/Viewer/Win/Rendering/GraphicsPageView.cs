@@ -19,8 +19,11 @@ namespace GrapeCity.ActiveReports.Viewer.Win.Rendering
 				if (!_resolution.HasValue)
 				{
 					using (var bitmap = new Bitmap(1, 1))
+					using (var graphics = Graphics.FromImage(bitmap))
 					{
-						_resolution = new Point(bitmap.HorizontalResolution, bitmap.VerticalResolution);
+						// Read from a Graphics of the bitmap: under Mono (libgdiplus) a new bitmap's own
+						// resolution is 0.
+						_resolution = new Point(graphics.DpiX, graphics.DpiY);
 					}
 				}
 				return _resolution.Value;
