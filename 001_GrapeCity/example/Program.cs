@@ -1,5 +1,6 @@
 // Plays the host of part 001: the viewer that would create its classes. Loads sample.rpx through the viewer
-// API, fills in the prompt parameter and the data, runs the report, exports page 1 to PDF, then adds a note on
+// API, fills in the prompt parameter and the data, runs the report, exports page 1 to PDF, prints every page
+// through DocumentPrinter (with no printer installed, each sheet is saved as a PNG file), then adds a note on
 // page 1 and moves and resizes it through the annotation view models.
 using System;
 using System.Data;
@@ -8,7 +9,9 @@ using System.Linq;
 using System.Threading;
 using GrapeCity.ActiveReports.Document.Section.Annotations;
 using GrapeCity.ActiveReports.Export.Pdf.Section;
+using GrapeCity.ActiveReports.Extensibility.Printing;
 using GrapeCity.ActiveReports.Viewer.Win.Internal;
+using GrapeCity.ActiveReports.Viewer.Win.Printing;
 using GrapeCity.ActiveReports.Viewer.Win.Rdf;
 using GrapeCity.ActiveReports.Viewer.Win.Rpx;
 using GrapeCity.ActiveReports.Viewer.Wpf;
@@ -62,6 +65,17 @@ internal static class Program
         api.Export(new PdfExport(), pdf, "1");
         pdf.Refresh();
         Console.WriteLine($"exported page 1 to {pdf.FullName} ({pdf.Length} bytes)");
+
+        var printer = new Printer();
+        printer.PrinterSettings.PrintToFile = true;
+        printer.PrinterSettings.PrintFileName = Path.Combine(outDir, "sample-sheet.png");
+        // all pages, as a print dialog would hand them: from page 1 to the document's last
+        printer.PrinterSettings.FromPage = 1;
+        printer.PrinterSettings.MaximumPage = api.Document.Pages.Count;
+        new DocumentPrinter(api.Document, api.Document, printer).Print(false);
+        Console.WriteLine(printer.PrinterSettings.IsValid
+            ? $"printed {api.Document.Pages.Count} page(s) through DocumentPrinter on {printer.PrinterSettings.PrinterName}"
+            : $"printed {api.Document.Pages.Count} page(s) through DocumentPrinter; no printer here, so the sheets are saved as {string.Join(", ", Directory.GetFiles(outDir, "sample-sheet-*.png").OrderBy(f => f))}");
 
         var book = new AnnotationBookImpl((RdfDocumentModel)model.Document);
         var layers = new AnnotationBookViewModel(book, new ReportPaneModel());

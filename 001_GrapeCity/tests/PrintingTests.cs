@@ -1,41 +1,33 @@
-using System.Collections.Generic;
-using System.Drawing;
+using System.Data;
 using System.Drawing.Printing;
 using System.IO;
 using System.Linq;
+using System.Xml;
+using GrapeCity.ActiveReports;
+using GrapeCity.ActiveReports.Document;
 using GrapeCity.ActiveReports.Extensibility.Printing;
 using GrapeCity.ActiveReports.Viewer.Win.Printing;
-using GrapeCity.ActiveReports.Viewer.Win.Rendering;
-using GrapeCity.Viewer.Common;
-using GrapeCity.Viewer.Common.Model;
 using Xunit;
 using Size = GrapeCity.Viewer.Common.Size;
 
 public class PrintingTests
 {
-    private sealed class A4Document : IPageDocument, IDocumentRenderer
+    // Two 100 mm detail bands fit on an A4 page, so five rows give three pages; page 3 holds one row.
+    private const string Layout = @"<Report>
+  <Section Name=""Detail"" Type=""Detail"" Height=""100""><TextBox Name=""TextBox1"" Width=""40"" Height=""7"" DataField=""NAME"" Border=""TBLR"" /></Section>
+</Report>";
+
+    private static SectionDocument Loaded()
     {
-        public readonly List<int> Drawn = new List<int>();
-
-        public DocumentPage GetPage(int pageIndex) => new DocumentPage(new PaperInfo(new Size(8.27, 11.69), false));
-
-        public PageView RenderPage(int pageIndex) => new View(this, pageIndex);
-
-        private sealed class View : GraphicsPageView
-        {
-            private readonly A4Document _document;
-            private readonly int _index;
-
-            public View(A4Document document, int index)
-            {
-                _document = document;
-                _index = index;
-            }
-
-            public override Size Size => new Size(8.27, 11.69);
-
-            public override void Render(Graphics graphics) => _document.Drawn.Add(_index);
-        }
+        var report = new SectionReport();
+        report.LoadLayout(new XmlTextReader(new StringReader(Layout)));
+        var table = new DataTable();
+        table.Columns.Add("NAME");
+        for (var i = 0; i < 5; i++)
+            table.Rows.Add("row" + i);
+        report.DataSource = table;
+        report.Run();
+        return report.Document;
     }
 
     // With no printer installed (Mono here) the printer draws each sheet into a PNG file.
@@ -43,7 +35,7 @@ public class PrintingTests
     {
         var printer = new Printer();
         printer.PrinterSettings.PrintToFile = true;
-        printer.PrinterSettings.PrintFileName = Path.Combine(Path.GetTempPath(), "part001-print", "sheet.png");
+        printer.PrinterSettings.PrintFileName = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "sheet.png");
         Directory.CreateDirectory(Path.GetDirectoryName(printer.PrinterSettings.PrintFileName));
         printer.PrinterSettings.PrintRange = range;
         printer.PrinterSettings.FromPage = from;
@@ -52,20 +44,23 @@ public class PrintingTests
     }
 
     [Fact]
-    public void PrintsThePageRange()
+    public void PrintsThePageRangeOfALoadedReport()
     {
-        var document = new A4Document();
+        var document = Loaded();
         var printer = FilePrinter(PrintRange.SomePages, 2, 3);
 
         new DocumentPrinter(document, document, printer).Print(false);
 
-        Assert.Equal(new[] { 1, 2 }, document.Drawn);
+        var sheets = Directory.GetFiles(Path.GetDirectoryName(printer.PrinterSettings.PrintFileName)).OrderBy(f => f).ToArray();
+        Assert.Equal(new[] { "sheet-1.png", "sheet-2.png" }, sheets.Select(Path.GetFileName));
+        // page 2 draws two rows, page 3 one: more drawn, a bigger picture
+        Assert.True(new FileInfo(sheets[0]).Length > new FileInfo(sheets[1]).Length);
     }
 
     [Fact]
     public void SelectionRangeEnds()
     {
-        var document = new A4Document();
+        var document = Loaded();
         var printer = FilePrinter(PrintRange.Selection, 2, 2);
 
         var pages = new DocumentPrinter(document, document, printer).GetPrintPages().Take(10).Count();
