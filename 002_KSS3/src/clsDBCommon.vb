@@ -869,9 +869,9 @@ Public Class clsDBCommon
                 'DBオートバックアップ処理
                 Directory.CreateDirectory(strBackUpFolderPath)
                 FileCopy(Path.Combine(clsDefine._strConfDbFolder, "MASTER.db"), strBackUpFolderPath)
-                ' If a school database in M_DATABASE_INFO is also named SCHOOL.db, the second copy
+                ' If a school database in M_DATABASE_INFO is also named School.db, the second copy
                 ' is skipped by FileCopy rather than overwriting the first.
-                FileCopy(Path.Combine(clsDefine._strConfDbFolder, "SCHOOL.db"), strBackUpFolderPath)
+                FileCopy(Path.Combine(clsDefine._strConfDbFolder, "School.db"), strBackUpFolderPath)
 
                 'SCHOOLDBバックアップ 対象存在時処理
                 alSchoolDbList = getSchoolDbPath()

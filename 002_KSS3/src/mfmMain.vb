@@ -32,4 +32,20 @@ Public Class mfmMain
         frm.Show()
     End Sub
 
+    ' Mono は子画面を閉じると（FormClosed より先に）最初の子画面（ログイン画面）を前に出すため、子画面が前に出た順を
+    ' 覚え、閉じた画面の一つ前に出ていた画面を前に戻す
+    Private ReadOnly _lstActivated As New List(Of Form)
+
+    Private Sub mfmMain_MdiChildActivate(sender As Object, e As EventArgs) Handles Me.MdiChildActivate
+        If Me.ActiveMdiChild Is Nothing Then Return
+        If Not _lstActivated.Remove(Me.ActiveMdiChild) Then AddHandler Me.ActiveMdiChild.FormClosed, AddressOf MdiChild_FormClosed
+        _lstActivated.Add(Me.ActiveMdiChild)
+    End Sub
+
+    Private Sub MdiChild_FormClosed(sender As Object, e As FormClosedEventArgs)
+        Dim i As Integer = _lstActivated.IndexOf(DirectCast(sender, Form))
+        _lstActivated.RemoveAt(i)
+        If i > 0 Then _lstActivated(i - 1).Activate()
+    End Sub
+
 End Class

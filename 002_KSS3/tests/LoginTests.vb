@@ -1,4 +1,5 @@
-' J01-J06, J09: start-up and login (frmCMLG010001) through the login form's own button.
+' J01-J06, J09: start-up and login (frmCMLG010001) through the login form's own button; mfmMain brings back the
+' screen that was active before a closed one.
 Public Class LoginTests
     Implements IDisposable
 
@@ -12,10 +13,9 @@ Public Class LoginTests
         Next
     End Sub
 
-    ''' <summary>Types the id and password into the login form, presses ログイン and returns the menu form it opened.</summary>
-    Private Function Login(id As String, pw As String, msgs As MsgCatcher) As Form
-        Dim frm As New frmCMLG010001
-        frm.Show()
+    ''' <summary>Types the id and password into the login form (a new one unless given), presses ログイン and returns the menu form it opened.</summary>
+    Private Function Login(id As String, pw As String, msgs As MsgCatcher, Optional frm As frmCMLG010001 = Nothing) As Form
+        If frm Is Nothing Then frm = New frmCMLG010001 : frm.Show()
         frm.txtUserId.Text = id
         frm.txtPassword.Text = pw
         frm.btnLogin.PerformClick()
@@ -36,8 +36,9 @@ Public Class LoginTests
             Assert.Contains(clsWarekiCommon.str2YyWareki(Date.Now.Year, clsWarekiCommon.enYearType.e03GanYaerDo), nendo.Items.Cast(Of String)())
             Assert.StartsWith("令和", nendo.Items(0).ToString())
         End Using
-        ' the start-up steps after login ran: the daily backup folder exists
-        Assert.True(Directory.Exists(Path.Combine(TestEnv.DataDir, "DB", "SysBackUp", Date.Now.ToString("yyyyMMdd"))))
+        ' the start-up steps after login ran: the daily backup holds the master and the school template
+        Dim backup = Path.Combine(TestEnv.DataDir, "DB", "SysBackUp", Date.Now.ToString("yyyyMMdd"))
+        Assert.True(File.Exists(Path.Combine(backup, "MASTER.db")) AndAlso File.Exists(Path.Combine(backup, "School.db")))
     End Sub
 
     <Fact>
@@ -66,6 +67,70 @@ Public Class LoginTests
             Assert.Contains(Msg("MSG_002"), msgs.Texts(0))
             Assert.Contains(Msg("MSG_003"), msgs.Texts(1))
             Assert.Contains(Msg("MSG_004"), msgs.Texts(2))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MissingWorkingFolderStopsTheLoginAndIsNamed()
+        Dim missing = Path.Combine(clsDefine._strConfCsvInFolder, "05_変更", "99_取込済みCSV")
+        Directory.Delete(missing)
+        Using msgs As New MsgCatcher
+            Assert.Null(Login("school", "school", msgs))
+            Assert.Contains(msgs.Texts, Function(t) t.Contains(missing))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PatchesGoOnceToTheMasterAndEachSchoolDatabaseAndAreArchived()
+        Dim db = Path.Combine(TestEnv.DataDir, "DB")
+        Dim patch = Path.Combine(TestEnv.DataDir, "Setup", "Patch")
+        File.Copy(Path.Combine(db, "School.db"), Path.Combine(db, "013010001.db"))
+        TestEnv.Scalar("MASTER.db", "INSERT INTO M_DATABASE_INFO VALUES ('013','01','0001','01','013010001.db')")
+        File.WriteAllText(Path.Combine(patch, "01_MASTER.sql"), "INSERT INTO M_USER (USER_ID, USER_PASSWORD, USER_KBN) VALUES ('patch', 'patch', '1');" & vbCrLf)
+        ' the second ALTER adds a column the table has: it is skipped (run, it would fail the login)
+        File.WriteAllText(Path.Combine(patch, "02_SCHOOL.sql"), "ALTER TABLE T_STATE_MANAGE ADD COLUMN PATCH_FLG TEXT;" & vbCrLf &
+                          "ALTER TABLE T_STATE_MANAGE ADD COLUMN SCHOOL_ID TEXT;" & vbCrLf)
+        Using msgs As New MsgCatcher
+            Assert.IsType(Of frmCMSR010001)(Login("school", "school", msgs))
+        End Using
+        Assert.Equal(1L, TestEnv.Scalar("MASTER.db", "SELECT COUNT(*) FROM M_USER WHERE USER_ID='patch'"))
+        Assert.Equal(1L, TestEnv.Scalar("013010001.db", "SELECT COUNT(*) FROM pragma_table_info('T_STATE_MANAGE') WHERE name='PATCH_FLG'"))
+        Assert.Empty(Directory.GetFiles(patch))
+        Assert.Equal(2, Directory.GetFiles(Path.Combine(patch, "99_適用済み")).Length)
+    End Sub
+
+    <Fact>
+    Public Sub SchoolListWithAMalformedLineImportsNothingAndStaysAGoodOneIsImportedAndArchived()
+        Dim csv = Path.Combine(TestEnv.DataDir, "Setup", "school.csv")
+        Dim good = "013" & vbTab & "02" & vbTab & "0100" & vbTab & "01" & vbTab & "新設高等学校" & vbCrLf
+        File.WriteAllText(csv, good & "013" & vbTab & "2" & vbTab & "0101" & vbTab & "01" & vbTab & "不正高等学校" & vbCrLf, Text.Encoding.GetEncoding(932))
+        Using msgs As New MsgCatcher
+            Login("school", "school", msgs)
+            Assert.Contains(msgs.Texts, Function(t) t.Contains(clsMsgCommon.GetMessage("cls1stDataCommon", "MSG_001", "学校マスタ", "", "")))
+            Assert.Equal(0L, TestEnv.Scalar("MASTER.db", "SELECT COUNT(*) FROM M_SCHOOL_SETTEI WHERE SCHOOL_ID='0100'"))
+            Assert.True(File.Exists(csv))
+
+            File.WriteAllText(csv, good, Text.Encoding.GetEncoding(932))
+            Login("school", "school", msgs)
+        End Using
+        Assert.Equal("新設高等学校", TestEnv.Scalar("MASTER.db", "SELECT SCHOOL_NAME FROM M_SCHOOL_SETTEI WHERE SCHOOL_ID='0100'"))
+        Assert.False(File.Exists(csv))
+        Assert.True(File.Exists(Path.Combine(TestEnv.DataDir, "Setup", "99_取込済みCSV", "school.csv")))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingAScreenBringsBackTheScreenActiveBeforeIt()
+        Dim main As New mfmMain
+        Using msgs As New MsgCatcher
+            main.Show()
+            Dim sel = Login("school", "school", msgs, main.MdiChildren.OfType(Of frmCMLG010001)().Single())
+            DirectCast(sel, frmCMSR010001).btnSelect.PerformClick()
+            Dim menu = main.MdiChildren.OfType(Of frmCMCM010001)().Single()
+            menu.btnJissekiHoukoku.PerformClick()
+            main.MdiChildren.OfType(Of frmSCPR010001)().Single().Close()
+            Assert.Same(menu, main.ActiveMdiChild)
+            menu.btnBackSearch.PerformClick()
+            Assert.Same(sel, main.ActiveMdiChild)
         End Using
     End Sub
 End Class
