@@ -220,9 +220,9 @@ Public Class frmCMFO010001
         txtTodouhuken.Text = ""                  '都道府県
         txtSikutyouson.Text = ""                 '市区町村
         txtJyuusho.Text = ""                     '以下住所
-        ' The IDs are placed in the filter unquoted. The selected school must be present in
-        ' dstSchool, because drSchool(0) is read without a count check and an empty result throws.
-        Dim drSchool As DataRow() = dstSchool.Tables("T_SCHOOL_MASTER").Select("SETTISYA_ID = " & strSettisyaID & " AND SCHOOL_ID = " & strSchoolCode)
+        ' The combo lists the rows of dstSchool in order, one entry per school and course, so the
+        ' chosen entry is the row at SelectedIndex.
+        Dim drSchool As DataRow() = {dstSchool.Tables("T_SCHOOL_MASTER").Rows(CmdGakkou.SelectedIndex)}
 
         strSchoolSyu = drSchool(0)("SCHOOL_SYU")                             '学校種 
         ' COURSE is a code; ConvCodeMaster turns it into the display text under the "課程" category.

@@ -52,7 +52,7 @@ Public Class CsvSchemaTests
             Assert.Equal(4, r.Count)
             Assert.Equal(Joined(name, _nendo & "/04/10", _nendo.ToString(), "3", "2"),
                          Joined(r(0).strCSVFileName, r(0).strCerDay, r(0).strTargetYear, r(0).strSinSeiKai, r(0).strSyuuseiKai))
-            Assert.Equal("013|2|0001|東京都|東京都知事|知事　太郎|163-0001|東京都新宿区",
+            Assert.Equal("013|2|0002|東京都|東京都知事|知事　太郎|163-0001|東京都新宿区",
                          Joined(r(1).strSettisyaTdkfId, r(1).strSettisyaKbn, r(1).strSettisyaId, r(1).strSettisyaName,
                                 r(1).strSettisyaDaihyoYaku, r(1).strSettisyaDaihyoName, r(1).strSettisyaPostNumber, r(1).strSettisyaAddress1))
             Assert.Equal("013|02|0002|01|サンプル都立高等学校|校長　二郎|9900|4812|1",

@@ -65,8 +65,8 @@ Public Class PrefectureReviewTests
     ''' <summary>The header, founder and school records every school CSV starts with.</summary>
     Private Function Header(serial As Integer, modify As Integer) As String()
         Return {Prefix() & "20250401090000|" & _nendo & "/04/10|" & _nendo & "|" & serial & "|" & modify,
-                "0|013|4|0001|学校法人サンプル学園|理事長|理事　花子|150-0001|東京都渋谷区|四丁目4番|",
-                "0|013|04|0004|01|サンプル学園高等学校|4|0001|校長|校長　四郎|東京都渋谷区|四丁目4番||30000|10000|1"}
+                "0|013|4|0004|学校法人サンプル学園|理事長|理事　花子|150-0001|東京都渋谷区|四丁目4番|",
+                "0|013|04|0004|01|サンプル学園高等学校|4|0004|校長|校長　四郎|東京都渋谷区|四丁目4番||30000|10000|1"}
     End Function
 
     ''' <summary>A student record of an A-1 application (24 fields).</summary>

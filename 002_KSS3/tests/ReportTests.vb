@@ -6,7 +6,7 @@ Imports NPOI.HSSF.UserModel
 Public Class ReportTests
     Implements IDisposable
 
-    Private Const TDFK As String = "13", SCHOOL As String = "9901", COURSE As String = "1"
+    Private Const TDFK As String = "13", SCHOOL As String = "9901", COURSE As String = "01"
     Private ReadOnly _nendo As Integer = Date.Now.Year
 
     Public Sub New()
@@ -47,20 +47,19 @@ Public Class ReportTests
         Master("M_TDFK", "TDFK_ID", "TDFK_ID,TDFK_NAME,CHIJI,CHIJI_NAME,KYOUIKU_IINKAI_NAME", "'13','東京都','東京都知事','都知事花子','東京都教育委員会'")
         Master("M_SCL_SETTISYA", "SETTISYA_ID", "TDFK_ID,SETTISYA_KBN,SETTISYA_ID,SETTISYA_NAME,DAIHYO_YAKU,DAIHYO_NAME", "'13','1','9901','学校法人みなと学園','理事長','港一郎'")
         Master("M_SCHOOL", "SCHOOL_ID", "TDFK_ID,SCHOOL_ID,SCHOOL_NAME,SCHOOL_SYU,COURSE,SETTISYA_KBN,SETTISYA_ID,ADDRESS1,ADDRESS2,ADDRESS3,YAKUSYOKU,DAIHYOSYA",
-               "'13','9901','みなと高等学校','" & syu & "','1','1','9901','東京都','港区','芝公園1-1','校長','港太郎'")
+               "'13','9901','みなと高等学校','" & syu & "','" & COURSE & "','1','9901','東京都','港区','芝公園1-1','校長','港太郎'")
         Master("M_CODE", "CATEGORY_CODE,CODE_VALUE", "CATEGORY_CODE,CODE_VALUE,CODE_NAME", "'0007','" & syu & "','学校種'")
-        Master("M_CODE", "CATEGORY_CODE,CODE_VALUE", "CATEGORY_CODE,CODE_VALUE,CODE_NAME", "'0005','1','1全日制'")
-        Master("M_SYOTOKU_GENDO", "TARGET_YEAR,SCHOOL_SYU,COURSE,KASAN_KBN_CODE", "TARGET_YEAR,SCHOOL_SYU,COURSE,KASAN_KBN_CODE,KASAN_KBN_NAME", "'201404','" & syu & "','1','2','加算なし'")
+        Master("M_SYOTOKU_GENDO", "TARGET_YEAR,SCHOOL_SYU,COURSE,KASAN_KBN_CODE", "TARGET_YEAR,SCHOOL_SYU,COURSE,KASAN_KBN_CODE,KASAN_KBN_NAME", "'201404','" & syu & "','" & COURSE & "','2','加算なし'")
         Dim db = clsCommon.getSchoolFilePath()
         File.Copy(Path.Combine(TestEnv.DataDir, "DB", "School.db"), db, True)
-        Sql(db, "INSERT INTO T_STATE_MANAGE (SERIAL_NUMBER,TDFK_ID,SCHOOL_SYU,SCHOOL_ID,COURSE,TARGET_YEAR,SYORI_KBN) VALUES (1,'13','" & syu & "','9901','1','" & _nendo & "','01')")
+        Sql(db, "INSERT INTO T_STATE_MANAGE (SERIAL_NUMBER,TDFK_ID,SCHOOL_SYU,SCHOOL_ID,COURSE,TARGET_YEAR,SYORI_KBN) VALUES (1,'13','" & syu & "','9901','" & COURSE & "','" & _nendo & "','01')")
         Return db
     End Function
 
     ''' <summary>Adds a student with one application (kubun, status) of the school's processing year.</summary>
     Private Sub Student(db As String, id As String, name As String, credit As String, serial As Integer, kubun As String, status As String, Optional bikou As String = "")
         Sql(db, "INSERT INTO T_JKSDAITYO_BASE (CERTIFICATION_ID,REGISTER_ID,NAME,SCHOOL_ID,SCHOOL_SYU,COURSE,CREDIT_FLAG,FEES,REDUCE_AMOUNT,PLAN_BASE_AMOUNT,PLAN_ADD_AMOUNT,PLAN_PAY_AMOUNT) " &
-                "SELECT '" & id & "','R" & id & "','" & name & "','9901','" & clsDefine._strSchoolShu & "','1','" & credit & "',9900,0,9900,0,9900 WHERE NOT EXISTS (SELECT 1 FROM T_JKSDAITYO_BASE WHERE CERTIFICATION_ID='" & id & "')")
+                "SELECT '" & id & "','R" & id & "','" & name & "','9901','" & clsDefine._strSchoolShu & "','" & COURSE & "','" & credit & "',9900,0,9900,0,9900 WHERE NOT EXISTS (SELECT 1 FROM T_JKSDAITYO_BASE WHERE CERTIFICATION_ID='" & id & "')")
         Sql(db, "INSERT INTO T_SHINSEIINFO (CERTIFICATION_ID,SERIAL_NUMBER,SCHOOL_SERIAL_NUMBER,STATUS,APPLY_KUBUN,START_YM,BIKOU,SETVALUE,SETVALUE2,SETVALUE9,SETVALUE10) VALUES ('" &
                 id & "'," & serial & ",1,'" & status & "','" & kubun & "','" & _nendo & "-06-01','" & bikou & "','" & _nendo & "-04-01','" & _nendo & "-07-01','" & _nendo & "-06-10','教第" & serial & "号')")
     End Sub
@@ -138,7 +137,11 @@ Public Class ReportTests
         Dim count = PdfText(file, 1)
         Assert.Contains("人数集計", count)
         Assert.Matches("加算なし\s+1名", count)
-        Assert.Contains("佐藤次郎", PdfText(file, 2))
+        Dim list = PdfText(file, 2)
+        Assert.Contains("佐藤次郎", list)
+        Assert.Contains("9,900円", list)
+        Assert.DoesNotContain("#,0円", list)                          ' 支給額 formatted as a number, not the format text
+        Assert.Contains("高等学校（全日制）", list)                   ' 課程 whole after the report drops its first character
     End Sub
 
     <Fact>
@@ -155,18 +158,20 @@ Public Class ReportTests
         Dim frm As New frmCMFO010001
         Using msgs As New MsgCatcher
             frm.Show()
-            frm.cmbSettiShamei.SelectedItem = "9901|学校法人みなと学園"
-            frm.CmdGakkou.SelectedItem = "9901|みなと高等学校"
+            frm.cmbSettiShamei.SelectedItem = "0002|東京都"
+            Assert.Equal({"0002|サンプル都立高等学校", "0002|サンプル都立高等学校"}, frm.CmdGakkou.Items.Cast(Of String)())
+            frm.CmdGakkou.SelectedIndex = 1                           ' the school's second entry: 定時制
+            Assert.Equal("高等学校（定時制）", frm.txtKateiTou.Text)
             frm.rdoJyukyuu01.Checked = True                           ' 011: the school's own data
             frm.btnPDF.PerformClick()
             frm.rdoJyukyuu02.Checked = True                           ' 012: blank sheet
             frm.btnExcel.PerformClick()
         End Using
         Dim text = PdfText(OutFile("帳票_受給資格認定申請書（その１）_*.pdf"))
-        Assert.Contains(CStr(TestEnv.Scalar("MASTER.db", "SELECT CHIJI FROM M_TDFK WHERE TDFK_ID='13'")), text)
+        Assert.Contains(CStr(TestEnv.Scalar("MASTER.db", "SELECT KYOUIKU_IINKAI_NAME FROM M_TDFK WHERE TDFK_ID='013'")), text)
         Assert.Contains("殿", text)
-        Assert.Contains("みなと高等学校", text)
-        Assert.Contains("芝公園1-1", text)
+        Assert.Contains("サンプル都立高等学校", text)
+        Assert.Contains("高等学校（定時制）", text)
         Assert.Contains("受給資格認定申請書（その１）(別紙)", XlsText(OutFile("帳票_受給資格認定申請書（その１）(別紙)_*.xls")))
     End Sub
 End Class

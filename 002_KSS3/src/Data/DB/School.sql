@@ -167,7 +167,7 @@ CREATE TABLE T_JKSDAITYO_BASE (
     CREDIT_REGISTER_UNITS TEXT,
     FEES                  INTEGER,
     REDUCE_AMOUNT         INTEGER,
-    PLAN_PAY_AMOUNT       TEXT,     -- 所得制限・申請しない人は空（A-1 の支給額が空のまま取り込まれる）
+    PLAN_PAY_AMOUNT       NUM,      -- 数値（帳票が Format する）。所得制限・申請しない人は NULL。NUM は接続層の型一覧にない名前なので、取込用の空の表では列が Object になり A-1 の空の支給額も入る
     ZANKIKAN              INTEGER,
     BIKOU                 TEXT,
     SCHOOL_SYU            TEXT,
@@ -791,7 +791,7 @@ CREATE TABLE W_JKSDAITYO_BASE (
     CREDIT_REGISTER_UNITS TEXT,
     FEES                  INTEGER,
     REDUCE_AMOUNT         INTEGER,
-    PLAN_PAY_AMOUNT       TEXT,     -- 所得制限・申請しない人は空（A-1 の支給額が空のまま取り込まれる）
+    PLAN_PAY_AMOUNT       NUM,      -- 数値（帳票が Format する）。所得制限・申請しない人は NULL。NUM は接続層の型一覧にない名前なので、取込用の空の表では列が Object になり A-1 の空の支給額も入る
     ZANKIKAN              INTEGER,
     BIKOU                 TEXT,
     SCHOOL_SYU            TEXT,
