@@ -487,7 +487,8 @@ Partial Public Class frmPRPR010001
                     dbAcr.Execute(CreateSQL_DeleteJissekiInfo())
 
                     '当該年度支給情報テーブルのレコードを削除
-                    dbAcr.Execute(CreateSQL_DeleteKanendoSikyuInfo())
+                    Dim dicParam As New Dictionary(Of String, Object)
+                    dbAcr.ExecuteParam(CreateSQL_DeleteKanendoSikyuInfo(dicParam), dicParam)
 
                     '学校分担金交付状況管理テーブルへインサート
                     dbAcr.Execute(CreateSQL_InsertStateManage())
@@ -617,7 +618,8 @@ Partial Public Class frmPRPR010001
                     dbAcr.Execute(CreateSQL_InsertJissekiInfo(g_dstData.Tables("T_JISSEIKIINFO").Rows(0)))
 
                     '当該年度支給情報INSERT
-                    dbAcr.Execute(CreateSQL_InsertKanendoSikyuInfo(g_dstData.Tables("T_KANENDO_SIKYU_INFO").Rows(0)))
+                    dicParam = New Dictionary(Of String, Object)
+                    dbAcr.ExecuteParam(CreateSQL_InsertKanendoSikyuInfo(g_dstData.Tables("T_KANENDO_SIKYU_INFO").Rows(0), dicParam), dicParam)
 
                     '処理が完了したら「データを変換しました。」メッセージを表示する。
                     funcShowMsgInformation(GetMessage(FRM_ID, "MSG_009", "", "", ""), Windows.Forms.MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)

@@ -149,7 +149,8 @@ Partial Public Class frmPRPR010001
                     cnDB.Execute(CreateSQL_DeleteJissekiInfo())
 
                     ' 認定対象者情報テーブル削除
-                    cnDB.Execute(CreateSQL_DeleteKanendoSikyuInfo())
+                    Dim dicParam As New Dictionary(Of String, Object)
+                    cnDB.ExecuteParam(CreateSQL_DeleteKanendoSikyuInfo(dicParam), dicParam)
 
                     ' 該当校単位申請情報取得
                     cnDB.Fill(CreateSQL_SelectShinseiInfo_BySchoolSerialNo(g_iSchoolSerialNo), _

@@ -687,7 +687,7 @@ Partial Public Class frmPRPR010001
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function CreateSQL_InsertKanendoSikyuInfo(ByVal drData As DataRow) As String
+    Private Function CreateSQL_InsertKanendoSikyuInfo(ByVal drData As DataRow, ByRef dicParam As Dictionary(Of String, Object)) As String
 
         Try
 
@@ -714,31 +714,38 @@ Partial Public Class frmPRPR010001
             _sbSQL.AppendLine(" ) ")
             _sbSQL.AppendLine("VALUES ")
             _sbSQL.AppendLine(" ( ")
-            _sbSQL.AppendLine("   '" + clsDefine._strTDFKCode + "' ")
-            _sbSQL.AppendLine(" , '" + clsDefine._strSchoolShu + "' ")
+            _sbSQL.AppendLine("   @TDFK_ID ")
+            _sbSQL.AppendLine(" , @SCHOOL_SYU ")
 
-            _sbSQL.AppendLine(" , '" + clsDefine._strSchoolCode + "' ")
+            _sbSQL.AppendLine(" , @SCHOOL_ID ")
 
-            _sbSQL.AppendLine(" , '" + clsDefine._strSchoolCource + "' ")
+            _sbSQL.AppendLine(" , @COURSE ")
 
-            _sbSQL.AppendLine(" , '" & clsDefine._intShoriNendo & "' ")
-            ' APPLY_TIMES is always 0 on import. CreateSQL_SelectKanendoSikyuInfo reads this same
-            ' slot and CreateSQL_DeleteKanendoSikyuInfo clears it, so rows with any other apply
-            ' count are never read, replaced or removed by those three.
+            _sbSQL.AppendLine(" , @TARGET_YEAR ")
             _sbSQL.AppendLine(" , 0")
             _sbSQL.AppendLine(" , datetime('now' , 'localtime') ")
-            _sbSQL.AppendLine(" , '" + clsDefine._strUserID + "' ")
+            _sbSQL.AppendLine(" , @USER_ID ")
             _sbSQL.AppendLine(" , datetime('now' , 'localtime') ")
-            _sbSQL.AppendLine(" , '" + clsDefine._strUserID + "' ")
+            _sbSQL.AppendLine(" , @USER_ID ")
             '削除フラグは常に0でインポート
             _sbSQL.AppendLine(" , 0")
-            _sbSQL.AppendLine(" ,  " & clsCommon.funcCnvToDBData(drData("APPLY_KINGAKU")))
-            _sbSQL.AppendLine(" ,  " & clsCommon.funcCnvToDBData(drData("DECIDE_KINGAKU")))
+            _sbSQL.AppendLine(" , @APPLY_KINGAKU ")
+            _sbSQL.AppendLine(" , @DECIDE_KINGAKU ")
             ' A DBNull BIKOU becomes an empty string through ToString, so a missing note is stored
             ' as '' rather than NULL.
-            _sbSQL.AppendLine(" , '" + clsDBCommon.RpKg(drData("BIKOU").ToString()) + "' ")
+            _sbSQL.AppendLine(" , @BIKOU ")
 
             _sbSQL.AppendLine(" ) ")
+
+            dicParam("@TDFK_ID") = clsDefine._strTDFKCode
+            dicParam("@SCHOOL_SYU") = clsDefine._strSchoolShu
+            dicParam("@SCHOOL_ID") = clsDefine._strSchoolCode
+            dicParam("@COURSE") = clsDefine._strSchoolCource
+            dicParam("@TARGET_YEAR") = clsDefine._intShoriNendo.ToString
+            dicParam("@USER_ID") = clsDefine._strUserID
+            dicParam("@APPLY_KINGAKU") = drData("APPLY_KINGAKU")
+            dicParam("@DECIDE_KINGAKU") = drData("DECIDE_KINGAKU")
+            dicParam("@BIKOU") = drData("BIKOU").ToString()
 
             Return _sbSQL.ToString()
 
@@ -753,7 +760,7 @@ Partial Public Class frmPRPR010001
     ''' </summary>
     ''' <returns>SQL文</returns>
     ''' <remarks></remarks>
-    Private Function CreateSQL_DeleteKanendoSikyuInfo() As String
+    Private Function CreateSQL_DeleteKanendoSikyuInfo(ByRef dicParam As Dictionary(Of String, Object)) As String
 
         Try
             Dim _sbSQL As New System.Text.StringBuilder
@@ -761,14 +768,20 @@ Partial Public Class frmPRPR010001
             _sbSQL.AppendLine("DELETE FROM ")
             _sbSQL.AppendLine("  T_KANENDO_SIKYU_INFO")
             _sbSQL.AppendLine("WHERE ")
-            _sbSQL.AppendLine("     TDFK_ID = '" + clsDefine._strTDFKCode + "' ")
-            _sbSQL.AppendLine("     AND SCHOOL_SYU = '" + clsDefine._strSchoolShu + "' ")
-            _sbSQL.AppendLine("     AND SCHOOL_ID = '" + clsDefine._strSchoolCode + "' ")
-            _sbSQL.AppendLine("     AND COURSE = '" + clsDefine._strSchoolCource + "' ")
-            _sbSQL.AppendLine("     AND TARGET_YEAR = '" & clsDefine._intShoriNendo & "' ")
+            _sbSQL.AppendLine("     TDFK_ID = @TDFK_ID ")
+            _sbSQL.AppendLine("     AND SCHOOL_SYU = @SCHOOL_SYU ")
+            _sbSQL.AppendLine("     AND SCHOOL_ID = @SCHOOL_ID ")
+            _sbSQL.AppendLine("     AND COURSE = @COURSE ")
+            _sbSQL.AppendLine("     AND TARGET_YEAR = @TARGET_YEAR ")
             ' Must stay 0 to match the APPLY_TIMES written by CreateSQL_InsertKanendoSikyuInfo;
             ' otherwise a re-import would leave the previous row in place.
             _sbSQL.AppendLine("     AND APPLY_TIMES = 0")
+
+            dicParam("@TDFK_ID") = clsDefine._strTDFKCode
+            dicParam("@SCHOOL_SYU") = clsDefine._strSchoolShu
+            dicParam("@SCHOOL_ID") = clsDefine._strSchoolCode
+            dicParam("@COURSE") = clsDefine._strSchoolCource
+            dicParam("@TARGET_YEAR") = clsDefine._intShoriNendo.ToString
 
             Return _sbSQL.ToString()
 
