@@ -33,7 +33,7 @@ Partial Public Class clsCsvCommon
     ''' CSVファイル種別（InputCSV の iType）
     ''' </summary>
     Public Enum enmCsvType As Integer
-        Csv_Jisseki = 18    '実績報告
+        Csv_Jisseki = enCsvType.eJissekiHoukoku    '実績報告
     End Enum
 
 #End Region

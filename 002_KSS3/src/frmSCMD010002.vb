@@ -649,9 +649,9 @@ Public Class frmSCMD010002
     ''' </summary>
     ''' <param name="sender">イベントの発生元オブジェクト</param>
     ''' <param name="e">イベントデータ</param>
-    ' Mono は選択の確定で CurrentCellDirtyStateChanged を起こさないため、確定した値の変更（CellValueChanged）でも設定し直す
     Private Sub dgvEdit1_CurrentCellDirtyStateChanged(ByVal sender As System.Object, _
                                                       ByVal e As System.EventArgs) Handles dgvEdit1.CurrentCellDirtyStateChanged, dgvEdit1.CellValueChanged
+        ' Mono は選択の確定で CurrentCellDirtyStateChanged を起こさないため、確定した値の変更（CellValueChanged）でも設定し直す
         Try
             ' Changing the change-kind combo reapplies the read-only columns immediately, then
             ' editing restarts on the combo. Exceptions in this handler are discarded.
