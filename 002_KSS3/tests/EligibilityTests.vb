@@ -344,6 +344,8 @@ Public Class EligibilityTests
             Dim frm = Open(Of frmSCRA030001)(msgs)
             ImportUnits(frm, U1, U1b, U2)
             Assert.Equal(2, frm.dgvRegister.Rows.Count)
+            ' student 1: 国語 10 + 数学 5 = 15 units at 4812 over 12 months: 4812 x 15 / 12 = 6015 a month
+            Assert.Equal({"4812", "0", "4812", "15", "6015"}, Cells(frm.dgvRegister, 0).Skip(12).Take(5))
         End Using
     End Sub
 
