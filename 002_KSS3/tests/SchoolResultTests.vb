@@ -106,7 +106,7 @@ Public Class SchoolResultTests
             rows.Add(A5Row(id, names(i), "2"))
         Next
         PutCsv("02_資格認定結果", "_A-5.csv", rows)
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA020001
             frm.Show()
             frm.btnCsvIn.PerformClick()
@@ -134,7 +134,7 @@ Public Class SchoolResultTests
         File.WriteAllLines(Path.Combine(clsDefine._strConfCsvInFolder, "00_生徒情報", "syunyu.csv"),
                            incomes.Select(Function(x, i) String.Join(vbTab, "13010100" & (i + 1).ToString("00"), "生徒" & (i + 1), "2", _nendo & "/07/01", "", "1", x, "0", "2", "", "", "")),
                            Encoding.GetEncoding(932))
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA050001
             frm.Show()
             frm.btnCsvIn.PerformClick()
@@ -175,7 +175,7 @@ Public Class SchoolResultTests
     ''' <summary>The first of two certified students' 資格消滅 applied on 受給者情報変更申請 (J41); returns the A-10.</summary>
     Private Function Applied06() As String
         Certified("山田一郎", "鈴木花子")
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim app As New frmSCMD010001
             app.Show()
             app.btnDisp.PerformClick()
@@ -213,32 +213,6 @@ Public Class SchoolResultTests
 #End Region
 
 #Region "working the screens"
-
-    ''' <summary>Answers the program's message boxes as MsgCatcher does, but with はい on Yes/No boxes (storing 文書番号 before
-    ''' printing) and OK on the others; keeps their texts.</summary>
-    Private Class Answers
-        Implements IDisposable
-        Public ReadOnly Texts As New List(Of String)
-        Private ReadOnly _timer As New Timer With {.Interval = 50}
-
-        Public Sub New()
-            AddHandler _timer.Tick,
-                Sub()
-                    For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
-                        Dim t = f.GetType()
-                        Dim buttons = CType(t.GetField("msgbox_buttons", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), MessageBoxButtons)
-                        Texts.Add(f.Text & ":" & CStr(t.GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)))
-                        f.DialogResult = If(buttons = MessageBoxButtons.YesNo, DialogResult.Yes, DialogResult.OK)
-                        f.Close()
-                    Next
-                End Sub
-            _timer.Start()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _timer.Dispose()
-        End Sub
-    End Class
 
     ''' <summary>Runs a handler that opens a dialog of type T modally and works that dialog with <paramref name="drive"/>;
     ''' returns whether the dialog had closed itself when <paramref name="drive"/> ended (it is closed in any case).</summary>
@@ -335,7 +309,7 @@ Public Class SchoolResultTests
         Applicant("1301010002", "鈴木花子", 1, 3)
         Applicant("1301010003", "佐藤次郎", 1, 5)
         Dim csv = PutCsv("02_資格認定結果", "_A-5.csv", {Header(1), A5Row("1301010001", "山田一郎", "2"), A5Row("1301010002", "鈴木花子", "99", "所得制限"), A5Row("1301010003", "佐藤次郎", "70")})
-        Using msgs As New Answers
+        Using msgs As New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA020001
             frm.Show()
             frm.btnCsvIn.PerformClick()
@@ -363,7 +337,7 @@ Public Class SchoolResultTests
     <Fact>
     Public Sub CreditCertificationResultIsImportedWithItsGroups()
         PutA52()
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA040001
             frm.Show()
             frm.btnCsvIn.PerformClick()
@@ -384,7 +358,7 @@ Public Class SchoolResultTests
     <Fact>
     Public Sub IncomeNotificationIsListedEnteredSavedAndConfirmed()
         Certified("山田一郎", "鈴木花子")
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA050001
             frm.Show()
             frm.btnSearch.PerformClick()
@@ -441,7 +415,7 @@ Public Class SchoolResultTests
     <Fact>
     Public Sub IncomeResultIsImportedConfirmedAndSixNoticesPrinted()
         PutA16(Notified(100000, 400000), "2", "23")
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA060001
             frm.Show()
             frm.btnCsvIn.PerformClick()
@@ -467,7 +441,7 @@ Public Class SchoolResultTests
 
     <Fact>
     Public Sub ExtinctionNoticeIsImportedConfirmedAndPrinted()
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim frm = Registered()
             Assert.Equal("81", Value("SELECT CERTIFICATE_STATUS FROM T_JKSDAITYO_BASE WHERE CERTIFICATION_ID='1301010001'"))
             Assert.Equal("3", Value("SELECT STATUS FROM T_SHINSEIINFO WHERE CERTIFICATION_ID='1301010001' AND APPLY_KUBUN='06'"))
@@ -486,7 +460,7 @@ Public Class SchoolResultTests
     <Fact>
     Public Sub ChangeApplicationWritesEachKindsCsvForThePrefecture()
         Certified("山田一郎", "鈴木花子", "佐藤次郎", "高橋四郎")
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCMD010001
             frm.Show()
             frm.btnDisp.PerformClick()
@@ -538,7 +512,7 @@ Public Class SchoolResultTests
 
     <Fact>
     Public Sub ExtinctionIsCancelledFromTheStoredSnapshot()
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Registered().Close()
             File.Copy(_db, _db & ".pref")                                  ' the prefecture's ledger as it registered the extinction
             Dim frm As New frmSCMD010001
@@ -561,7 +535,7 @@ Public Class SchoolResultTests
     <Fact>
     Public Sub CreditChangeApplicationCarriesTheGroups()
         PutA52()
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim cert As New frmSCRA040001
             cert.Show()
             cert.btnCsvIn.PerformClick()
@@ -595,7 +569,7 @@ Public Class SchoolResultTests
         Round(1, "01")
         Applicant("1301010001", "山田一郎", 1, 1)
         Dim broken = PutCsv("02_資格認定結果", "_A-5.csv", {Header(1), A5Row("1301010001", "山田一郎", "2").Substring(2)})
-        Using msgs As New Answers
+        Using msgs As New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA020001
             frm.Show()
             frm.btnCsvIn.PerformClick()                                     ' a row short of one field
@@ -618,7 +592,7 @@ Public Class SchoolResultTests
         Certified("山田一郎")
         File.WriteAllLines(Path.Combine(clsDefine._strConfCsvInFolder, "00_生徒情報", "syunyu.csv"),
                            {String.Join(vbTab, "1301010001", "山田一郎", "2", _nendo & "/07/01", "", "1")}, Encoding.GetEncoding(932))
-        Using msgs As New Answers
+        Using msgs As New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA050001
             frm.Show()
             frm.btnCsvIn.PerformClick()
@@ -631,7 +605,7 @@ Public Class SchoolResultTests
     Public Sub IncomeResultOlderThanTheStudentsLatestApplicationIsRefused()
         Dim a16 = PutA16(Notified(100000), "2")
         Sql(_db, "INSERT INTO T_SHINSEIINFO (CERTIFICATION_ID,SERIAL_NUMBER,SCHOOL_SERIAL_NUMBER,APPLY_KUBUN,STATUS) VALUES ('1301010001',9,3,'02','1')")
-        Using msgs As New Answers
+        Using msgs As New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA060001
             frm.Show()
             frm.btnCsvIn.PerformClick()
@@ -645,7 +619,7 @@ Public Class SchoolResultTests
     Public Sub ExtinctionNoticeOlderThanTheStudentsLatestApplicationIsRefused()
         PutA12(Applied06())
         Sql(_db, "INSERT INTO T_SHINSEIINFO (CERTIFICATION_ID,SERIAL_NUMBER,SCHOOL_SERIAL_NUMBER,APPLY_KUBUN,STATUS) VALUES ('1301010001',9,9,'02','1')")
-        Using msgs As New Answers
+        Using msgs As New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCMD030001
             frm.Show()
             frm.btnCsvIn.PerformClick()

@@ -57,7 +57,9 @@ Public Class MsgCatcher
                         Dim fld = f.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).
                             FirstOrDefault(Function(x) x.FieldType Is GetType(String) AndAlso x.Name.Contains("text"))
                         Texts.Add(f.Text & ":" & If(fld Is Nothing, "", CStr(fld.GetValue(f))))
-                        f.DialogResult = answer
+                        ' a Yes answer gives OK to a box that has no Yes button (an OK or OK/Cancel box)
+                        Dim buttons = CType(f.GetType().GetField("msgbox_buttons", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), MessageBoxButtons)
+                        f.DialogResult = If(answer = DialogResult.Yes AndAlso buttons <= MessageBoxButtons.OKCancel, DialogResult.OK, answer)
                         f.Close()
                     End If
                 Next
