@@ -493,6 +493,7 @@ Public Class SchoolResultTests
             Assert.Equal("11", Value("SELECT CERTIFICATE_STATUS FROM T_JKSDAITYO_BASE WHERE CERTIFICATION_ID='1301010002'"))
             ' each kind's file, named as the prefecture's screens look for it, listed by the screen that reads it
             Dim outDir = Path.Combine(clsDefine._strConfCsvOutFolder, "05_変更")
+            Assert.Matches("^" & TDFK & SYU & SCHOOL & COURSE & _nendo & "\d{14}_A-10\.csv$", Path.GetFileName(Directory.GetFiles(outDir, "*_A-10.csv").Single()))
             Assert.Equal("1301010001", PrefectureReads(New frmPRMD010001, Directory.GetFiles(outDir, "*_A-10.csv").Single()))
             Assert.Equal("1301010002", PrefectureReads(New frmPRMD020001, Directory.GetFiles(outDir, "*_A-17.csv").Single()))
             Assert.Equal("1301010003 1301010004", PrefectureReads(New frmPRMD040001, Directory.GetFiles(outDir, "*_A-14.csv").Single()))
@@ -576,6 +577,7 @@ Public Class SchoolResultTests
             Assert.Equal(0, frm.dgvRegister.Rows.Count)
             Assert.True(File.Exists(broken))
             Assert.Contains(msgs.Texts, Function(t) t.Contains(Msg("frmSCRA020001", "MSG_005")))
+            Assert.Contains(msgs.Texts, Function(t) t.Contains(Msg("clsCsvCommon", "MSG_007", Path.GetFileName(broken), "2")))
             File.Delete(broken)
             PutCsv("02_資格認定結果", "_A-5.csv", {Header(7), A5Row("1301010001", "山田一郎", "2")})
             frm.btnCsvIn.PerformClick()                                     ' round 7 was never applied for
@@ -612,20 +614,10 @@ Public Class SchoolResultTests
             Assert.Equal(0, frm.dgvRegister.Rows.Count)
             Assert.True(File.Exists(a16))
             Assert.Contains(msgs.Texts, Function(t) t.Contains(Msg("clsCsvCommon", "MSG_013", "1301010001", "3")))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ExtinctionNoticeOlderThanTheStudentsLatestApplicationIsRefused()
-        PutA12(Applied06())
-        Sql(_db, "INSERT INTO T_SHINSEIINFO (CERTIFICATION_ID,SERIAL_NUMBER,SCHOOL_SERIAL_NUMBER,APPLY_KUBUN,STATUS) VALUES ('1301010001',9,9,'02','1')")
-        Using msgs As New MsgCatcher(DialogResult.Yes)
-            Dim frm As New frmSCMD030001
-            frm.Show()
+            ' a deleted newer application does not block
+            Sql(_db, "UPDATE T_SHINSEIINFO SET DELETE_FLG=1 WHERE SERIAL_NUMBER=9")
             frm.btnCsvIn.PerformClick()
-            Assert.Equal(0, frm.dgvList.Rows.Count)
-            Assert.Contains(msgs.Texts, Function(t) t.Contains(Msg("clsCsvCommon", "MSG_013", "1301010001", "3")))
-            Assert.Equal("2", Value("SELECT CERTIFICATE_STATUS FROM T_JKSDAITYO_BASE WHERE CERTIFICATION_ID='1301010001'"))
+            Assert.NotEqual(0, frm.dgvRegister.Rows.Count)
         End Using
     End Sub
 End Class

@@ -85,6 +85,9 @@ Public Class SelectionMasterTests
             Assert.True(IsOpen(Of frmCMCM010001)())
             Assert.Equal("013020001.db", Q("MASTER.db", "SELECT DATABASE_NAME FROM M_DATABASE_INFO WHERE TDFK_ID='013' AND SCHOOL_SYU='02' AND SCHOOL_ID='0001' AND COURSE='01'"))
             Assert.Equal("みなと高等学校", clsDefine._strSchoolName)
+            ' every table the code names is in the copied template or in MASTER
+            Assert.Empty(GetType(clsDefine.clsDbTableName).GetFields().Select(Function(f) CStr(f.GetValue(Nothing))).
+                Where(Function(t) Not clsCommon.funcCheckTable({t}, Path.Combine(DbDir, If(t.StartsWith("M_"), "MASTER.db", "013020001.db")))))
             ' the second selection finds the row and the file and keeps both as they are
             Sql("013020001.db", "INSERT INTO T_STATE_MANAGE (SCHOOL_ID) VALUES ('0001')")
             frm.btnSelect.PerformClick()
