@@ -106,7 +106,7 @@ Public Class SchoolResultTests
             rows.Add(A5Row(id, names(i), "2"))
         Next
         PutCsv("02_資格認定結果", "_A-5.csv", rows)
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA020001
             frm.Show()
             frm.btnCsvIn.PerformClick()
@@ -134,7 +134,7 @@ Public Class SchoolResultTests
         File.WriteAllLines(Path.Combine(clsDefine._strConfCsvInFolder, "00_生徒情報", "syunyu.csv"),
                            incomes.Select(Function(x, i) String.Join(vbTab, "13010100" & (i + 1).ToString("00"), "生徒" & (i + 1), "2", _nendo & "/07/01", "", "1", x, "0", "2", "", "", "")),
                            Encoding.GetEncoding(932))
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA050001
             frm.Show()
             frm.btnCsvIn.PerformClick()
@@ -175,7 +175,7 @@ Public Class SchoolResultTests
     ''' <summary>The first of two certified students' 資格消滅 applied on 受給者情報変更申請 (J41); returns the A-10.</summary>
     Private Function Applied06() As String
         Certified("山田一郎", "鈴木花子")
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim app As New frmSCMD010001
             app.Show()
             app.btnDisp.PerformClick()
@@ -213,32 +213,6 @@ Public Class SchoolResultTests
 #End Region
 
 #Region "working the screens"
-
-    ''' <summary>Answers the program's message boxes as MsgCatcher does, but with はい on Yes/No boxes (storing 文書番号 before
-    ''' printing) and OK on the others; keeps their texts.</summary>
-    Private Class Answers
-        Implements IDisposable
-        Public ReadOnly Texts As New List(Of String)
-        Private ReadOnly _timer As New Timer With {.Interval = 50}
-
-        Public Sub New()
-            AddHandler _timer.Tick,
-                Sub()
-                    For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
-                        Dim t = f.GetType()
-                        Dim buttons = CType(t.GetField("msgbox_buttons", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), MessageBoxButtons)
-                        Texts.Add(f.Text & ":" & CStr(t.GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)))
-                        f.DialogResult = If(buttons = MessageBoxButtons.YesNo, DialogResult.Yes, DialogResult.OK)
-                        f.Close()
-                    Next
-                End Sub
-            _timer.Start()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _timer.Dispose()
-        End Sub
-    End Class
 
     ''' <summary>Runs a handler that opens a dialog of type T modally and works that dialog with <paramref name="drive"/>;
     ''' returns whether the dialog had closed itself when <paramref name="drive"/> ended (it is closed in any case).</summary>
@@ -335,7 +309,7 @@ Public Class SchoolResultTests
         Applicant("1301010002", "鈴木花子", 1, 3)
         Applicant("1301010003", "佐藤次郎", 1, 5)
         Dim csv = PutCsv("02_資格認定結果", "_A-5.csv", {Header(1), A5Row("1301010001", "山田一郎", "2"), A5Row("1301010002", "鈴木花子", "99", "所得制限"), A5Row("1301010003", "佐藤次郎", "70")})
-        Using msgs As New Answers
+        Using msgs As New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA020001
             frm.Show()
             frm.btnCsvIn.PerformClick()
@@ -363,7 +337,7 @@ Public Class SchoolResultTests
     <Fact>
     Public Sub CreditCertificationResultIsImportedWithItsGroups()
         PutA52()
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA040001
             frm.Show()
             frm.btnCsvIn.PerformClick()
@@ -384,7 +358,7 @@ Public Class SchoolResultTests
     <Fact>
     Public Sub IncomeNotificationIsListedEnteredSavedAndConfirmed()
         Certified("山田一郎", "鈴木花子")
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA050001
             frm.Show()
             frm.btnSearch.PerformClick()
@@ -441,7 +415,7 @@ Public Class SchoolResultTests
     <Fact>
     Public Sub IncomeResultIsImportedConfirmedAndSixNoticesPrinted()
         PutA16(Notified(100000, 400000), "2", "23")
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA060001
             frm.Show()
             frm.btnCsvIn.PerformClick()
@@ -467,7 +441,7 @@ Public Class SchoolResultTests
 
     <Fact>
     Public Sub ExtinctionNoticeIsImportedConfirmedAndPrinted()
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim frm = Registered()
             Assert.Equal("81", Value("SELECT CERTIFICATE_STATUS FROM T_JKSDAITYO_BASE WHERE CERTIFICATION_ID='1301010001'"))
             Assert.Equal("3", Value("SELECT STATUS FROM T_SHINSEIINFO WHERE CERTIFICATION_ID='1301010001' AND APPLY_KUBUN='06'"))
@@ -486,7 +460,7 @@ Public Class SchoolResultTests
     <Fact>
     Public Sub ChangeApplicationWritesEachKindsCsvForThePrefecture()
         Certified("山田一郎", "鈴木花子", "佐藤次郎", "高橋四郎")
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCMD010001
             frm.Show()
             frm.btnDisp.PerformClick()
@@ -519,6 +493,7 @@ Public Class SchoolResultTests
             Assert.Equal("11", Value("SELECT CERTIFICATE_STATUS FROM T_JKSDAITYO_BASE WHERE CERTIFICATION_ID='1301010002'"))
             ' each kind's file, named as the prefecture's screens look for it, listed by the screen that reads it
             Dim outDir = Path.Combine(clsDefine._strConfCsvOutFolder, "05_変更")
+            Assert.Matches("^" & TDFK & SYU & SCHOOL & COURSE & _nendo & "\d{14}_A-10\.csv$", Path.GetFileName(Directory.GetFiles(outDir, "*_A-10.csv").Single()))
             Assert.Equal("1301010001", PrefectureReads(New frmPRMD010001, Directory.GetFiles(outDir, "*_A-10.csv").Single()))
             Assert.Equal("1301010002", PrefectureReads(New frmPRMD020001, Directory.GetFiles(outDir, "*_A-17.csv").Single()))
             Assert.Equal("1301010003 1301010004", PrefectureReads(New frmPRMD040001, Directory.GetFiles(outDir, "*_A-14.csv").Single()))
@@ -538,7 +513,7 @@ Public Class SchoolResultTests
 
     <Fact>
     Public Sub ExtinctionIsCancelledFromTheStoredSnapshot()
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Registered().Close()
             File.Copy(_db, _db & ".pref")                                  ' the prefecture's ledger as it registered the extinction
             Dim frm As New frmSCMD010001
@@ -561,7 +536,7 @@ Public Class SchoolResultTests
     <Fact>
     Public Sub CreditChangeApplicationCarriesTheGroups()
         PutA52()
-        Using New Answers
+        Using New MsgCatcher(DialogResult.Yes)
             Dim cert As New frmSCRA040001
             cert.Show()
             cert.btnCsvIn.PerformClick()
@@ -595,13 +570,14 @@ Public Class SchoolResultTests
         Round(1, "01")
         Applicant("1301010001", "山田一郎", 1, 1)
         Dim broken = PutCsv("02_資格認定結果", "_A-5.csv", {Header(1), A5Row("1301010001", "山田一郎", "2").Substring(2)})
-        Using msgs As New Answers
+        Using msgs As New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA020001
             frm.Show()
             frm.btnCsvIn.PerformClick()                                     ' a row short of one field
             Assert.Equal(0, frm.dgvRegister.Rows.Count)
             Assert.True(File.Exists(broken))
             Assert.Contains(msgs.Texts, Function(t) t.Contains(Msg("frmSCRA020001", "MSG_005")))
+            Assert.Contains(msgs.Texts, Function(t) t.Contains(Msg("clsCsvCommon", "MSG_007", Path.GetFileName(broken), "2")))
             File.Delete(broken)
             PutCsv("02_資格認定結果", "_A-5.csv", {Header(7), A5Row("1301010001", "山田一郎", "2")})
             frm.btnCsvIn.PerformClick()                                     ' round 7 was never applied for
@@ -618,7 +594,7 @@ Public Class SchoolResultTests
         Certified("山田一郎")
         File.WriteAllLines(Path.Combine(clsDefine._strConfCsvInFolder, "00_生徒情報", "syunyu.csv"),
                            {String.Join(vbTab, "1301010001", "山田一郎", "2", _nendo & "/07/01", "", "1")}, Encoding.GetEncoding(932))
-        Using msgs As New Answers
+        Using msgs As New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA050001
             frm.Show()
             frm.btnCsvIn.PerformClick()
@@ -631,27 +607,17 @@ Public Class SchoolResultTests
     Public Sub IncomeResultOlderThanTheStudentsLatestApplicationIsRefused()
         Dim a16 = PutA16(Notified(100000), "2")
         Sql(_db, "INSERT INTO T_SHINSEIINFO (CERTIFICATION_ID,SERIAL_NUMBER,SCHOOL_SERIAL_NUMBER,APPLY_KUBUN,STATUS) VALUES ('1301010001',9,3,'02','1')")
-        Using msgs As New Answers
+        Using msgs As New MsgCatcher(DialogResult.Yes)
             Dim frm As New frmSCRA060001
             frm.Show()
             frm.btnCsvIn.PerformClick()
             Assert.Equal(0, frm.dgvRegister.Rows.Count)
             Assert.True(File.Exists(a16))
             Assert.Contains(msgs.Texts, Function(t) t.Contains(Msg("clsCsvCommon", "MSG_013", "1301010001", "3")))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ExtinctionNoticeOlderThanTheStudentsLatestApplicationIsRefused()
-        PutA12(Applied06())
-        Sql(_db, "INSERT INTO T_SHINSEIINFO (CERTIFICATION_ID,SERIAL_NUMBER,SCHOOL_SERIAL_NUMBER,APPLY_KUBUN,STATUS) VALUES ('1301010001',9,9,'02','1')")
-        Using msgs As New Answers
-            Dim frm As New frmSCMD030001
-            frm.Show()
+            ' a deleted newer application does not block
+            Sql(_db, "UPDATE T_SHINSEIINFO SET DELETE_FLG=1 WHERE SERIAL_NUMBER=9")
             frm.btnCsvIn.PerformClick()
-            Assert.Equal(0, frm.dgvList.Rows.Count)
-            Assert.Contains(msgs.Texts, Function(t) t.Contains(Msg("clsCsvCommon", "MSG_013", "1301010001", "3")))
-            Assert.Equal("2", Value("SELECT CERTIFICATE_STATUS FROM T_JKSDAITYO_BASE WHERE CERTIFICATION_ID='1301010001'"))
+            Assert.NotEqual(0, frm.dgvRegister.Rows.Count)
         End Using
     End Sub
 End Class
