@@ -72,6 +72,9 @@ Public Class frmPRPD010002
     ' 初期設定中フラグ
     Private g_initFlg As Boolean = True
 
+    ' setCellValidated 実行中（セル値の設定による再実行をしない）
+    Private g_blnCellValidating As Boolean = False
+
     ' 証明書ステータス
     Private g_certificate_status As String = String.Empty
 
@@ -1381,6 +1384,8 @@ Public Class frmPRPD010002
         ' With flg False it then recomputes the total and the category. With flg True only the
         ' locks are applied, which lets the form open and navigate without replacing the stored
         ' category. Cleared cells are cleared even when flg is True.
+        If g_blnCellValidating Then Exit Sub
+        g_blnCellValidating = True
         Try
             ' kasan_kbn holds whether prefectural tax applies for the start month in dgvEdit4
             ' column 0. It decides whether the 道府県民税 columns may be entered. Row 0 of dgvEdit4
@@ -1579,6 +1584,8 @@ Public Class frmPRPD010002
 
         Catch ex As Exception
             Throw ex
+        Finally
+            g_blnCellValidating = False
         End Try
 
     End Sub

@@ -26,6 +26,7 @@ Public Class frmPRRA010002
     Private dtIndex As Integer
     Private drGendoMaster() As DataRow
     Private strGendogaku As String = ""
+    Private blnCellValidating As Boolean = False  'setCellValidated 実行中
 
     ''' <summary>
     ''' Database file path: the folder, then the prefecture code, school type and school code joined
@@ -941,6 +942,9 @@ Public Class frmPRRA010002
         ' Applies the locking rules for the current row and refreshes the total. flg = True
         ' (loading and navigation) keeps the stored category. flg = False (user edits) recomputes
         ' it from the amounts.
+        '実行中（セル値の設定による再実行）は何もしない
+        If blnCellValidating Then Exit Sub
+        blnCellValidating = True
         Try
 
             ' 所得制限出力学校判定
@@ -1086,6 +1090,8 @@ Public Class frmPRRA010002
             operDgvStyle = Nothing
         Catch ex As Exception
             clsCommon.subException(Me, ex)
+        Finally
+            blnCellValidating = False
         End Try
     End Sub
 
