@@ -39,7 +39,7 @@ Public Class frmSCRA030003
     Dim strRowId As String = ""
     ''' <summary>
     ''' This is the GROUP_ID of the group last entered in dgvEdit3, and it stays 0 until a row is
-    ''' entered.
+    ''' entered. Update and delete set it from the selected row first.
     ''' </summary>
     Dim intGroupId As Integer = 0
     Dim dtSetDiside As New DataSet
@@ -277,8 +277,9 @@ Public Class frmSCRA030003
 
                 If funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_001", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
 
-                    ' intGroupId comes from the last CellEnter, and only the first group with that
-                    ' id is changed.
+                    ' intGroupId is taken from the selected row (Mono does not always raise CellEnter
+                    ' for the click), and only the first group with that id is changed.
+                    intGroupId = Int32.Parse(dgvEdit3.SelectedRows(0).Cells("GROUP_ID").Value)
                     For i = 0 To drRows.Count - 1
                         If drRows(i)("GROUP_ID") = intGroupId Then
                             drRows(i)("GROUP_NAME") = txtGroupName.Text
@@ -317,6 +318,7 @@ Public Class frmSCRA030003
                 If funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_003", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
                     ' Only the first group with the selected id is removed, so GROUP_ID is taken
                     ' as unique within a record.
+                    intGroupId = Int32.Parse(dgvEdit3.SelectedRows(0).Cells("GROUP_ID").Value)
                     For i = 0 To drRows.Count - 1
 
                         If drRows(i)("GROUP_ID") = intGroupId Then
