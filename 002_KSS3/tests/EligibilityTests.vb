@@ -444,4 +444,26 @@ Public Class EligibilityTests
             Assert.Equal(0, frm.dgvRegister.Rows.Count)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub J27_DeletingTheFirstGroupAfterAReloadRemovesThatGroup()
+        Using msgs As New MsgCatcher
+            Dim frm = Open(Of frmSCRA030001)(msgs)
+            ImportUnits(frm, U1, U1b, U2)
+            ' 単位情報 of student 1: 数学 entered and updated unchanged (the grid is reloaded), then 国語 picked and deleted
+            OnDialog(Of frmSCRA030003)(
+                Sub(d)
+                    d.dgvEdit3.CurrentCell = d.dgvEdit3(0, 1)
+                    d.btnUpdate.PerformClick()
+                    d.dgvEdit3.CurrentCell = d.dgvEdit3(0, 0)
+                    d.dgvEdit3.Rows(0).Selected = True
+                    d.tbnDelete.PerformClick()
+                    d.btnDecideEnd.PerformClick()
+                End Sub)
+            ClickCell(frm.dgvRegister, 2, 0)
+            ' 数学 left: 5 units, 4812 x 5 / 12 = 2005
+            Assert.Equal({"5", "2005"}, Cells(frm.dgvRegister, 0).Skip(15).Take(2))
+            Assert.Empty(_forced)
+        End Using
+    End Sub
 End Class

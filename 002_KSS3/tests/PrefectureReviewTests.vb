@@ -109,6 +109,14 @@ Public Class PrefectureReviewTests
             Invoke(frm, {grid, New DataGridViewCellEventArgs(col, row)})
     End Sub
 
+    ''' <summary>Types text into a cell of a one-row grid as the user does; the cell stays in edit mode.</summary>
+    Private Shared Sub Typ(grid As DataGridView, col As Integer, text As String)
+        grid.Focus()
+        grid.CurrentCell = grid(col, 0)
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = text
+    End Sub
+
     Private Function OpenForm(Of T As {Form, New})() As T
         Dim frm As New T
         frm.Show()
@@ -182,6 +190,26 @@ Public Class PrefectureReviewTests
             Assert.Equal(400000, CInt(g(19, 1).Value))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub J59_TypedIncomeIsAppliedWithoutAWarning()
+        Using msgs As New MsgCatcher
+            Dim frm = ImportA1()
+            OnDialog(Of frmPRRA010002)(
+                Sub(d)
+                    Typ(d.dgvEdit5, 1, "400000")
+                    d.dgvEdit5.EndEdit()                    ' leaving the cell
+                    d.btnDecideEnd.PerformClick()
+                End Sub)
+            Dim shown = msgs.Texts.Count
+            ClickCell(frm, frm.dgvRegister, 1, 0)
+            Assert.Empty(DialogTrouble)
+            Assert.Equal(shown, msgs.Texts.Count)          ' no integer warning, no error
+            Assert.Equal({"不可", "所得制限"}, {frm.dgvRegister(6, 0).Value, frm.dgvRegister(25, 0).Value})
+            Assert.Equal(400000, CInt(frm.dgvRegister(19, 0).Value))
+        End Using
+    End Sub
+
     Private Shared Function Msg(form As String, id As String, Optional p1 As String = "") As String
         Return clsMsgCommon.GetMessage(form, id, p1, "", "")
     End Function
@@ -318,6 +346,33 @@ Public Class PrefectureReviewTests
         Assert.Equal("23", TestEnv.Scalar(Path.GetFileName(_db), "SELECT CERTIFICATE_STATUS FROM T_JKSDAITYO_BASE WHERE CERTIFICATION_ID='0130400040000000001'"))
         Assert.Equal("1", TestEnv.Scalar(Path.GetFileName(_db), "SELECT KASAN_KBN FROM T_JKSDAITYO_SYUNYU WHERE CERTIFICATION_ID='0130400040000000001' AND SERIAL_NUMBER=3"))
         Assert.Equal(5, SchoolReads(7, OutFiles("04_収入状況届出結果", Prefix() & "*_A-16.csv").Single()))
+    End Sub
+
+    <Fact>
+    Public Sub J63_IncomeTypedInTheDetailIsRecalculatedAndAnsweredWithA16()
+        Using msgs As New MsgCatcher
+            ConfirmA1("教第100号", "教第101号").Close()
+            PutCsv("03_収入状況届出申請", "A-15", A15(2, 3, 400000))
+            Dim frm = OpenForm(Of frmPRPD010001)()
+            frm.btnCsvIn.PerformClick()
+            OnDialog(Of frmPRPD010002)(
+                Sub(d)
+                    Typ(d.dgvEdit4, 2, "100000")
+                    d.btnDecideEnd.Focus()                  ' 反映 clicked while the cell is still being edited
+                    d.btnDecideEnd.PerformClick()
+                End Sub)
+            Dim shown = msgs.Texts.Count
+            ClickCell(frm, frm.dgvRegister, 1, 0)
+            Assert.Empty(DialogTrouble)
+            Assert.Equal(shown, msgs.Texts.Count)          ' no error
+            frm.txtCBunSyoNoOk.Text = "教第200号"
+            frm.txtCBunSyoNoNg.Text = "教第201号"
+            frm.btnDecide.PerformClick()
+        End Using
+        ' applicant 1: the typed income under the limit, so no longer 所得制限 (1) but 加算なし (2)
+        Dim a16 = File.ReadAllLines(OutFiles("04_収入状況届出結果", Prefix() & "*_A-16.csv").Single(), Encoding.GetEncoding(932))
+        Dim f = a16.Single(Function(l) l.Contains("0130400040000000001")).Split(vbTab(0))
+        Assert.Equal({"100000", "2"}, {f(30), f(35)})
     End Sub
 
     <Fact>
