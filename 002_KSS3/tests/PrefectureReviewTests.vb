@@ -326,11 +326,16 @@ Public Class PrefectureReviewTests
     End Function
 
     ''' <summary>Confirms the A-1, imports an A-15 raising applicant 1's income over the limit and confirms it.</summary>
-    Private Function ConfirmIncome() As frmPRPD010001
+    Private Function ImportIncome(Optional period As Integer = 3) As frmPRPD010001
         ConfirmA1("教第100号", "教第101号").Close()
-        PutCsv("03_収入状況届出申請", "A-15", A15(2, 3, 400000))
+        PutCsv("03_収入状況届出申請", "A-15", A15(2, period, 400000))
         Dim frm = OpenForm(Of frmPRPD010001)()
         frm.btnCsvIn.PerformClick()
+        Return frm
+    End Function
+
+    Private Function ConfirmIncome(Optional frm As frmPRPD010001 = Nothing) As frmPRPD010001
+        If frm Is Nothing Then frm = ImportIncome()
         frm.txtCBunSyoNoOk.Text = "教第200号"
         frm.txtCBunSyoNoNg.Text = "教第201号"
         frm.btnDecide.PerformClick()
@@ -351,10 +356,7 @@ Public Class PrefectureReviewTests
     <Fact>
     Public Sub J63_IncomeTypedInTheDetailIsRecalculatedAndAnsweredWithA16()
         Using msgs As New MsgCatcher
-            ConfirmA1("教第100号", "教第101号").Close()
-            PutCsv("03_収入状況届出申請", "A-15", A15(2, 3, 400000))
-            Dim frm = OpenForm(Of frmPRPD010001)()
-            frm.btnCsvIn.PerformClick()
+            Dim frm = ImportIncome()
             OnDialog(Of frmPRPD010002)(
                 Sub(d)
                     Typ(d.dgvEdit4, 2, "100000")
@@ -365,9 +367,7 @@ Public Class PrefectureReviewTests
             ClickCell(frm, frm.dgvRegister, 1, 0)
             Assert.Empty(DialogTrouble)
             Assert.Equal(shown, msgs.Texts.Count)          ' no error
-            frm.txtCBunSyoNoOk.Text = "教第200号"
-            frm.txtCBunSyoNoNg.Text = "教第201号"
-            frm.btnDecide.PerformClick()
+            ConfirmIncome(frm)
         End Using
         ' applicant 1: the typed income under the limit, so no longer 所得制限 (1) but 加算なし (2)
         Dim a16 = File.ReadAllLines(OutFiles("04_収入状況届出結果", Prefix() & "*_A-16.csv").Single(), Encoding.GetEncoding(932))
@@ -500,10 +500,7 @@ Public Class PrefectureReviewTests
     <Fact>
     Public Sub IncomeNotificationOlderThanAStudentsLatestApplicationIsRefused()
         Using msgs As New MsgCatcher
-            ConfirmA1("教第100号", "教第101号").Close()
-            PutCsv("03_収入状況届出申請", "A-15", A15(2, 1, 400000))
-            Dim frm = OpenForm(Of frmPRPD010001)()
-            frm.btnCsvIn.PerformClick()
+            Dim frm = ImportIncome(1)
             Assert.Contains(msgs.Texts, Function(t) t.Contains(clsMsgCommon.GetMessage("clsCsvCommon", "MSG_013", "0130400040000000001", "1", "")))
             Assert.Equal(0, frm.dgvRegister.Rows.Count)
             Assert.False(frm.btnDecide.Visible)
