@@ -61,6 +61,7 @@ Public Class frmPRRA020002
     ''' This is the monthly limit from the first master row, kept as text.
     ''' </summary>
     Private strGendogaku As String = ""
+    Private blnCellValidating As Boolean = False  'setCellValidated 実行中
 
     ''' <summary>
     ''' The path is built once, when the form is created, from three codes joined without
@@ -1067,6 +1068,9 @@ Public Class frmPRRA020002
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub setCellValidated(Optional flg As Boolean = False)
+        '実行中（セル値の設定による再実行）は何もしない
+        If blnCellValidating Then Exit Sub
+        blnCellValidating = True
         Try
             ' This reads the application month from dgvEdit3 row 0, so it must run after
             ' setDataGridView. The flag decides whether the prefectural amount columns 2 and 5 are
@@ -1219,6 +1223,8 @@ Public Class frmPRRA020002
 
         Catch ex As Exception
             clsCommon.subException(Me, ex)
+        Finally
+            blnCellValidating = False
         End Try
     End Sub
 
