@@ -513,7 +513,7 @@ Public Class frmSCMD010001
                         If drShinsei("APPLY_KUBUN").ToString = clsDefine.clsApplyKubun.SHIKYUU_SAIKAI Then
                             Dim dtTeishi As New DataTable
                             db.FillParam("SELECT START_YM FROM T_SHINSEIINFO WHERE CERTIFICATION_ID = @CERTIFICATION_ID AND APPLY_KUBUN = '02' ORDER BY SERIAL_NUMBER DESC LIMIT 1", dtTeishi, dicId)
-                            If dtTeishi.Rows.Count > 0 Then drShinsei("SETVALUE3") = dtTeishi.Rows(0)(0)
+                            If dtTeishi.Rows.Count > 0 Then drShinsei("SETVALUE3") = clsCommon.cnvDateTime(dtTeishi.Rows(0)(0).ToString)
                         End If
                         SetCreateInfo(drShinsei)
                         InsertRow(db, drShinsei)
