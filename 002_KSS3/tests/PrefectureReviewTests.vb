@@ -315,6 +315,27 @@ Public Class PrefectureReviewTests
         Assert.Contains(PrintAll(frm.btnPrint), Function(f) f.StartsWith("帳票_（別添2）資格認定結果一覧(単位制)_"))
     End Sub
 
+    <Fact>
+    Public Sub J62_IncomeTypedInTheDetailIsAppliedWithoutAWarning()
+        PutCsv("01_資格認定申請", "A-1-2", Header(1, 0).Concat(A12Student("0130400040000000011", "田中　一郎", 20, 100000, "2")))
+        Dim frm = OpenForm(Of frmPRRA020001)()
+        Using msgs As New MsgCatcher
+            frm.btnCsvIn.PerformClick()
+            OnDialog(Of frmPRRA020002)(
+                Sub(d)
+                    Typ(d.dgvEdit5, 1, "400000")
+                    d.dgvEdit5.EndEdit()                    ' leaving the cell
+                    d.btnDecideEnd.PerformClick()
+                End Sub)
+            Dim shown = msgs.Texts.Count
+            ClickCell(frm, frm.dgvRegister, 0, 0)
+            Assert.Empty(DialogTrouble)
+            Assert.Equal(shown, msgs.Texts.Count)          ' no integer warning, no error
+            Assert.Equal({"不可", "所得制限"}, {frm.dgvRegister(5, 0).Value, frm.dgvRegister(27, 0).Value})
+            Assert.Equal(400000, CInt(frm.dgvRegister(21, 0).Value))
+        End Using
+    End Sub
+
     ''' <summary>An A-15 income notification for the two confirmed applicants (37 fields a record).</summary>
     Private Function A15(serial As Integer, studentSerial As Integer, income1 As Integer) As String()
         ' applicant 1 comes with the income limit category (1), applicant 2 without an addition (2)
