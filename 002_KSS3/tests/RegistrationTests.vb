@@ -269,11 +269,14 @@ Public Class RegistrationTests
             Assert.Equal("2,2,2,11,11,11,11,11,2,2,2,2", States(Ids(2)))
             Assert.Equal("9900,9900,9900,0,0,0,0,0,9900,9900,9900,9900=69300", Pay(Ids(2)))
             Assert.Equal("", Value("SELECT ifnull(TEISHI_FLG_9,'') FROM T_JKSDAITYO_TEISHI WHERE CERTIFICATION_ID='" & Ids(2) & "' AND TARGET_YEAR='2024'"))
+            ' the suspension month as the school wrote it in the A-19: a date like the row's others, no time
+            Assert.Equal(clsCommon.cnvDateTime("2024/07/01"), Value("SELECT SETVALUE3 FROM T_SHINSEIINFO WHERE CERTIFICATION_ID='" & Ids(2) & "' AND APPLY_KUBUN='03'"))
             Dim files = Printed(frm)
             Assert.Contains(files, Function(f) f.StartsWith("帳票_支給再開者一覧_"))
             Dim notice = PdfText(files.Single(Function(f) f.StartsWith("帳票_支給再開通知_")))
             Assert.Contains("令和6年7月", notice)            ' 支給停止年月, from the school's earlier 支給停止
             Assert.Contains("令和6年12月", notice)           ' 再開年月
+            Assert.DoesNotContain("私立学校担当課", notice)     ' a prefecture-run school's notice gives the public office only
         End Using
     End Sub
 
