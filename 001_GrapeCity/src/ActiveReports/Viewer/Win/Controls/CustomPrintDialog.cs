@@ -38,6 +38,8 @@ namespace GrapeCity.ActiveReports.Viewer.Win.Controls
         /// </summary>
         private System.Drawing.Printing.PrinterSettings _printerSettingsTemp;
         private readonly Button _propertiesButton = new Button();
+        private EventHandler _propertiesClickHandler;
+        private EventHandler _advancedClickHandler;
 
         /// <summary>
         ///     Initializes a new instance of the <see cref="CustomPrintDialog" /> class.
@@ -177,7 +179,9 @@ namespace GrapeCity.ActiveReports.Viewer.Win.Controls
                 _propertiesButton.Font = System.Drawing.SystemFonts.DialogFont;
                 // Captures lparam so the printer properties dialog can get the dialog's own
                 // structure.
-                _propertiesButton.Click += (sender, args) => OnPropertiesButtonClick(hdlg, lparam);
+                _propertiesButton.Click -= _propertiesClickHandler;
+                _propertiesClickHandler = (sender, args) => OnPropertiesButtonClick(hdlg, lparam);
+                _propertiesButton.Click += _propertiesClickHandler;
 
                 var okBtnHwnd = WinPrintDialog.GetDlgItem(hdlg, 1);
                 var okBtnRect = GetWindowRect(hdlg, okBtnHwnd);
@@ -194,7 +198,9 @@ namespace GrapeCity.ActiveReports.Viewer.Win.Controls
                 _advancedButton.Visible = true;
                 _advancedButton.Text = Resources.CustomPrintDialog_AdvancedButtonText;
                 _advancedButton.Font = System.Drawing.SystemFonts.DialogFont;
-                _advancedButton.Click += (sender, args) => _advancedButtonAction.Invoke(_printerSettingsTemp);
+                _advancedButton.Click -= _advancedClickHandler;
+                _advancedClickHandler = (sender, args) => _advancedButtonAction.Invoke(_printerSettingsTemp);
+                _advancedButton.Click += _advancedClickHandler;
             }
 
             if (msg == WinPrintDialog.WM_INITDIALOG)
@@ -379,8 +385,11 @@ namespace GrapeCity.ActiveReports.Viewer.Win.Controls
             try
             {
                 retVal = WinPrintDialog.PrintDlg(dialogSettings);
-                // Settings are copied back even when the dialog is cancelled.
-                UpdatePrinterSettings(dialogSettings);
+                // Settings are copied back only when the dialog is accepted.
+                if (retVal)
+                {
+                    UpdatePrinterSettings(dialogSettings);
+                }
             }
             catch (Exception e)
             {
