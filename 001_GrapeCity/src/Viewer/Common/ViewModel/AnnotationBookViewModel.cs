@@ -58,6 +58,7 @@ namespace GrapeCity.Viewer.Common.ViewModel
             switch (args.Action)
             {
                 case NotifyCollectionChangedAction.Reset:
+                case NotifyCollectionChangedAction.Move:
                     ClearAll();
                     break;
 
