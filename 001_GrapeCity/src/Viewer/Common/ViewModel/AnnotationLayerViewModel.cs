@@ -146,6 +146,8 @@ namespace GrapeCity.Viewer.Common.ViewModel
         public void Dispose()
         {
             this._disposables.Dispose();
+            if (this._adorners != null)
+                this._adorners.ForEach(a => a.Dispose());
         }
     }
 }
