@@ -43,6 +43,20 @@ public class AnnotationTests
     }
 
     [Fact]
+    public void MovingAPageShowsTheMovedPagesNotesAtItsNewIndex()
+    {
+        var book = Book(2);
+        book.Pages[1].Items.Add(book.Create(AnnotationKind.Square, new Rect(1, 1, 2, 1)));
+        var layers = new AnnotationBookViewModel(book, null);
+        Assert.Empty(layers[0].Items);
+
+        book.Pages.Move(1, 0);
+
+        Assert.Single(layers[0].Items);
+        Assert.Empty(layers[1].Items);
+    }
+
+    [Fact]
     public void LayerHitTestsItemsAndTheHandlesOfTheSelection()
     {
         var book = Book(1);
