@@ -1,4 +1,4 @@
-' J19-J28: eligibility application, year-based (frmSCRA010001/010002) and credit-based (frmSCRA030001/030002/030003),
+' Eligibility application, year-based (frmSCRA010001/010002) and credit-based (frmSCRA030001/030002/030003),
 ' opened from the school menu after login and school selection, driven through the forms' own buttons.
 Imports System.Diagnostics
 Imports System.Text
@@ -129,7 +129,7 @@ Public Class EligibilityTests
     End Sub
 
     <Fact>
-    Public Sub J19_ImportStudentsCalculatesIncomeCategoryPeriodAndAmounts()
+    Public Sub ImportStudentsCalculatesIncomeCategoryPeriodAndAmounts()
         Using msgs As New MsgCatcher
             Dim frm = Open(Of frmSCRA010001)(msgs)
             Import(frm, S1, S2)
@@ -143,7 +143,7 @@ Public Class EligibilityTests
     End Sub
 
     <Fact>
-    Public Sub J20_AddEditCopyDeleteApplicants()
+    Public Sub AddEditCopyDeleteApplicants()
         Using msgs As New MsgCatcher
             Dim frm = Open(Of frmSCRA010001)(msgs)
             Import(frm, S1, S2)
@@ -170,7 +170,7 @@ Public Class EligibilityTests
     End Sub
 
     <Fact>
-    Public Sub J21_SaveDraftToWorkTablesAndRestoreIt()
+    Public Sub SaveDraftToWorkTablesAndRestoreIt()
         Using msgs As New MsgCatcher
             Dim frm = Open(Of frmSCRA010001)(msgs)
             Import(frm, S1, S2)
@@ -189,7 +189,7 @@ Public Class EligibilityTests
     End Sub
 
     <Fact>
-    Public Sub J22_J23_J25_ConfirmWritesLedgerApplicationAndCsvThenShowsAndPrintsIt()
+    Public Sub ConfirmWritesLedgerApplicationAndCsvThenShowsAndPrintsIt()
         Using msgs As New MsgCatcher
             Dim frm = Open(Of frmSCRA010001)(msgs)
             Import(frm, S1, S2)
@@ -229,7 +229,7 @@ Public Class EligibilityTests
     End Sub
 
     <Fact>
-    Public Sub J23_ShowWithNothingRegisteredSaysSo()
+    Public Sub ShowWithNothingRegisteredSaysSo()
         Using msgs As New MsgCatcher
             Dim frm = Open(Of frmSCRA010001)(msgs)
             frm.btnDisp.PerformClick()
@@ -261,7 +261,7 @@ Public Class EligibilityTests
     End Sub
 
     <Fact>
-    Public Sub J24_ExportedStudentCsvImportsAgainUnchanged()
+    Public Sub ExportedStudentCsvImportsAgainUnchanged()
         Using msgs As New MsgCatcher
             Dim frm = Open(Of frmSCRA010001)(msgs)
             Import(frm, S1, S2)
@@ -339,7 +339,7 @@ Public Class EligibilityTests
     End Sub
 
     <Fact>
-    Public Sub J26_ImportCreditStudentsCalculatesGroupsUnitsAndAmounts()
+    Public Sub ImportCreditStudentsCalculatesGroupsUnitsAndAmounts()
         Using msgs As New MsgCatcher
             Dim frm = Open(Of frmSCRA030001)(msgs)
             ImportUnits(frm, U1, U1b, U2)
@@ -350,7 +350,7 @@ Public Class EligibilityTests
     End Sub
 
     <Fact>
-    Public Sub J27_EditCreditApplicantAndItsGroupsRecalculates()
+    Public Sub EditCreditApplicantAndItsGroupsRecalculates()
         Using msgs As New MsgCatcher
             Dim frm = Open(Of frmSCRA030001)(msgs)
             ImportUnits(frm, U1, U1b, U2)
@@ -379,7 +379,7 @@ Public Class EligibilityTests
     End Sub
 
     <Fact>
-    Public Sub J28_CreditDraftConfirmPrintAndStudentCsv()
+    Public Sub CreditDraftConfirmPrintAndStudentCsv()
         Using msgs As New MsgCatcher
             Dim frm = Open(Of frmSCRA030001)(msgs)
             ImportUnits(frm, U1, U1b, U2)
@@ -448,7 +448,7 @@ Public Class EligibilityTests
     End Sub
 
     <Fact>
-    Public Sub J27_DeletingTheFirstGroupAfterAReloadRemovesThatGroup()
+    Public Sub DeletingTheFirstGroupAfterAReloadRemovesThatGroup()
         Using msgs As New MsgCatcher
             Dim frm = Open(Of frmSCRA030001)(msgs)
             ImportUnits(frm, U1, U1b, U2)

@@ -1,4 +1,4 @@
-' J42-J54 (school build): grant application, its decision, change-grant application and its decision, performance
+' School build: grant application, its decision, change-grant application and its decision, performance
 ' report and its decision, each through its screen's own buttons on a school database laid as the eligibility jobs
 ' leave it; the prefecture's decision files are written the way the prefecture build writes them.
 Imports System.Globalization
@@ -167,7 +167,7 @@ Public Class GrantTests
                       String.Join(vbTab, "1", "2026/12/20", "ken-200"))
     End Function
 
-    ''' <summary>J45 as a user does it: 集計, document number, past-year amount 10,000 and 確定.</summary>
+    ''' <summary>The grant decision as a user does it: 集計, document number, past-year amount 10,000 and 確定.</summary>
     Private Function Apply() As frmSCGD010001
         Dim f = Open(Of frmSCGD010001)()
         Press(f.btnSum)
@@ -177,7 +177,7 @@ Public Class GrantTests
         Return f
     End Function
 
-    ''' <summary>J48 as a user does it: the prefecture decided 230,000 (+ past-year 8,000) on application round 1
+    ''' <summary>The decision import as a user does it: the prefecture decided 230,000 (+ past-year 8,000) on application round 1
     ''' (school serial 2, revision 1).</summary>
     Private Sub Decided()
         PutDecision("07_交付決定_県_学校", "_B-13.csv", 2, 1, 1, 237600, 230000)
@@ -194,7 +194,7 @@ Public Class GrantTests
 #End Region
 
     <Fact>
-    Public Sub J42_SumTotalsMonthsTimesMonthlyAmountsPerStudentAndOverall()
+    Public Sub SumTotalsMonthsTimesMonthlyAmountsPerStudentAndOverall()
         Dim f = Open(Of frmSCGD010001)()
         Press(f.btnSum)
         Assert.Equal(8, f.dgvRegister.Rows.Count)                     ' 4 lines for each certified student
@@ -207,7 +207,7 @@ Public Class GrantTests
     End Sub
 
     <Fact>
-    Public Sub J43_DetailDialogCarriesTheRemarkIntoTheApplication()
+    Public Sub DetailDialogCarriesTheRemarkIntoTheApplication()
         Dim f = Open(Of frmSCGD010001)()
         Press(f.btnSum)
         Dim closed = False
@@ -225,7 +225,7 @@ Public Class GrantTests
     End Sub
 
     <Fact>
-    Public Sub J44_StoreAndRestoreBringBackTheDraft()
+    Public Sub StoreAndRestoreBringBackTheDraft()
         Dim f = Open(Of frmSCGD010001)()
         Press(f.btnSum)
         f.txtCBunSyoNo.Text = "kyo-100"
@@ -240,7 +240,7 @@ Public Class GrantTests
     End Sub
 
     <Fact>
-    Public Sub J45_DecideStoresTheApplicationWithThePastYearAmountAndWritesB11()
+    Public Sub DecideStoresTheApplicationWithThePastYearAmountAndWritesB11()
         Dim f = Apply()
         Assert.Equal("1:01:3 2:08:1", States())
         Assert.Equal("\247,600", f.txtApplySum.Text)                ' 237,600 + past-year 10,000
@@ -257,7 +257,7 @@ Public Class GrantTests
     End Sub
 
     <Fact>
-    Public Sub J45_DecideWithoutDocumentNumberIsRefused()
+    Public Sub DecideWithoutDocumentNumberIsRefused()
         Dim f = Open(Of frmSCGD010001)()
         Press(f.btnSum)
         Assert.Contains(Msg("frmSCGD010001", "MSG_018"), String.Join("|", Press(f.btnDecide)))
@@ -266,7 +266,7 @@ Public Class GrantTests
     End Sub
 
     <Fact>
-    Public Sub J46_WithdrawRemovesTheApplicationAndWritesB11D()
+    Public Sub WithdrawRemovesTheApplicationAndWritesB11D()
         Dim f = Apply()
         Assert.Contains(Msg("frmSCGD010001", "MSG_027"), String.Join("|", Press(f.btnCancel)))
         Assert.Equal("1:01:3", States())
@@ -275,7 +275,7 @@ Public Class GrantTests
     End Sub
 
     <Fact>
-    Public Sub J47_DisplayShowsTheStoredApplicationAndPrintsItsBreakdown()
+    Public Sub DisplayShowsTheStoredApplicationAndPrintsItsBreakdown()
         Apply().Close()
         Dim f = Open(Of frmSCGD010001)()
         Press(f.btnDisp)
@@ -289,7 +289,7 @@ Public Class GrantTests
     End Sub
 
     <Fact>
-    Public Sub J48_DecisionImportStoresTheDecidedAmounts()
+    Public Sub DecisionImportStoresTheDecidedAmounts()
         Apply().Close()
         Decided()
         Assert.Equal("1:01:3 2:08:3", States())
@@ -329,7 +329,7 @@ Public Class GrantTests
     End Sub
 
     <Fact>
-    Public Sub J49_ChangeGrantSumsTheLedgerAgainstTheDecidedGrant_AndStoresTheDraft()
+    Public Sub ChangeGrantSumsTheLedgerAgainstTheDecidedGrant_AndStoresTheDraft()
         Apply().Close()
         Decided()
         ' student 2 comes back for July to September after the decision
@@ -351,7 +351,7 @@ Public Class GrantTests
     End Sub
 
     <Fact>
-    Public Sub J50_ChangeGrantDecideWritesB17_PrintsAndWithdraws()
+    Public Sub ChangeGrantDecideWritesB17_PrintsAndWithdraws()
         Apply().Close()
         Decided()
         Dim f = Open(Of frmSCGD020001)()
@@ -370,7 +370,7 @@ Public Class GrantTests
     End Sub
 
     <Fact>
-    Public Sub J51_ChangeDecisionImportStoresTheNewDecidedAmount()
+    Public Sub ChangeDecisionImportStoresTheNewDecidedAmount()
         Apply().Close()
         Decided()
         Dim chg = Open(Of frmSCGD020001)()
@@ -386,7 +386,7 @@ Public Class GrantTests
     End Sub
 
     <Fact>
-    Public Sub J52_PerformanceSumShowsTheShortfallAgainstTheDecidedGrant_AndStoresTheDraft()
+    Public Sub PerformanceSumShowsTheShortfallAgainstTheDecidedGrant_AndStoresTheDraft()
         Apply().Close()
         Decided()
         Dim f = Open(Of frmSCPR010001)()
@@ -405,7 +405,7 @@ Public Class GrantTests
     End Sub
 
     <Fact>
-    Public Sub J53_PerformanceDecideWritesX21_PrintsAndWithdraws()
+    Public Sub PerformanceDecideWritesX21_PrintsAndWithdraws()
         Apply().Close()
         Decided()
         Dim f = Open(Of frmSCPR010001)()
@@ -422,7 +422,7 @@ Public Class GrantTests
     End Sub
 
     <Fact>
-    Public Sub J54_PerformanceDecisionImportNeedsADocumentNumberAndConfirms()
+    Public Sub PerformanceDecisionImportNeedsADocumentNumberAndConfirms()
         Apply().Close()
         Decided()
         Dim rep = Open(Of frmSCPR010001)()

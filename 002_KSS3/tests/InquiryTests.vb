@@ -1,4 +1,4 @@
-' J55-J57 (school build) and J74-J78 (prefecture build): the inquiry screens searched through their own buttons on a
+' The inquiry screens of the school build and the prefecture build, searched through their own buttons on a
 ' school database holding ledger, application and grant rows, and their CSV出力 read back from CSVOut\00_学校情報.
 Imports System.Text
 
@@ -161,7 +161,7 @@ Public Class InquiryTests
 #End Region
 
     <Fact>
-    Public Sub J55_LedgerSearchListsRecipientsWithRemainingMonthsAndCsvIsTheGrid()
+    Public Sub LedgerSearchListsRecipientsWithRemainingMonthsAndCsvIsTheGrid()
         Dim frm As New frmSCSS010001
         Assert.Single(Search(frm))     ' only the question: no error
         ' 高橋 (no months left in the year) is not listed; 佐藤's stopped months (October on) show no amount
@@ -172,7 +172,7 @@ Public Class InquiryTests
     End Sub
 
     <Fact>
-    Public Sub J55_LedgerFiltersByStatusNameKanaAndNumberAndReportsNoHits()
+    Public Sub LedgerFiltersByStatusNameKanaAndNumberAndReportsNoHits()
         Dim frm As New frmSCSS010001
         Search(frm, Sub() Pick(frm.cmbStatus, "11"))
         Assert.Equal({"130400040003"}, Cells(frm.dgvList, 0))
@@ -199,7 +199,7 @@ Public Class InquiryTests
     End Sub
 
     <Fact>
-    Public Sub J56_HistoryPicksStudentShowsEachYearAndWritesCsv()
+    Public Sub HistoryPicksStudentShowsEachYearAndWritesCsv()
         Dim frm As New frmSCSS020001
         frm.Show()
         Assert.True(PickStudent(Of frmSCSS020002)(frm, 0))
@@ -216,7 +216,7 @@ Public Class InquiryTests
     End Sub
 
     <Fact>
-    Public Sub J57_StatusCheckFiltersRoundsByYearKindAndStatusAndWritesCsv()
+    Public Sub StatusCheckFiltersRoundsByYearKindAndStatusAndWritesCsv()
         Dim frm As New frmSCSS030001
         Search(frm)
         Assert.Equal({"1", "2", "3", "4"}, Cells(frm.dgvList, 3))
@@ -233,7 +233,7 @@ Public Class InquiryTests
     End Sub
 
     <Fact>
-    Public Sub J74_PrefectureLedgerSearchFiltersAndWritesCsv()
+    Public Sub PrefectureLedgerSearchFiltersAndWritesCsv()
         Dim frm As New frmPRSS060001
         Search(frm)
         Assert.Equal({"130400040001", "130400040002", "130400040003"}, Cells(frm.dgvList, 0))
@@ -243,7 +243,7 @@ Public Class InquiryTests
     End Sub
 
     <Fact>
-    Public Sub J75_PaymentTargetsCountPlannedAndPaidMonthsAndWriteCsv()
+    Public Sub PaymentTargetsCountPlannedAndPaidMonthsAndWriteCsv()
         Dim frm As New frmPRSS020001
         Search(frm)
         ' 基準額 予定: four students in April, 佐藤 stopped from October; 実績: the grant paid to 山田 太郎
@@ -253,7 +253,7 @@ Public Class InquiryTests
     End Sub
 
     <Fact>
-    Public Sub J76_PaymentHistoryPicksStudentShowsRegisteredApplicationsAndWritesCsv()
+    Public Sub PaymentHistoryPicksStudentShowsRegisteredApplicationsAndWritesCsv()
         Dim frm As New frmPRSS010001
         frm.Show()
         Assert.True(PickStudent(Of frmPRSS010002)(frm, 2))
@@ -265,7 +265,7 @@ Public Class InquiryTests
     End Sub
 
     <Fact>
-    Public Sub J77_PrefectureStatusCheckShowsRegisteredRoundsAndWritesCsv()
+    Public Sub PrefectureStatusCheckShowsRegisteredRoundsAndWritesCsv()
         Dim frm As New frmPRSS080001
         frm.Show()
         Assert.Equal({"", "2"}, CType(frm.cmbStatus.Tag, ArrayList).Cast(Of String)())
@@ -275,7 +275,7 @@ Public Class InquiryTests
     End Sub
 
     <Fact>
-    Public Sub J78_ReviewPaymentStatusListsEachApplicationFiltersAndWritesCsv()
+    Public Sub ReviewPaymentStatusListsEachApplicationFiltersAndWritesCsv()
         Dim frm As New frmPRSS040001
         Assert.Single(Search(frm))
         Assert.Equal({"1", "1", "2", "2", "2", "2", "3", "4", "4"}, Cells(frm.dgvList, 1))

@@ -1,4 +1,4 @@
-' J01-J06, J09: start-up and login (frmCMLG010001) through the login form's own button; mfmMain brings back the
+' Start-up and login (frmCMLG010001) through the login form's own button; mfmMain brings back the
 ' screen that was active before a closed one.
 Public Class LoginTests
     Implements IDisposable

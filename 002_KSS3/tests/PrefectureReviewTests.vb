@@ -1,4 +1,4 @@
-' J58-J68: the prefecture build's reviews (支給資格審査, 収入状況審査, 交付申請確認, 変更交付申請確認, 実績確認) driven
+' The prefecture build's reviews (支給資格審査, 収入状況審査, 交付申請確認, 変更交付申請確認, 実績確認) driven
 ' through their own forms on a test school database, with the CSV files a school sends put in Data/CSVIn.
 Imports System.Text
 
@@ -125,7 +125,7 @@ Public Class PrefectureReviewTests
     End Function
 
     <Fact>
-    Public Sub J58_A1FromTheSchoolsEligibilityScreenImportsAndRefreshesTheSchoolMaster()
+    Public Sub A1FromTheSchoolsEligibilityScreenImportsAndRefreshesTheSchoolMaster()
         ' the school build: two students read in and confirmed on 受給資格申請 (frmSCRA010001) write the A-1
         clsDefine._intConfSystemMode = 1
         File.WriteAllLines(Path.Combine(clsDefine._strConfCsvInFolder, "00_生徒情報", "student.csv"),
@@ -168,7 +168,7 @@ Public Class PrefectureReviewTests
     End Function
 
     <Fact>
-    Public Sub J59_DecisionNeedsReasonAndIncomeRecalculatesCategory()
+    Public Sub DecisionNeedsReasonAndIncomeRecalculatesCategory()
         Using msgs As New MsgCatcher
             Dim frm = ImportA1()
             OnDialog(Of frmPRRA010002)(
@@ -192,7 +192,7 @@ Public Class PrefectureReviewTests
     End Sub
 
     <Fact>
-    Public Sub J59_TypedIncomeIsAppliedWithoutAWarning()
+    Public Sub TypedIncomeIsAppliedWithoutAWarning()
         Using msgs As New MsgCatcher
             Dim frm = ImportA1()
             OnDialog(Of frmPRRA010002)(
@@ -248,7 +248,7 @@ Public Class PrefectureReviewTests
     End Function
 
     <Fact>
-    Public Sub J60_ConfirmWritesLedgerAndA5TheSchoolBuildReads()
+    Public Sub ConfirmWritesLedgerAndA5TheSchoolBuildReads()
         Using msgs As New MsgCatcher
             Dim frm = ConfirmA1("教第100号", "")
             Assert.Contains(msgs.Texts, Function(t) t.Contains(Msg("frmPRRA010001", "MSG_010", "認定文書番号（不認可）")))
@@ -267,7 +267,7 @@ Public Class PrefectureReviewTests
     End Sub
 
     <Fact>
-    Public Sub J61_PrintStoresNoticeNumbersAndWritesNoticesAnd051And460()
+    Public Sub PrintStoresNoticeNumbersAndWritesNoticesAnd051And460()
         Dim frm As frmPRRA010001
         Using msgs As New MsgCatcher
             frm = ConfirmA1("教第100号", "教第101号")
@@ -296,7 +296,7 @@ Public Class PrefectureReviewTests
     End Function
 
     <Fact>
-    Public Sub J62_CreditEligibilityIsImportedConfirmedAsA52AndPrintedAs052()
+    Public Sub CreditEligibilityIsImportedConfirmedAsA52AndPrintedAs052()
         PutCsv("01_資格認定申請", "A-1-2", Header(1, 0).Concat(A12Student("0130400040000000011", "田中　一郎", 20, 100000, "2")).
                                                     Concat(A12Student("0130400040000000012", "中村　二郎", 10, 400000, "1")))
         Dim frm = OpenForm(Of frmPRRA020001)()
@@ -316,7 +316,7 @@ Public Class PrefectureReviewTests
     End Sub
 
     <Fact>
-    Public Sub J62_IncomeTypedInTheDetailIsAppliedWithoutAWarning()
+    Public Sub IncomeTypedInTheDetailIsAppliedWithoutAWarning()
         PutCsv("01_資格認定申請", "A-1-2", Header(1, 0).Concat(A12Student("0130400040000000011", "田中　一郎", 20, 100000, "2")))
         Dim frm = OpenForm(Of frmPRRA020001)()
         Using msgs As New MsgCatcher
@@ -364,7 +364,7 @@ Public Class PrefectureReviewTests
     End Function
 
     <Fact>
-    Public Sub J63_IncomeOverTheLimitEndsSupportAndIsAnsweredWithA16()
+    Public Sub IncomeOverTheLimitEndsSupportAndIsAnsweredWithA16()
         Using msgs As New MsgCatcher
             ConfirmIncome()
             Assert.Contains(msgs.Texts, Function(t) t.Contains(Msg("frmPRPD010001", "MSG_012")))
@@ -375,7 +375,7 @@ Public Class PrefectureReviewTests
     End Sub
 
     <Fact>
-    Public Sub J63_IncomeTypedInTheDetailIsRecalculatedAndAnsweredWithA16()
+    Public Sub IncomeTypedInTheDetailIsRecalculatedAndAnsweredWithA16()
         Using msgs As New MsgCatcher
             Dim frm = ImportIncome()
             OnDialog(Of frmPRPD010002)(
@@ -397,7 +397,7 @@ Public Class PrefectureReviewTests
     End Sub
 
     <Fact>
-    Public Sub J64_IncomeReviewPrintsTheResultListAndTheLimitNotices()
+    Public Sub IncomeReviewPrintsTheResultListAndTheLimitNotices()
         Dim frm As frmPRPD010001
         Using msgs As New MsgCatcher
             frm = ConfirmIncome()
@@ -432,7 +432,7 @@ Public Class PrefectureReviewTests
     End Function
 
     <Fact>
-    Public Sub J65_GrantApplicationIsDecidedAsB13AndPrintedAs390()
+    Public Sub GrantApplicationIsDecidedAsB13AndPrintedAs390()
         Dim frm As frmPRGD010001
         Using msgs As New MsgCatcher
             frm = DecideGrant()
@@ -445,7 +445,7 @@ Public Class PrefectureReviewTests
     End Sub
 
     <Fact>
-    Public Sub J66_GrantWithdrawalDeletesTheDecidedApplication()
+    Public Sub GrantWithdrawalDeletesTheDecidedApplication()
         Using msgs As New MsgCatcher
             Dim frm = DecideGrant()
             PutCsv("06_交付申請_学校_県", "B-11D", Header(2, 0), "20250501090000")
@@ -458,7 +458,7 @@ Public Class PrefectureReviewTests
     End Sub
 
     <Fact>
-    Public Sub J67_ChangeGrantIsDecidedAsB20PrintedAs410AndWithdrawn()
+    Public Sub ChangeGrantIsDecidedAsB20PrintedAs410AndWithdrawn()
         Dim frm As frmPRGD020001
         Using msgs As New MsgCatcher
             DecideGrant().Close()
@@ -480,7 +480,7 @@ Public Class PrefectureReviewTests
     End Sub
 
     <Fact>
-    Public Sub J68_PerformanceReportIsConfirmedAsY21PrintedAs440AndWithdrawn()
+    Public Sub PerformanceReportIsConfirmedAsY21PrintedAs440AndWithdrawn()
         Dim frm As frmPRPR010001
         Using msgs As New MsgCatcher
             DecideGrant().Close()

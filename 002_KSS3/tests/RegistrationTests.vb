@@ -1,4 +1,4 @@
-' J69-J73 (prefecture build): 資格消滅, 支給停止, 支給再開, 資格消滅取消 and 支給情報変更 registrations through their own
+' Prefecture build: 資格消滅, 支給停止, 支給再開, 資格消滅取消 and 支給情報変更 registrations through their own
 ' screens, fed with the change CSVs the school's 受給者情報変更申請 (frmSCMD010001/010002) writes. The school and the
 ' prefecture keep their own copies of the school database; each side's copy is put in place while that side works.
 Imports System.Reflection
@@ -49,7 +49,7 @@ Public Class RegistrationTests
         Return Convert.ToString(TestEnv.Scalar(Path.GetFileName(_db), text))
     End Function
 
-    ''' <summary>Four students as certification (J58-J61) leaves them for the year: 9,900 a month from April; the third
+    ''' <summary>Four students as certification leaves them for the year: 9,900 a month from April; the third
     ''' one suspended from July by an earlier 支給停止 (application 2, round 2).</summary>
     Private Sub Seed()
         Sql("INSERT INTO T_STATE_MANAGE (TDFK_ID,SCHOOL_SYU,SCHOOL_ID,COURSE,TARGET_YEAR,SERIAL_NUMBER,DELETE_FLG,SYORI_KBN,MODIFY_TIMES,STATUS) VALUES ('013','02','0002','01','2024',1,0,'01',1,'3'), ('013','02','0002','01','2024',2,0,'02',1,'2')")
@@ -213,7 +213,7 @@ Public Class RegistrationTests
 #End Region
 
     <Fact>
-    Public Sub J69_LossIsRegisteredAfterABackupAndAnswered()
+    Public Sub LossIsRegisteredAfterABackupAndAnswered()
         Dim sent = AtSchool(Sub() SchoolApplies(Loss(0, 9), Loss(1, 10)))
         Assert.Single(sent, Function(f) f.EndsWith("_A-10.csv"))
         Using New MsgCatcher
@@ -242,7 +242,7 @@ Public Class RegistrationTests
     End Sub
 
     <Fact>
-    Public Sub J70_SuspensionIsRegisteredAndPrinted()
+    Public Sub SuspensionIsRegisteredAndPrinted()
         Dim sent = AtSchool(Sub() SchoolApplies(FromMonth(0, "支給停止", 10), FromMonth(3, "支給停止", 11)))
         Assert.Single(sent, Function(f) f.EndsWith("_A-17.csv"))
         Using New MsgCatcher
@@ -260,7 +260,7 @@ Public Class RegistrationTests
     End Sub
 
     <Fact>
-    Public Sub J71_ResumptionIsRegisteredAndPrinted()
+    Public Sub ResumptionIsRegisteredAndPrinted()
         Dim sent = AtSchool(Sub() SchoolApplies(FromMonth(2, "支給再開", 12)))
         Assert.Single(sent, Function(f) f.EndsWith("_A-19.csv"))
         Using New MsgCatcher
@@ -281,12 +281,12 @@ Public Class RegistrationTests
     End Sub
 
     <Fact>
-    Public Sub J72_CancellationRestoresTheLedgerOfBeforeTheLoss()
+    Public Sub CancellationRestoresTheLedgerOfBeforeTheLoss()
         AtSchool(Sub() SchoolApplies(Loss(0, 9)))
         Using New MsgCatcher
             Registers(Of frmPRMD010001)().Close()
         End Using
-        ' the school takes in the A-12 (J40), then applies for the cancellation with its 消滅前情報
+        ' the school takes in the A-12, then applies for the cancellation with its 消滅前情報
         Dim sent = AtSchool(Sub()
                                 Using New MsgCatcher
                                     Dim j40 = Registers(Of frmSCMD030001)()
@@ -309,7 +309,7 @@ Public Class RegistrationTests
     End Sub
 
     <Fact>
-    Public Sub J73_NameAndFeeChangesAreRegistered()
+    Public Sub NameAndFeeChangesAreRegistered()
         Dim sent = AtSchool(Sub() SchoolApplies(
             Change(0, "変更届", Sub(d)
                                   d.dgvEdit1(3, 0).Value = "生徒　一郎"

@@ -1,4 +1,4 @@
-' J18 (ファイル出力 dialog frmCMFP010001) and J10 (様式出力 frmCMFO010001): the layouts of Data/Report filled from the
+' ファイル出力 dialog (frmCMFP010001) and 様式出力 (frmCMFO010001): the layouts of Data/Report filled from the
 ' school's database by the program's own report code, written to PDF/Excel and read back (pdftotext, NPOI).
 Imports System.Diagnostics
 Imports NPOI.HSSF.UserModel

@@ -1,4 +1,4 @@
-' J29-J41 (school build): certification result, income notification, income result, change notice and change
+' School build: certification result, income notification, income result, change notice and change
 ' application, each through its screen's own buttons on a school database laid as the school's earlier jobs leave it.
 Imports System.Text
 
@@ -65,7 +65,7 @@ Public Class SchoolResultTests
             TDFK & "','" & SYU & "','" & SCHOOL & "','" & COURSE & "','" & _nendo & "'," & serial & ",'" & syoriKbn & "',1,'1')")
     End Sub
 
-    ''' <summary>What the eligibility application (J22) leaves for a student: the 01 and 04 application rows of
+    ''' <summary>What the eligibility application leaves for a student: the 01 and 04 application rows of
     ''' application round <paramref name="round"/>, the ledger base row and the income row.</summary>
     Private Sub Applicant(id As String, name As String, round As Integer, serial As Integer, Optional credit As String = "0")
         Sql(_db, "INSERT INTO T_JKSDAITYO_BASE (CERTIFICATION_ID,REGISTER_ID,NAME,NAME_KANA,BIRTHDAY,SCHOOL_SYU,SCHOOL_ID,COURSE,CREDIT_FLAG,APPLY_DAY,START_DT,FEES,REDUCE_AMOUNT,ZANKIKAN,CERTIFICATE_STATUS) VALUES ('" &
@@ -95,8 +95,8 @@ Public Class SchoolResultTests
                            "2008/05/01", "東京都渋谷区", COURSE, _nendo & "/04/01", "30000", "0", "9900", "9900", "36", "", "1", "0", "0", "", "", "", "2", "")
     End Function
 
-    ''' <summary>Students certified through the school's own screens: the application round 1 (J22) answered by an A-5
-    ''' that certifies them all, imported and confirmed on 資格認定通知確認 (J29).</summary>
+    ''' <summary>Students certified through the school's own screens: the application round 1 answered by an A-5
+    ''' that certifies them all, imported and confirmed on 資格認定通知確認.</summary>
     Private Sub Certified(ParamArray names As String())
         Round(1, "01")
         Dim rows As New List(Of String) From {Header(1)}
@@ -128,7 +128,7 @@ Public Class SchoolResultTests
                String.Join(vbTab, "2", "1301010011", "国語", "10", _nendo & "/04/01", "12", ""), row("1301010012", "高橋花子", "99")})
     End Sub
 
-    ''' <summary>The income notification (J36) of the certified students, their incomes read from syunyu.csv; returns the A-15.</summary>
+    ''' <summary>The income notification of the certified students, their incomes read from syunyu.csv; returns the A-15.</summary>
     Private Function Notified(ParamArray incomes As Integer()) As String
         Certified(incomes.Select(Function(x, i) "生徒" & (i + 1)).ToArray())
         File.WriteAllLines(Path.Combine(clsDefine._strConfCsvInFolder, "00_生徒情報", "syunyu.csv"),
@@ -172,7 +172,7 @@ Public Class SchoolResultTests
             End Sub))
     End Sub
 
-    ''' <summary>The first of two certified students' 資格消滅 applied on 受給者情報変更申請 (J41); returns the A-10.</summary>
+    ''' <summary>The first of two certified students' 資格消滅 applied on 受給者情報変更申請; returns the A-10.</summary>
     Private Function Applied06() As String
         Certified("山田一郎", "鈴木花子")
         Using New MsgCatcher(DialogResult.Yes)
@@ -198,8 +198,8 @@ Public Class SchoolResultTests
         Return PutCsv("05_変更", "_A-12.csv", lines)
     End Function
 
-    ''' <summary>The first student's 資格消滅 applied (J41, A-10), answered by the prefecture (A-12), imported and confirmed
-    ''' on 受給者情報変更通知確認 (J40); returns that screen.</summary>
+    ''' <summary>The first student's 資格消滅 applied (A-10), answered by the prefecture (A-12), imported and confirmed
+    ''' on 受給者情報変更通知確認; returns that screen.</summary>
     Private Function Registered() As frmSCMD030001
         PutA12(Applied06())
         Dim frm As New frmSCMD030001
@@ -325,7 +325,7 @@ Public Class SchoolResultTests
             Assert.Equal("99", Value("SELECT SETVALUE FROM T_SHINSEIINFO WHERE CERTIFICATION_ID='1301010002' AND APPLY_KUBUN='04'"))
             Assert.Equal("0", Value("SELECT COUNT(*) FROM T_JKSDAITYO_BASE WHERE CERTIFICATION_ID='1301010003'"))
             Assert.Equal(2, frm.dgvRegister.Rows.Count)
-            ' J30: ファイル出力 after the decision stores nothing; after 表示 it offers to store 文書番号 and 通知日
+            ' ファイル出力 after the decision stores nothing; after 表示 it offers to store 文書番号 and 通知日
             frm.btnDisp.PerformClick()
             Dim files = Printed(Sub() frm.btnPrint.PerformClick())
             Assert.Equal("教第10号", Value("SELECT CBUNSYO_NO_OK FROM T_JKSDAITYO_BASE WHERE CERTIFICATION_ID='1301010001'"))
@@ -363,7 +363,7 @@ Public Class SchoolResultTests
             frm.Show()
             frm.btnSearch.PerformClick()
             Assert.Equal(2, frm.dgvRegister.Rows.Count)
-            ' J33: 詳細 of the first student: guardian 1 taxed 100,000 + 50,000, guardian 2 not counted, from July
+            ' 詳細 of the first student: guardian 1 taxed 100,000 + 50,000, guardian 2 not counted, from July
             Assert.True(WithDialog(Of frmSCRA050002)(Sub() ClickCell(frm, "dgvRegister", 1, 0),
                 Sub(d)
                     Type(d.dgvEdit3, 0, _nendo & "/07/01")
@@ -377,7 +377,7 @@ Public Class SchoolResultTests
                 End Sub))                                                   ' 反映 closes the dialog
             Assert.Equal("1.5倍加算", frm.dgvRegister(26, 0).Value)
             Assert.Equal("4950", frm.dgvRegister(13, 0).Value)           ' 加算額 recalculated from July
-            ' J34: CSV作成, the school fills in the second student, CSV取込 reads it back as syunyu.csv
+            ' CSV作成, the school fills in the second student, CSV取込 reads it back as syunyu.csv
             frm.btnCsvOut.PerformClick()
             Dim made = Directory.GetFiles(Path.Combine(clsDefine._strConfCsvOutFolder, "00_生徒情報"), "syunyu_*.csv").Single()
             Dim lines = File.ReadAllLines(made, Encoding.GetEncoding(932))
@@ -388,13 +388,13 @@ Public Class SchoolResultTests
             frm.btnCsvIn.PerformClick()
             Assert.Equal("所得制限", frm.dgvRegister(26, 1).Value)
             Assert.Equal("0", frm.dgvRegister(14, 1).Value)
-            ' J35: 一時保存, clear, 復元
+            ' 一時保存, clear, 復元
             frm.btnStore.PerformClick()
             frm.btnClear.PerformClick()
             Assert.Equal(0, frm.dgvRegister.Rows.Count)
             frm.btnRestore.PerformClick()
             Assert.Equal("所得制限", frm.dgvRegister(26, 1).Value)
-            ' J36: 確定 writes the notification and the A-15 file
+            ' 確定 writes the notification and the A-15 file
             frm.btnDecide.PerformClick()
             Assert.Equal("04", Value("SELECT SYORI_KBN FROM T_STATE_MANAGE WHERE SERIAL_NUMBER=2"))
             Assert.Equal("3", Value("SELECT KASAN_KBN FROM T_JKSDAITYO_SYUNYU WHERE CERTIFICATION_ID='1301010001' AND KIKAN_KBN='02'"))
@@ -406,7 +406,7 @@ Public Class SchoolResultTests
             Dim students = recs.Cast(Of clsCsvCommon.csvInSyunyuJoukyou)().Where(Function(r) r.strNinteiNo <> "").ToList()
             Assert.Equal({"3", "1"}, students.Select(Function(r) r.strKasanKubun))
             Assert.Equal("2", recs.Cast(Of clsCsvCommon.csvInSyunyuJoukyou)().First().strSinSeiKai)
-            ' J37
+            ' 印刷: the list of income notifications
             Dim list = Printed(Sub() frm.btnPrint.PerformClick()).Single(Function(f) f.StartsWith("帳票_収入状況届出者一覧"))
             Assert.Contains("山田一郎", PdfText(list))
         End Using
@@ -425,7 +425,7 @@ Public Class SchoolResultTests
             Assert.Equal("3", Value("SELECT STATUS FROM T_STATE_MANAGE WHERE SERIAL_NUMBER=2"))
             Assert.Equal("23", Value("SELECT CERTIFICATE_STATUS FROM T_JKSDAITYO_BASE WHERE CERTIFICATION_ID='1301010002'"))
             Assert.Equal("3", Value("SELECT STATUS FROM T_SHINSEIINFO WHERE CERTIFICATION_ID='1301010001' AND SCHOOL_SERIAL_NUMBER=2"))
-            ' J39: 表示, then ファイル出力 stores 文書番号 and 通知日 and prints the notices
+            ' 表示, then ファイル出力 stores 文書番号 and 通知日 and prints the notices
             frm.btnDisp.PerformClick()
             frm.txtCBunSyoNoOk.Text = "教第40号"
             frm.txtCBunSyoNoNg.Text = "教第41号"

@@ -1,4 +1,4 @@
-' J07, J08 (学校選択画面 of both builds), J11-J14 (masters), J15 (環境設定), J16/J17 (バックアップ, masked copy):
+' 学校選択画面 of both builds, the masters, 環境設定, バックアップ and the masked copy:
 ' each screen driven through its own buttons on a data folder with a small set of prefectures, founders and schools.
 Imports System.Text.RegularExpressions
 
@@ -74,7 +74,7 @@ Public Class SelectionMasterTests
         cmb.SelectedIndex = CType(cmb.Tag, ArrayList).IndexOf(code)
     End Sub
 
-    '---------------------------------------------------------------- J07 / J08
+    '---------------------------------------------------------------- 学校選択画面
     <Fact>
     Public Sub SelectingASchoolRegistersAndCopiesItsDatabaseOnceThenOpensTheSchoolMenu()
         Using New MsgCatcher
@@ -156,7 +156,7 @@ Public Class SelectionMasterTests
         End Using
     End Sub
 
-    '---------------------------------------------------------------- J11-J14
+    '---------------------------------------------------------------- masters
     <Fact>
     Public Sub PrefectureMasterSavesTheChosenRowAndRefusesTooLongText()
         Using msgs As New MsgCatcher
@@ -236,7 +236,7 @@ Public Class SelectionMasterTests
         End Using
     End Sub
 
-    '---------------------------------------------------------------- J15
+    '---------------------------------------------------------------- 環境設定
     <Fact>
     Public Sub EnvironmentSettingsAdoptTickedDistributedFoundersAndSchools()
         Sql("MASTER.db", "INSERT INTO M_SCL_SETTISYA (TDFK_ID,SETTISYA_KBN,SETTISYA_ID,SETTISYA_NAME,DELETE_FLG) VALUES ('013','3','0003','旧名称',1)")
@@ -268,7 +268,7 @@ Public Class SelectionMasterTests
                      Q("MASTER.db", "SELECT group_concat(SCHOOL_ID||':'||SCHOOL_NAME) FROM (SELECT * FROM M_SCHOOL WHERE SCHOOL_SYU='02' AND TDFK_ID='013' AND SCHOOL_ID<>'0002' ORDER BY SCHOOL_ID)"))
     End Sub
 
-    '---------------------------------------------------------------- J16 / J17
+    '---------------------------------------------------------------- バックアップ, masked copy
     <Fact>
     Public Sub BackupCopiesTickedDatabasesUnderTimeStampedNamesAndReportsMissingFiles()
         Sql("MASTER.db", "INSERT INTO M_DATABASE_INFO (TDFK_ID,SCHOOL_SYU,SCHOOL_ID,COURSE,DATABASE_NAME) VALUES " &
