@@ -105,12 +105,12 @@ namespace GrapeCity.Viewer.Common.ViewModel
         /// </summary>
         public HitTestInfo HitTest(double x, double y)
         {
-            foreach(var adoner in this._adorners)
+            foreach(var adorner in this._adorners)
             {
-                var hit = adoner.HitTest(x, y);
+                var hit = adorner.HitTest(x, y);
                 if (hit != AdornerHandleType.None)
                 {
-                    return new HitTestInfo { Item = adoner.HostItem, Handle = hit };
+                    return new HitTestInfo { Item = adorner.HostItem, Handle = hit };
                 }
             }
             foreach (var item in this._page.Items)

@@ -290,11 +290,11 @@ namespace GrapeCity.ActiveReports.Viewer.Win.Controls
         {
             var rc = new WinPrintDialog.RECT();
             WinPrintDialog.GetWindowRect(hWnd, ref rc);
-            var po1 = new WinPrintDialog.POINT {x = rc.left, y = rc.top};
-            WinPrintDialog.ScreenToClient(hParentWnd, ref po1);
-            var po3 = new WinPrintDialog.POINT {x = rc.right, y = rc.bottom};
-            WinPrintDialog.ScreenToClient(hParentWnd, ref po3);
-            return new System.Drawing.Rectangle(po1.x, po1.y, po3.x - po1.x, po3.y - po1.y);
+            var topLeft = new WinPrintDialog.POINT {x = rc.left, y = rc.top};
+            WinPrintDialog.ScreenToClient(hParentWnd, ref topLeft);
+            var bottomRight = new WinPrintDialog.POINT {x = rc.right, y = rc.bottom};
+            WinPrintDialog.ScreenToClient(hParentWnd, ref bottomRight);
+            return new System.Drawing.Rectangle(topLeft.x, topLeft.y, bottomRight.x - topLeft.x, bottomRight.y - topLeft.y);
         }
 
         private static string GetWindowText(IntPtr hWnd)
