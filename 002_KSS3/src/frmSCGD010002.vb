@@ -535,8 +535,8 @@ Public Class frmSCGD010002
 
             '入力結果をDataTableに反映
             Dim strCerIdInfo As String = dtSet.Tables("T_JKSDAITYO_BASE").Rows(intBaseIndex).Item("CERTIFICATION_ID").ToString
-            ' A new info row is created only when T_KOJINKOUFUINFO holds no rows at all.
-            If dtSet.Tables("T_KOJINKOUFUINFO").Rows.Count = 0 Then
+            ' A new info row is created only when T_KOJINKOUFUINFO holds no row for this student.
+            If dtSet.Tables("T_KOJINKOUFUINFO").Select("CERTIFICATION_ID='" & strCerIdInfo & "'").Length = 0 Then
                 '個人交付情報新規作成
                 initMakeInfo(strCerIdInfo)
             End If
@@ -562,8 +562,8 @@ Public Class frmSCGD010002
         Try
             'T_KOJINKOUFUテーブル
             dtSet.Tables("T_KOJINKOUFUINFO").Rows.Add()
-            ' Rows(0) is the row just added, because this runs only when the table was empty.
-            With dtSet.Tables("T_KOJINKOUFUINFO").Rows(0)
+            ' The last row is the row just added.
+            With dtSet.Tables("T_KOJINKOUFUINFO").Rows(dtSet.Tables("T_KOJINKOUFUINFO").Rows.Count - 1)
                 .Item("CERTIFICATION_ID") = strCerId
                 .Item("TARGET_YEAR") = clsDefine._intShoriNendo
                 .Item("APPLY_TIMES") = 1
