@@ -217,7 +217,7 @@ Public Class cls1stDataCommon
     ''' </summary>
     Private Shared Function setTdfkCsvData(ByVal strTblName As String) As Boolean
         Dim tucFlg As Boolean = True
-        Dim objReader As FileIO.TextFieldParser
+        Dim objReader As FileIO.TextFieldParser = Nothing
         Dim strLine As String = ""
         Dim strSelectSqm As String
         Dim sbm As StringBuilder
@@ -283,6 +283,7 @@ Public Class cls1stDataCommon
                 dbAcr.Rollback()
                 Throw ex
             Finally
+                If objReader IsNot Nothing Then objReader.Close()
                 dbAcr.Close()
             End Try
         End Using
@@ -295,7 +296,7 @@ Public Class cls1stDataCommon
     ''' </summary>
     Private Shared Function setSclSettisyaCsvData(ByVal strTblName As String) As Boolean
         Dim tucFlg As Boolean = True
-        Dim objReader As FileIO.TextFieldParser
+        Dim objReader As FileIO.TextFieldParser = Nothing
         Dim strLine As String = ""
         Dim strSelectSqm As String
         Dim sbm As StringBuilder
@@ -350,6 +351,7 @@ Public Class cls1stDataCommon
                 dbAcr.Rollback()
                 Throw ex
             Finally
+                If objReader IsNot Nothing Then objReader.Close()
                 dbAcr.Close()
             End Try
         End Using
@@ -362,7 +364,7 @@ Public Class cls1stDataCommon
     ''' </summary>
     Private Shared Function setSchoolCsvData(ByVal strTblName As String) As Boolean
         Dim tucFlg As Boolean = True
-        Dim objReader As FileIO.TextFieldParser
+        Dim objReader As FileIO.TextFieldParser = Nothing
         Dim strLine As String = ""
         Dim strSelectSqm As String
         Dim sbm As StringBuilder
@@ -418,6 +420,7 @@ Public Class cls1stDataCommon
                 dbAcr.Rollback()
                 Throw ex
             Finally
+                If objReader IsNot Nothing Then objReader.Close()
                 dbAcr.Close()
             End Try
         End Using
