@@ -56,10 +56,11 @@ Partial Public Class frmPRGD020001
                     'シリアル番号が取れた時
                     lngRet = 0
                     g_iCsvSchoolSerialNo = 0
+                    g_iSchoolSerialNo = 0
                     '変更申請回数（学校）
                     If Long.TryParse(alList(0).strSinSeiKai, lngRet) Then
-                        ' If strSinSeiKai does not parse, g_iSchoolSerialNo keeps the value it
-                        ' held before this call. A parsed value outside the Integer range makes
+                        ' If strSinSeiKai does not parse, g_iSchoolSerialNo stays at 0 and the
+                        ' serial checks below reject it. A parsed value outside the Integer range makes
                         ' CInt throw OverflowException, which the outer handler rethrows.
                         g_iSchoolSerialNo = CInt(lngRet)
                     End If
