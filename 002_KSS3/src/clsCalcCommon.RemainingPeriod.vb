@@ -412,9 +412,9 @@ Partial Public Class clsCalcCommon
                             '指定年月内ならチェック
                             If DateDiff(DateInterval.Month, dtFirstYm, funcYearMhNo2Date(intYear, intMonth)) >= 0 And DateDiff(DateInterval.Month, p_dtStartYm, funcYearMhNo2Date(intYear, intMonth)) < 0 Then
                                 intTeishiFlg = CInt(clsCommon.convNullToZero(drTeishi(0)("TEISHI_FLG_" + intMonth.ToString())))
-                                ' When a suspension row exists for a year, a state row for that
-                                ' year is required. drState(0) is read without a length check.
-                                strNo = CStr(drState(0)("JUKYU_STATE_" + intMonth.ToString()))
+                                ' When a suspension row exists for a year, a missing state row
+                                ' for that year or a null cell is treated as not in state 81.
+                                strNo = If(drState.Length > 0, CStr(clsCommon.convNullToZero(drState(0)("JUKYU_STATE_" + intMonth.ToString()))), "")
                                 ' The suspension flag is tested first, so a month that is both
                                 ' flagged and in state 81 is subtracted only once.
                                 If intTeishiFlg = 1 Then
