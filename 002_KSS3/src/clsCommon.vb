@@ -365,9 +365,9 @@ Public Class clsCommon
     ''' </summary>
     Public Shared Sub subGetSystemIniData()
 
+        Dim sr As StreamReader = Nothing
         Try
             Dim i As Integer
-            Dim sr As StreamReader
             Dim str, strSystemName, strSystemVersion, strSystemMode, _
                 strGroupStartYmMin, strGroupStartYmMax, strTeishiExtendMonth, strMsgDspCertificaionIdCnt As String
             Dim strCsvInputChk As String
@@ -476,6 +476,8 @@ Public Class clsCommon
 
         Catch ex As Exception
             Throw ex
+        Finally
+            If sr IsNot Nothing Then sr.Close()
         End Try
 
     End Sub
@@ -1487,8 +1489,9 @@ Public Class clsCommon
 
         ' Returns an Integer for numeric text and "" otherwise, so callers receive one of two
         ' types.
-        If Not IsNothing(argStrData) AndAlso IsNumeric(argStrData) Then
-            Return Integer.Parse(argStrData)
+        Dim intData As Integer
+        If Not IsNothing(argStrData) AndAlso Integer.TryParse(argStrData, System.Globalization.NumberStyles.Number, Nothing, intData) Then
+            Return intData
         End If
         Return ""
     End Function
@@ -2289,6 +2292,14 @@ Public Class clsCommon
                 End If
                 wkDR = Nothing
             Next
+
+            If wkAryGokei.Count = 0 Then
+                wkAryGokei.Add(arg1Money)
+                wkAryGokei.Add(arg1_2Money)
+                wkAryGokei.Add(arg2Money)
+                wkAryGokei.Add(arg2_2Money)
+                wkAryGokei.Add("")
+            End If
 
             '学期選択：両方、両方を選択した場合は、総額認定・総額交付・所得制限は無しとする。
             If arg1Kaku = "2" And arg2Kaku = "2" Then
