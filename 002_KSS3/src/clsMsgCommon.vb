@@ -344,12 +344,12 @@ Public Class clsMsgCommon
     ''' </summary>
     ''' <remarks></remarks>
     Public Shared Sub setMessageDataTable()
+        Dim sr As StreamReader = Nothing       ' ***** ストリームリーダー
         Try
 
             Dim dataMessageRow As DataRow
             Dim i As Integer            ' ***** カウント用
             Dim midasi As String
-            Dim sr As StreamReader       ' ***** ストリームリーダー
             Dim PathSt As String     ' ***** ファイルパス
             Dim MessageFileStr() As String
             Dim intMax As Integer
@@ -434,6 +434,8 @@ Public Class clsMsgCommon
         Catch ex As Exception
             Throw ex
 
+        Finally
+            If sr IsNot Nothing Then sr.Close()
         End Try
     End Sub
 
