@@ -107,7 +107,7 @@ Partial Public Class clsReportcommon
                 strSQL.AppendLine(") ")
                 strSQL.AppendLine("INNER JOIN MASTERDB.M_SCL_SETTISYA AS M_SCL_SETTISYA ")
                 ' The founder is matched within the school's prefecture as well as by KBN and ID.
-                ' The '04' branch matches on KBN and ID alone.
+                ' The '04' branch matches the same way.
                 strSQL.AppendLine("ON (M_SCHOOL.TDFK_ID=M_SCL_SETTISYA.TDFK_ID) ")
                 strSQL.AppendLine("AND (M_SCHOOL.SETTISYA_KBN=M_SCL_SETTISYA.SETTISYA_KBN) ")
                 strSQL.AppendLine("AND (M_SCHOOL.SETTISYA_ID=M_SCL_SETTISYA.SETTISYA_ID) ")
@@ -246,7 +246,8 @@ Partial Public Class clsReportcommon
                 strSQL.AppendLine("AND (T_JKSDAITYO_BASE.COURSE=M_SCHOOL.COURSE) ")
                 strSQL.AppendLine(") ")
                 strSQL.AppendLine("INNER JOIN MASTERDB.M_SCL_SETTISYA AS M_SCL_SETTISYA ")
-                strSQL.AppendLine("ON (M_SCHOOL.SETTISYA_KBN=M_SCL_SETTISYA.SETTISYA_KBN) ")
+                strSQL.AppendLine("ON (M_SCHOOL.TDFK_ID=M_SCL_SETTISYA.TDFK_ID) ")
+                strSQL.AppendLine("AND (M_SCHOOL.SETTISYA_KBN=M_SCL_SETTISYA.SETTISYA_KBN) ")
                 strSQL.AppendLine("AND (M_SCHOOL.SETTISYA_ID=M_SCL_SETTISYA.SETTISYA_ID) ")
                 strSQL.AppendLine(") ")
                 strSQL.AppendLine("INNER JOIN MASTERDB.M_TDFK AS M_TDFK ")
