@@ -251,7 +251,7 @@ Partial Public Class clsReportcommon
 
                 clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_DEBUG, "11-8", Nothing)
 
-                If dsReport.Tables("REPORT_TABLE").Rows.Count > 0 Then
+                If dsReport.Tables.Contains("REPORT_TABLE") AndAlso dsReport.Tables("REPORT_TABLE").Rows.Count > 0 Then
                     'リストに出力する
                     intRecordCnt = dsReport.Tables("REPORT_TABLE").Rows.Count
 
@@ -339,12 +339,15 @@ Partial Public Class clsReportcommon
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_DEBUG, "22-7", Nothing)
 
             Dim rdr As New XmlTextReader(strIniFile)
-            ' No external entities or DTDs are fetched while the layout XML is read.
-            rdr.XmlResolver = Nothing
-            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_DEBUG, "22-8", Nothing)
-            srReport.LoadLayout(rdr)
-            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_DEBUG, "22-9", Nothing)
-            rdr.Close()
+            Try
+                ' No external entities or DTDs are fetched while the layout XML is read.
+                rdr.XmlResolver = Nothing
+                clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_DEBUG, "22-8", Nothing)
+                srReport.LoadLayout(rdr)
+                clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_DEBUG, "22-9", Nothing)
+            Finally
+                rdr.Close()
+            End Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_DEBUG, "22-10", Nothing)
 
             '//SQL文取得
@@ -414,14 +417,14 @@ Partial Public Class clsReportcommon
                 End Try
             End Using
 
-            ' This needs REPORT_TABLE to exist, which holds only when strReportSQL was not empty.
-            intRecordCnt = dsReport.Tables("REPORT_TABLE").Rows.Count
+            ' REPORT_TABLE exists only when strReportSQL was not empty; otherwise the count is 0.
+            intRecordCnt = If(dsReport.Tables.Contains("REPORT_TABLE"), dsReport.Tables("REPORT_TABLE").Rows.Count, 0)
 
             'レポートにデータセットを設定する
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_DEBUG, "22-17", Nothing)
-            ' And, not AndAlso, is used, so both tables are looked up; HEADER_TABLE must exist
-            ' even when the body has no rows.
-            If dsReportHeader.Tables("HEADER_TABLE").Rows.Count > 0 And dsReport.Tables("REPORT_TABLE").Rows.Count > 0 Then
+            ' Both tables must exist; then And, not AndAlso, is used, so both row counts are
+            ' looked up.
+            If dsReportHeader.Tables.Contains("HEADER_TABLE") AndAlso dsReport.Tables.Contains("REPORT_TABLE") AndAlso (dsReportHeader.Tables("HEADER_TABLE").Rows.Count > 0 And dsReport.Tables("REPORT_TABLE").Rows.Count > 0) Then
 
                 'レポート作成（レポートヘッダー/SQL取得項目）
                 clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_DEBUG, "22-18", Nothing)
