@@ -74,7 +74,7 @@ Partial Public Class clsReportcommon
                     '' (作成仕様書 2013/12/25 Ver0.9 5/42 No-8)
 
                     '氏名が取得できない場合、[-]を設定する
-                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("NAME").ToString) Then
+                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("NAME")) Then
                         dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("NAME") = "-"
                     End If
 
@@ -174,7 +174,7 @@ Partial Public Class clsReportcommon
                         dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("PLAN_PAY_AMOUNT_CNV") = "-"
                     End If
 
-                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("INCOME_KIKAN").ToString) = True Then
+                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("INCOME_KIKAN")) = True Then
                         dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("INCOME_KIKAN") = "-"
                     End If
                 Next
@@ -233,7 +233,7 @@ Partial Public Class clsReportcommon
                 For intCounter = 0 To dsReport.Tables("REPORT_TABLE").Rows.Count - 1
                     ''(作成仕様書 2013/12/25　Ver.0.9 6/42 No-1)
                     '氏名が取得できない場合、[-]を設定する
-                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("NAME").ToString) Then
+                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("NAME")) Then
                         dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("NAME") = "-"
                     End If
 
@@ -259,7 +259,7 @@ Partial Public Class clsReportcommon
                     End If
 
                     '単位数が取得できない場合、[-]を設定する
-                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ALL_UNITS").ToString) = False Then
+                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ALL_UNITS")) = False Then
                         ' ALL_UNITS is appended as stored, without thousands separators, e.g. 1500
                         ' becomes '1500単位'.
                         dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ALL_UNITS_CNV") _
@@ -420,7 +420,7 @@ Partial Public Class clsReportcommon
                         dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("PLAN_PAY_AMOUNT_CNV") = "-"
                     End If
 
-                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("INCOME_KIKAN").ToString) = True Then
+                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("INCOME_KIKAN")) = True Then
                         dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("INCOME_KIKAN") = "-"
                     End If
 
@@ -432,12 +432,14 @@ Partial Public Class clsReportcommon
                     strchkID = dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("CERTIFICATION_ID").ToString
 
                     '重複する保険者番号の件数を取得
-                    intCount = CInt(dsReport.Tables("REPORT_TABLE").Select("CERTIFICATION_ID = '" & strchkID & "'").Count)
-                    ' Select counts rows with this CERTIFICATION_ID across the whole table, and
-                    ' the inner loop then treats the rows straight after the current one as those
-                    ' matches. The incoming table must therefore keep all rows of one ID next to
-                    ' each other. Example: rows 4, 5 and 6 share an ID; at row 4 the count is 3
-                    ' and rows 5 and 6 are handled as repeats.
+                    intCount = 1
+                    Do While intCounter + intCount < dsReport.Tables("REPORT_TABLE").Rows.Count AndAlso dsReport.Tables("REPORT_TABLE").Rows(intCounter + intCount).Item("CERTIFICATION_ID").ToString = strchkID
+                        intCount = intCount + 1
+                    Loop
+                    ' Only this row and the rows straight after it with the same CERTIFICATION_ID
+                    ' are counted, and the inner loop handles those as repeats. Example: rows 4, 5
+                    ' and 6 share an ID; at row 4 the count is 3 and rows 5 and 6 are handled as
+                    ' repeats.
                     If intCount >= 2 Then
                         ' (作成仕様書 2013/12/25 Ver0.9 6/42 No-6)
                         For intCounter2 As Integer = intCounter + 1 To (intCounter + intCount - 1)
@@ -581,7 +583,7 @@ Partial Public Class clsReportcommon
                 'レコード数分の編集を行う
                 For intCounter = 0 To dsReport.Tables("REPORT_TABLE").Rows.Count - 1
                     '氏名が取得できない場合[-]を設定する
-                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("NAME").ToString) Then
+                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("NAME")) Then
                         dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("NAME") = "-"
                     End If
 
@@ -603,13 +605,13 @@ Partial Public Class clsReportcommon
                             dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ZANKIKAN_CNV") _
                              = dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ZANKIKAN").ToString & "月"
                         Else
-                            dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ZANKIKAN") = "-"
+                            dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ZANKIKAN_CNV") = "-"
                         End If
                     End If
                     ' (作成仕様書 2013/12/25 Ver0.9 6/42 No-4)
 
                     '申請区分が取得できない場合、[-]を設定する
-                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("CODE_NAME").ToString) = True Then
+                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("CODE_NAME")) = True Then
                         dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("CODE_NAME") = "-"
                     End If
 
@@ -657,7 +659,7 @@ Partial Public Class clsReportcommon
                         dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("PLAN_PAY_AMOUNT_CNV") = "-"
                     End If
 
-                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("INCOME_KIKAN").ToString) = True Then
+                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("INCOME_KIKAN")) = True Then
                         dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("INCOME_KIKAN") = "-"
                     End If
                 Next
@@ -692,7 +694,7 @@ Partial Public Class clsReportcommon
                 For intCounter = 0 To dsReport.Tables("REPORT_TABLE").Rows.Count - 1
                     '' (作成仕様書　2013/12/25 Ver0.9 7/42 No-1)
                     '氏名が取得できないとき、[-]を設定
-                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("NAME").ToString) Then
+                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("NAME")) Then
                         dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("NAME") = "-"
                     End If
 
@@ -714,7 +716,7 @@ Partial Public Class clsReportcommon
                             dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ZANKIKAN_CNV") _
                                 = dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ZANKIKAN").ToString & "月"
                         Else
-                            dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ZANKIKAN") = "-"
+                            dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ZANKIKAN_CNV") = "-"
 
                         End If
 
@@ -722,11 +724,11 @@ Partial Public Class clsReportcommon
 
                     '' (作成仕様書　2013/12/25 Ver0.9 7/42 No-2)
                     '単位数が取得できない場合、[-]を設定する
-                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ALL_UNITS").ToString) = False Then
+                    If IsDBNull(dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ALL_UNITS")) = False Then
                         dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ALL_UNITS_CNV") _
                             = dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ALL_UNITS").ToString & "単位"
                     Else
-                        dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ALL_UNITS") = "-"
+                        dsReport.Tables("REPORT_TABLE").Rows(intCounter).Item("ALL_UNITS_CNV") = "-"
                     End If
 
                     '加算区分が取得できない場合、[-]を設定する
