@@ -146,7 +146,9 @@ Partial Public Class clsReportcommon
                     End If
                     ' LoadLayout replaces the sections and controls of rpt1, so the counts are
                     ' written only after loading.
-                    rpt1.LoadLayout(New System.Xml.XmlTextReader(reportfilecontent))
+                    Using reader As New System.Xml.XmlTextReader(reportfilecontent)
+                        rpt1.LoadLayout(reader)
+                    End Using
                     ' A null count becomes an empty string, so the box shows only "名". The
                     ' field order is not the box order: TextBox5 takes sum2 and TextBox10
                     ' takes sum1.
@@ -165,7 +167,9 @@ Partial Public Class clsReportcommon
                     Else
                         reportfilecontent = IO.Path.Combine(dir, "KyotsuYoshiki05-2.rpx")
                     End If
-                    rpt1.LoadLayout(New System.Xml.XmlTextReader(reportfilecontent))
+                    Using reader As New System.Xml.XmlTextReader(reportfilecontent)
+                        rpt1.LoadLayout(reader)
+                    End Using
                     CType(rpt1.Sections("Detail").Controls("TextBox5"), GrapeCity.ActiveReports.SectionReportModel.TextBox).Text = dsReportDetail.Tables("SYUKEI_TABLE").Rows(0).Item("sum2").ToString() & "名"
                     CType(rpt1.Sections("Detail").Controls("TextBox7"), GrapeCity.ActiveReports.SectionReportModel.TextBox).Text = dsReportDetail.Tables("SYUKEI_TABLE").Rows(0).Item("sum3").ToString() & "名"
                     CType(rpt1.Sections("Detail").Controls("TextBox8"), GrapeCity.ActiveReports.SectionReportModel.TextBox).Text = dsReportDetail.Tables("SYUKEI_TABLE").Rows(0).Item("sum4").ToString() & "名"
@@ -183,7 +187,9 @@ Partial Public Class clsReportcommon
                     Else
                         reportfilecontent = IO.Path.Combine(dir, "KyotsuYoshiki15-2.rpx")
                     End If
-                    rpt1.LoadLayout(New System.Xml.XmlTextReader(reportfilecontent))
+                    Using reader As New System.Xml.XmlTextReader(reportfilecontent)
+                        rpt1.LoadLayout(reader)
+                    End Using
                     CType(rpt1.Sections("Detail").Controls("TextBox5"), GrapeCity.ActiveReports.SectionReportModel.TextBox).Text = dsReportDetail.Tables("SYUKEI_TABLE").Rows(0).Item("sum2").ToString() & "名"
                     CType(rpt1.Sections("Detail").Controls("TextBox7"), GrapeCity.ActiveReports.SectionReportModel.TextBox).Text = dsReportDetail.Tables("SYUKEI_TABLE").Rows(0).Item("sum3").ToString() & "名"
                     CType(rpt1.Sections("Detail").Controls("TextBox8"), GrapeCity.ActiveReports.SectionReportModel.TextBox).Text = dsReportDetail.Tables("SYUKEI_TABLE").Rows(0).Item("sum4").ToString() & "名"
@@ -196,7 +202,9 @@ Partial Public Class clsReportcommon
                     ' Report 170 loads the 16-1 template and fills the same seven boxes as 161
                     ' and 162.
                     reportfilecontent = IO.Path.Combine(dir, "KyotsuYoshiki16-1.rpx")
-                    rpt1.LoadLayout(New System.Xml.XmlTextReader(reportfilecontent))
+                    Using reader As New System.Xml.XmlTextReader(reportfilecontent)
+                        rpt1.LoadLayout(reader)
+                    End Using
                     CType(rpt1.Sections("Detail").Controls("TextBox5"), GrapeCity.ActiveReports.SectionReportModel.TextBox).Text = dsReportDetail.Tables("SYUKEI_TABLE").Rows(0).Item("sum2").ToString() & "名"
                     CType(rpt1.Sections("Detail").Controls("TextBox7"), GrapeCity.ActiveReports.SectionReportModel.TextBox).Text = dsReportDetail.Tables("SYUKEI_TABLE").Rows(0).Item("sum3").ToString() & "名"
                     CType(rpt1.Sections("Detail").Controls("TextBox8"), GrapeCity.ActiveReports.SectionReportModel.TextBox).Text = dsReportDetail.Tables("SYUKEI_TABLE").Rows(0).Item("sum4").ToString() & "名"
