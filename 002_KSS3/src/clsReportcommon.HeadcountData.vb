@@ -366,9 +366,10 @@ Partial Public Class clsReportcommon
                 End If
 
             Catch ex As Exception
-                ' Any error here is neither logged nor rethrown, and Detach is skipped. The caller
+                ' Any error here is logged but not rethrown, and Detach is skipped. The caller
                 ' then gets a DataSet without SYUKEI_TABLE, so it should check that the table
                 ' exists.
+                clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[clsReportCommon] getNinzuSyukei(Exception)：" & ex.ToString, Nothing)
                 cDB.Close()
             End Try
 
