@@ -54,6 +54,7 @@ Partial Public Class clsReportcommon
                     End If
                 Catch ex As Exception
                     cbc.Close()
+                    Throw
                 End Try
 
             End Using
@@ -61,6 +62,9 @@ Partial Public Class clsReportcommon
             ' The row count is set as the return value before the early exit, so callers get 0
             ' when there is nothing to print. In that case makeTable runs nothing and no handlers
             ' are attached.
+            If Not dsReport.Tables.Contains("REPORT_TABLE") Then
+                Exit Function
+            End If
             getPageReport = dsReport.Tables("REPORT_TABLE").Rows.Count
 
             If dsReport.Tables("REPORT_TABLE").Rows.Count = 0 Then
@@ -110,9 +114,9 @@ Partial Public Class clsReportcommon
             srReport = New SectionReport()
 
             'レポートの雛形(rdlx)のデータを貼り付け
-            Dim xmlReader As System.Xml.XmlTextReader = New System.Xml.XmlTextReader(fPath)
-            srReport.LoadLayout(xmlReader)
-            xmlReader.Close()
+            Using xmlReader As System.Xml.XmlTextReader = New System.Xml.XmlTextReader(fPath)
+                srReport.LoadLayout(xmlReader)
+            End Using
             'レポートのヘッダー(所属課・機関・校名・・・) 取得SQL文生成
             strSqlheader = ""
             strSqlheader = getPrintSQL_Header(strREPORT_ID, "", "")
@@ -147,10 +151,14 @@ Partial Public Class clsReportcommon
                     End If
                 Catch ex As Exception
                     cbc.Close()
+                    Throw
                 End Try
 
             End Using
 
+            If Not dsReportHeader.Tables.Contains("HEADER_TABLE") Then
+                Exit Function
+            End If
             If (dsReportHeader.Tables("HEADER_TABLE").Rows.Count) <> 0 Then
                 'レポートのヘッダー部分を設定
                 createHeader(strREPORT_ID, dsReportHeader)
@@ -245,7 +253,7 @@ Partial Public Class clsReportcommon
             'iniファイルを開く
             Dim iLineNumber As Integer = 0
             ' Label files are read as Shift-JIS. Other encodings will garble the text.
-            Dim sReader As StreamReader = New StreamReader(strIniFilePath, System.Text.Encoding.GetEncoding("Shift-JIS"))
+            Using sReader As StreamReader = New StreamReader(strIniFilePath, System.Text.Encoding.GetEncoding("Shift-JIS"))
             Dim wLine As String = Nothing
             Dim strKeyword As String = Nothing
             Dim strValue As String = Nothing
@@ -270,6 +278,7 @@ Partial Public Class clsReportcommon
                 iLineNumber = iLineNumber + 1
             Loop
             sReader.Close()
+            End Using
 
         Catch ex As Exception
             Throw ex
