@@ -213,8 +213,8 @@ Public Class clsRpt120
                                     , rowRpt("NAME").ToString _
                                     , rowRpt("SETTISYA_NAME").ToString _
                                     , rowRpt("DAIHYO_YAKU").ToString & "　　" & rowRpt("DAIHYO_NAME").ToString _
-                                    , rowRpt("SETTISYA_NAME").ToString _
-                                    , rowRpt("DAIHYO_YAKU").ToString & "　　" & rowRpt("DAIHYO_NAME").ToString _
+                                    , rowRpt("DAIHYO_YAKU").ToString _
+                                    , rowRpt("DAIHYO_NAME").ToString _
                                     , rowRpt("CERTIFICATION_ID").ToString _
                                     , rowRpt("CODE_NAME").ToString.Substring(1) _
                                     , rowRpt("TDFK_NAME").ToString _
@@ -325,7 +325,8 @@ Public Class clsRpt120
 
             SQL.AppendLine("INNER JOIN ")
             SQL.AppendLine("MASTERDB.M_SCL_SETTISYA AS M_SCL_SETTISYA ")
-            SQL.AppendLine("ON (M_SCHOOL.SETTISYA_KBN = M_SCL_SETTISYA.SETTISYA_KBN) ")
+            SQL.AppendLine("ON (M_SCHOOL.TDFK_ID = M_SCL_SETTISYA.TDFK_ID) ")
+            SQL.AppendLine("AND (M_SCHOOL.SETTISYA_KBN = M_SCL_SETTISYA.SETTISYA_KBN) ")
             SQL.AppendLine("AND (M_SCHOOL.SETTISYA_ID = M_SCL_SETTISYA.SETTISYA_ID)) ")
 
             SQL.AppendLine("INNER JOIN ")
