@@ -156,8 +156,8 @@ Public Class clsRpt130
                                    rowelm("NAME").ToString,                     '（  設置者  ）
                                    rowelm("SETTISYA_NAME").ToString,            '設  置  者
                                    rowelm("DAIHYO_YAKU").ToString & "　　" & rowelm("DAIHYO_NAME").ToString, '（  代  表  役  ）　　（  代  表  者  ）　　様　　殿
-                                   rowelm("SETTISYA_NAME").ToString,            '代　表　役
-                                   rowelm("DAIHYO_YAKU").ToString & "　　" & rowelm("DAIHYO_NAME").ToString, '代　表　者
+                                   rowelm("DAIHYO_YAKU").ToString,              '代　表　役
+                                   rowelm("DAIHYO_NAME").ToString,              '代　表　者
                                    rowelm("CERTIFICATION_ID").ToString,         '第                    号
                                    rowelm("CODE_NAME").ToString.Substring(1),   '（  認可コード名 ）
                                    rowelm("TDFK_NAME").ToString,                '道府県立の専修学校の高等課程について、関係法令に則りこれを認可されるよう申請します。
@@ -242,7 +242,8 @@ Public Class clsRpt130
             sql.AppendLine("AND (T_JKSDAITYO_BASE.COURSE = M_SCHOOL.COURSE)) ")
             sql.AppendLine("INNER JOIN ")
             sql.AppendLine("MASTERDB.M_SCL_SETTISYA AS M_SCL_SETTISYA ")
-            sql.AppendLine("ON (M_SCHOOL.SETTISYA_KBN = M_SCL_SETTISYA.SETTISYA_KBN) ")
+            sql.AppendLine("ON (M_SCHOOL.TDFK_ID = M_SCL_SETTISYA.TDFK_ID) ")
+            sql.AppendLine("AND (M_SCHOOL.SETTISYA_KBN = M_SCL_SETTISYA.SETTISYA_KBN) ")
             sql.AppendLine("AND (M_SCHOOL.SETTISYA_ID = M_SCL_SETTISYA.SETTISYA_ID)) ")
             sql.AppendLine("INNER JOIN ")
             sql.AppendLine("MASTERDB.M_TDFK AS M_TDFK ON M_SCHOOL.TDFK_ID = M_TDFK.TDFK_ID) ")
