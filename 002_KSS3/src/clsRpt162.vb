@@ -183,13 +183,15 @@ Public Class clsRpt162
             strCertId = Nothing
             For intIndex = 0 To dsReport.Tables("REPORT_TABLE").Rows.Count - 1
                 strCertId = dsReport.Tables("REPORT_TABLE").Rows(intIndex)("CERTIFICATION_ID").ToString()
-                ' Select counts matches across the whole table. Quotes are doubled because the ID
-                ' is placed inside a quoted filter literal.
-                intRow = dsReport.Tables("REPORT_TABLE").Select("CERTIFICATION_ID = '" & escapeSqlValue(strCertId) & "'").Count()
+                ' Counts this row and the rows directly after it that carry the same ID.
+                intRow = 1
+                Do While intIndex + intRow < dsReport.Tables("REPORT_TABLE").Rows.Count AndAlso dsReport.Tables("REPORT_TABLE").Rows(intIndex + intRow)("CERTIFICATION_ID").ToString() = strCertId
+                    intRow += 1
+                Loop
                 If intRow >= 2 Then
-                    ' This range assumes rows with the same ID are adjacent, which the ORDER BY in
-                    ' getPrintSQL provides. Example: one ID at rows 3, 4 and 5 gives a count of 3,
-                    ' so rows 4 and 5 are dashed.
+                    ' This range covers only the adjacent rows with the same ID, which the ORDER BY
+                    ' in getPrintSQL groups together. Example: one ID at rows 3, 4 and 5 gives a
+                    ' count of 3, so rows 4 and 5 are dashed.
                     For intDup = intIndex + 1 To intIndex + intRow - 1
                         dsReport.Tables(C_REPORT_TABLE).Rows(intDup)("CERTIFICATION_ID") = "-"
                         dsReport.Tables(C_REPORT_TABLE).Rows(intDup)("NAME") = "-"
