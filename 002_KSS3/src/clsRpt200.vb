@@ -143,8 +143,8 @@ Public Class clsRpt200
                                   drReport.Item("NAME").ToString, _
                                   drReport.Item("SETTISYA_NAME").ToString, _
                                   drReport.Item("DAIHYO_YAKU").ToString + ChrW(12288) + ChrW(12288) + drReport.Item("DAIHYO_NAME").ToString, _
-                                  drReport.Item("SETTISYA_NAME").ToString, _
-                                  drReport.Item("DAIHYO_YAKU").ToString + ChrW(12288) + ChrW(12288) + drReport.Item("DAIHYO_NAME").ToString, _
+                                  drReport.Item("DAIHYO_YAKU").ToString, _
+                                  drReport.Item("DAIHYO_NAME").ToString, _
                                   drReport.Item("CERTIFICATION_ID").ToString, _
                                   drReport.Item("CODE_NAME").ToString.Substring(1), _
                                   drReport.Item("TDFK_NAME").ToString, _
@@ -230,7 +230,8 @@ Public Class clsRpt200
             sql.AppendLine("AND (T_JKSDAITYO_BASE.SCHOOL_ID = M_SCHOOL.SCHOOL_ID)) ")
             sql.AppendLine("INNER JOIN ")
             sql.AppendLine("MASTERDB.M_SCL_SETTISYA AS M_SCL_SETTISYA ")
-            sql.AppendLine("ON (M_SCHOOL.SETTISYA_KBN = M_SCL_SETTISYA.SETTISYA_KBN) ")
+            sql.AppendLine("ON (M_SCHOOL.TDFK_ID = M_SCL_SETTISYA.TDFK_ID) ")
+            sql.AppendLine("AND (M_SCHOOL.SETTISYA_KBN = M_SCL_SETTISYA.SETTISYA_KBN) ")
             sql.AppendLine("AND (M_SCHOOL.SETTISYA_ID = M_SCL_SETTISYA.SETTISYA_ID)) ")
 
             sql.AppendLine("INNER JOIN ")
