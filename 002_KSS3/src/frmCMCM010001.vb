@@ -56,7 +56,8 @@ Public Class frmCMCM010001
             ' Show is modeless, so the handler returns at once and the menu stays usable.
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnJyukyuuSikakuSinsei_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' Runs whether or not the screen opened, so the cursor returns to the default either
             ' way.
@@ -75,7 +76,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnJyukyuuSikakuSinseiTannisei_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnJyukyuuSikakuSinseiTannisei_Click：終了", Nothing)
@@ -95,7 +97,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnShuunyuuJyoukyouMouside_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnShuunyuuJyoukyouMouside_Click：終了", Nothing)
@@ -111,7 +114,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnKouhuSinsei_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnKouhuSinsei_Click：終了", Nothing)
@@ -126,7 +130,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnHenkouKouhuSinsei_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnHenkouKouhuSinsei_Click：終了", Nothing)
@@ -141,7 +146,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnJyukyuushaJouhouHenkouSinsei_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnJyukyuushaJouhouHenkouSinsei_Click：終了", Nothing)
@@ -157,7 +163,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnJissekiHoukoku_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnJissekiHoukoku_Click：終了", Nothing)
@@ -174,7 +181,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnSikakuNinteiTuutiKakunin_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnSikakuNinteiTuutiKakunin_Click：終了", Nothing)
@@ -191,7 +199,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnSikakuNinteiTuutiKakuninTannisei_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnSikakuNinteiTuutiKakuninTannisei_Click：終了", Nothing)
@@ -208,7 +217,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnShuunyuuJyoukyouSinnsaKekkaKakunin_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnShuunyuuJyoukyouSinnsaKekkaKakunin_Click：終了", Nothing)
@@ -225,7 +235,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnKouhuKetteiTuutiKakunin_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnKouhuKetteiTuutiKakunin_Click：終了", Nothing)
@@ -242,7 +253,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnHennkouKouhuKetteiTuutiKakunin_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnHennkouKouhuKetteiTuutiKakunin_Click：終了", Nothing)
@@ -259,7 +271,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnJyukyuushaJyouhouHenkouSinseiTannisei_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnJyukyuushaJyouhouHenkouSinseiTannisei_Click：終了", Nothing)
@@ -276,7 +289,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnSikyuuJissekiKakuteiTuutiKakunin_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnSikyuuJissekiKakuteiTuutiKakunin_Click：終了", Nothing)
@@ -293,7 +307,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnJyukyuushaJyouhouHenkouTuutiKakunin_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnJyukyuushaJyouhouHenkouTuutiKakunin_Click：終了", Nothing)
@@ -310,7 +325,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnShikyuuJissekiShoukai_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnShikyuuJissekiShoukai_Click：終了", Nothing)
@@ -327,7 +343,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnJyukyuushaJouhouKensaku_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnJyukyuushaJouhouKensaku_Click：終了", Nothing)
@@ -344,7 +361,8 @@ Public Class frmCMCM010001
             frmObj.MdiParent = Me.MdiParent
             frmObj.Show()
         Catch ex As Exception
-
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnSinseiSinsaJyokyoKakunin_Click：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnSinseiSinsaJyokyoKakunin_Click：終了", Nothing)
@@ -381,6 +399,8 @@ Public Class frmCMCM010001
 
 
         Catch ex As Exception
+            clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]subInit：" & ex.ToString(), Nothing)
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]subInit：終了", Nothing)
         End Try
