@@ -55,7 +55,7 @@ Public Class frmCMCM020001
             frmPRRA010001.Show()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -75,7 +75,7 @@ Public Class frmCMCM020001
             frmPRRA020001.Show()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -95,7 +95,7 @@ Public Class frmCMCM020001
             frmPRPD010001.Show()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -116,7 +116,7 @@ Public Class frmCMCM020001
             frmPRGD010001.Show()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -136,7 +136,7 @@ Public Class frmCMCM020001
             frmPRGD020001.Show()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -156,7 +156,7 @@ Public Class frmCMCM020001
             frmPRMD040001.Show()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -175,7 +175,7 @@ Public Class frmCMCM020001
             frmPRMD010001.MdiParent = Me.MdiParent
             frmPRMD010001.Show()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -194,7 +194,7 @@ Public Class frmCMCM020001
             frmPRMD050001.MdiParent = Me.MdiParent
             frmPRMD050001.Show()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -210,7 +210,7 @@ Public Class frmCMCM020001
             frmPRMD020001.MdiParent = Me.MdiParent
             frmPRMD020001.Show()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -226,7 +226,7 @@ Public Class frmCMCM020001
             frmPRMD030001.MdiParent = Me.MdiParent
             frmPRMD030001.Show()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -242,7 +242,7 @@ Public Class frmCMCM020001
             frmPRPR010001.MdiParent = Me.MdiParent
             frmPRPR010001.Show()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -259,7 +259,7 @@ Public Class frmCMCM020001
             frmPRSS010001.MdiParent = Me.MdiParent
             frmPRSS010001.Show()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -275,7 +275,7 @@ Public Class frmCMCM020001
             frmPRSS040001.MdiParent = Me.MdiParent
             frmPRSS040001.Show()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -292,7 +292,7 @@ Public Class frmCMCM020001
             frmPRSS020001.MdiParent = Me.MdiParent
             frmPRSS020001.Show()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -308,7 +308,7 @@ Public Class frmCMCM020001
             frmPRSS060001.MdiParent = Me.MdiParent
             frmPRSS060001.Show()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -324,7 +324,7 @@ Public Class frmCMCM020001
             frmPRSS080001.MdiParent = Me.MdiParent
             frmPRSS080001.Show()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             '共通：マウスカーソルの制御（標準カーソル）
             Cursor.Current = Cursors.Default
@@ -359,7 +359,7 @@ Public Class frmCMCM020001
             lblShoriNenndo.Text = "処理対象年度：" + clsDefine._strShoriNendo
             lblSchoolName.Text = "学校名称：" + clsDefine._strSchoolName
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, FRM_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' In Finally, so the end trace line is written even when initialisation fails.
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" + FRM_ID + "][" + FRM_NAME + "]" + "subInit：終了", Nothing)
