@@ -323,7 +323,7 @@ Public Class frmCMFO010001
                 Call objDB.Fill(CreateSQL_settiSearch(), dstSetti, strTableName)
 
                 Dim i As Integer
-                ' Errors in this method are caught and not reported. On failure the combo stays
+                ' Errors in this method are caught and reported. On failure the combo stays
                 ' cleared or partly filled.
                 cmbSettiShamei.Items.Clear()
                 '取得したデータを画面に表示
@@ -335,6 +335,7 @@ Public Class frmCMFO010001
                 objDB.Close()
 
             Catch ex As Exception
+                Call subException(Me, ex)
             Finally
                 WriteLog(enmLogType.LOG_TRACE, FRM_ID & "[" & FRM_NAME & "]settiSearch：終了")
             End Try
@@ -372,6 +373,7 @@ Public Class frmCMFO010001
                 objDB.Close()
 
             Catch ex As Exception
+                Call subException(Me, ex)
             Finally
                 WriteLog(enmLogType.LOG_TRACE, FRM_ID & "[" & FRM_NAME & "]schoolkSearch：終了")
             End Try
