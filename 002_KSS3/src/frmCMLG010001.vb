@@ -336,6 +336,7 @@ Public Class frmCMLG010001
                     End If
                 Catch ex As Exception
                     clsDa.Close()
+                    Throw
                 End Try
 
             End Using
@@ -390,6 +391,7 @@ Public Class frmCMLG010001
                     End If
                 Catch ex As Exception
                     clsDa.Close()
+                    Throw
                 End Try
 
             End Using 'clsDa
