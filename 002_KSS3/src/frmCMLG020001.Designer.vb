@@ -35,6 +35,7 @@ Partial Class frmCMLG020001
         '
         Me.TextBox2.Location = New System.Drawing.Point(482, 342)
         Me.TextBox2.Name = "TextBox2"
+        Me.TextBox2.UseSystemPasswordChar = True
         Me.TextBox2.Size = New System.Drawing.Size(191, 19)
         Me.TextBox2.TabIndex = 13
         '
