@@ -5,11 +5,11 @@ Public Class frmCMLG020001
             Dim f As New frmCMSR020001
             f.MdiParent = Me.MdiParent
             f.Show()
+            Me.Close()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         Finally
             Cursor.Current = Cursors.Default
-            Me.Close()
         End Try
 
     End Sub
