@@ -137,10 +137,11 @@ Public Class frmCMMM010001
 
                     End If
                 Catch ex As Exception
-                    ' Any failure in open, execute or commit ends here and is rolled back with no
-                    ' message shown. Because the grid writes come after Commit, the grid keeps its
+                    ' Any failure in open, execute or commit ends here, is rolled back and is
+                    ' reported through subException. Because the grid writes come after Commit, the grid keeps its
                     ' old values.
                     conn.Rollback()
+                    subException(Me, ex)
                 Finally
                     conn.Close()
                     clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnUpdate_Click：終了", Nothing)
