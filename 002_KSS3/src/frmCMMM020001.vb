@@ -310,6 +310,7 @@ Public Class frmCMMM020001
             Catch ex As Exception
                 'ロールバック
                 objDB.Rollback()
+                Call subException(Me, ex)
             Finally
                 objDB.Close()
                 Call writeLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]" & "btnUpdate_Click：終了", Nothing)
@@ -399,6 +400,7 @@ Public Class frmCMMM020001
             Catch ex As Exception
                 ' ロールバック
                 objDB.Rollback()
+                Call subException(Me, ex)
             Finally
                 objDB.Close()
                 Call writeLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]" & "btnDelete_Click：終了", Nothing)
@@ -600,7 +602,7 @@ Public Class frmCMMM020001
                 objDB.Close()
 
             Catch ex As Exception
-
+                Throw ex
             Finally
                 Call writeLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]" & "settiSearch：終了", Nothing)
             End Try
@@ -627,6 +629,7 @@ Public Class frmCMMM020001
 
                 ' Matching is on the display text (the SYUBETU join result in cell 5) against the
                 ' combo item text.
+                cmbSchoolSyu.SelectedIndex = -1
                 For i = 0 To cmbSchoolSyu.Items.Count - 1
                     If cmbSchoolSyu.Items(i).ToString() = dgvMain.Rows(lngRowIdx).Cells(5).Value Then
                         cmbSchoolSyu.SelectedIndex = i
@@ -634,6 +637,7 @@ Public Class frmCMMM020001
                     End If
                 Next
 
+                cmbCourse.SelectedIndex = -1
                 For j = 0 To cmbCourse.Items.Count - 1
                     If cmbCourse.Items(j).ToString() = dgvMain.Rows(lngRowIdx).Cells(11).Value Then
                         cmbCourse.SelectedIndex = j
