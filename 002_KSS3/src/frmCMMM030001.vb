@@ -181,9 +181,10 @@ Public Class frmCMMM030001
                     dgvMain.Rows(lngRowIdx).Cells(5).Value = txtDaihyoName.Text
                 End If
             Catch ex As Exception
-                ' Any exception from Open through Commit ends here. The only handling is the
-                ' rollback; no message is shown.
+                ' Any exception from Open through Commit ends here. The update is rolled back
+                ' and the error is shown.
                 local_dbcomm.Rollback()
+                clsCommon.subException(Me, ex)
             Finally
                 local_dbcomm.Close()
                 clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMMM030001][設置者マスタ]btnUpdate_Click：終了", Nothing)
@@ -254,6 +255,7 @@ Public Class frmCMMM030001
 
             Catch ex As Exception
                 local_dbcomm.Rollback()
+                clsCommon.subException(Me, ex)
             Finally
                 local_dbcomm.Close()
                 clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMMM030001][設置者マスタ]btnClose_Click：終了", Nothing)
@@ -285,7 +287,10 @@ Public Class frmCMMM030001
                 lstKubun.SelectedIndex = -1
                 ' This is a first guess that treats the code value as a 1-based list position. The
                 ' loop below overrides it when an exact code match is found.
-                lstKubun.SelectedIndex = CInt(dgvMain.Rows(lngRowIdx).Cells(1).Value) - 1
+                Dim intGuess As Integer
+                If Integer.TryParse(Convert.ToString(dgvMain.Rows(lngRowIdx).Cells(1).Value), intGuess) AndAlso intGuess >= 1 AndAlso intGuess <= lstKubun.Items.Count Then
+                    lstKubun.SelectedIndex = intGuess - 1
+                End If
 
                 ' aryIDSetti and lstKubun.Items are filled in the same loop, so index i refers to
                 ' the same code in both.
@@ -382,7 +387,7 @@ Public Class frmCMMM030001
                 End If
 
             Catch ex As Exception
-
+                clsCommon.subException(Me, ex)
             Finally
                 local_dbcomm.Close()
                 clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMMM030001][設置者マスタ]dataSearch：終了", Nothing)
@@ -415,6 +420,7 @@ Public Class frmCMMM030001
                 Next
                 local_dbcomm.Close()
             Catch ex As Exception
+                clsCommon.subException(Me, ex)
             Finally
                 clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMMM030001][設置者マスタ]courseSearch：終了", Nothing)
             End Try
