@@ -122,6 +122,7 @@ Public Class frmCMMM040001
             Catch ex As Exception
                 ' Any failure rolls the update back, and nothing is rethrown from here.
                 db.Rollback()
+                Call subException(Me, ex)
             Finally
                 db.Close()
                 Call clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnUpdate_Click：終了")
