@@ -128,11 +128,13 @@ Public Class frmCMMM050001
         Dim strSchoolSyu As String
         Dim strSchoolID As String
         Dim strCourse As String
+        Dim aryOldCells As Object() = Nothing
 
-        ' An empty fee is allowed. A non-numeric fee ends the save with no message and no
+        ' An empty fee is allowed. A non-numeric fee ends the save with a message and no
         ' confirmation.
         If txtMonthFees.Text <> "" Then
             If IsNumeric(txtMonthFees.Text) = False Then
+                clsMsgCommon.funcShowMsgWarning("数値を入力してください。")
                 Exit Sub
             End If
         End If
@@ -140,6 +142,7 @@ Public Class frmCMMM050001
 
         If txtUnitFees.Text <> "" Then
             If IsNumeric(txtUnitFees.Text) = False Then
+                clsMsgCommon.funcShowMsgWarning("数値を入力してください。")
                 Exit Sub
             End If
         End If
@@ -165,6 +168,11 @@ Public Class frmCMMM050001
                     strSchoolSyu = dgvMain.Rows(CInt(lngRowIdx)).Cells(16).Value
                     strSchoolID = dgvMain.Rows(CInt(lngRowIdx)).Cells(0).Value
                     strCourse = dgvMain.Rows(CInt(lngRowIdx)).Cells(17).Value
+
+                    aryOldCells = New Object(dgvMain.Columns.Count - 1) {}
+                    For i As Integer = 0 To aryOldCells.Length - 1
+                        aryOldCells(i) = dgvMain.Rows(CInt(lngRowIdx)).Cells(i).Value
+                    Next
 
 
                     sbSQL = New StringBuilder
@@ -251,6 +259,7 @@ Public Class frmCMMM050001
                     ' Catch below.
                     clsDB.Execute(sbSQL.ToString)
                     clsDB.Commit()
+                    aryOldCells = Nothing
 
                     dgvMain.Rows(CInt(lngRowIdx)).Cells(0).Value = txtSchoolId.Text
                     dgvMain.Rows(CInt(lngRowIdx)).Cells(1).Value = txtSchoolName.Text
@@ -266,8 +275,14 @@ Public Class frmCMMM050001
                 End If
 
             Catch oExcept As Exception
-                ' Any exception after the confirmation ends here without a message.
+                ' Any exception after the confirmation ends here and is shown to the user.
+                If aryOldCells IsNot Nothing Then
+                    For i As Integer = 0 To aryOldCells.Length - 1
+                        dgvMain.Rows(CInt(lngRowIdx)).Cells(i).Value = aryOldCells(i)
+                    Next
+                End If
                 clsDB.Rollback()
+                Call clsCommon.subException(Me, oExcept)
             Finally
                 clsDB.Close()
                 clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]{2}：終了", FRM_ID, FRM_NAME, System.Reflection.MethodInfo.GetCurrentMethod.Name), Nothing)
@@ -339,6 +354,7 @@ Public Class frmCMMM050001
                 Next
                 clsDB.Close()
             Catch ex As Exception
+                Call clsCommon.subException(Me, ex)
             Finally
                 clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]{2}：終了", FRM_ID, FRM_NAME, System.Reflection.MethodInfo.GetCurrentMethod.Name), Nothing)
             End Try
@@ -402,6 +418,7 @@ Public Class frmCMMM050001
 
                 clsDB.Close()
             Catch ex As Exception
+                Call clsCommon.subException(Me, ex)
             Finally
                 clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]{2}：終了", FRM_ID, FRM_NAME, System.Reflection.MethodInfo.GetCurrentMethod.Name), Nothing)
             End Try
@@ -437,6 +454,7 @@ Public Class frmCMMM050001
 
                 clsDB.Close()
             Catch ex As Exception
+                Call clsCommon.subException(Me, ex)
             Finally
                 clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]{2}：終了", FRM_ID, FRM_NAME, System.Reflection.MethodInfo.GetCurrentMethod.Name), Nothing)
             End Try
@@ -472,6 +490,7 @@ Public Class frmCMMM050001
                     End If
                 Next
 
+                cmbSettisya.SelectedIndex = -1
                 For i As Integer = 0 To cmbSettisya.Items.Count - 1
                     ' This matches the first four characters of the "ID|NAME" item against the
                     ' setter ID in cell 2. For example, "1234|name" gives "1234". It only finds a
