@@ -199,9 +199,10 @@ Public Class frmCMMM060001
           dgvMain.Rows(lngRowIdx).Cells(5).Value = txtDaihyoName.Text
         End If
       Catch ex As Exception
-        ' The exception is not rethrown here, so the user gets no message and the grid stays
+        ' The exception is not rethrown here; the user gets a message and the grid stays
         ' unchanged.
         db.Rollback()
+        subException(Me, ex)
 
       Finally
 
@@ -242,7 +243,7 @@ Public Class frmCMMM060001
         lstKubun.SelectedIndex = -1
         ' The list is cleared first so no earlier selection carries over. The loop below then
         ' selects the entry whose code matches, by value rather than by position.
-        lstKubun.SelectedIndex = CLng(dgvMain.Rows(lngRowIdx).Cells(1).Value)
+        lstKubun.SelectedIndex = aryIDSetti.IndexOf(CStr(dgvMain.Rows(lngRowIdx).Cells(1).Value))
 
         For i = 0 To lstKubun.Items.Count - 1
           ' This relies on aryIDSetti and lstKubun.Items having been filled in the same order by
@@ -370,7 +371,8 @@ Public Class frmCMMM060001
 
 
       Catch ex As Exception
-        'サブルーチンに記載するため処理なし
+        '例外を画面に通知する
+        subException(Me, ex)
       Finally
 
         'DB切断
@@ -481,6 +483,7 @@ Public Class frmCMMM060001
         db.Close()
 
       Catch ex As Exception
+        subException(Me, ex)
 
       Finally
 
