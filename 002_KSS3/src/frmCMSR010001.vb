@@ -213,6 +213,7 @@ Public Class frmCMSR010001
             FormMenu.Show()
 
         Catch ex As Exception
+            clsCommon.subException(Me, ex)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMSR010001][学校選択画面]btnApplication_Click：終了")
@@ -239,6 +240,7 @@ Public Class frmCMSR010001
             FormMenu.Show()
 
         Catch ex As Exception
+            clsCommon.subException(Me, ex)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMSR010001][学校選択画面]btnTDFKMst_Click：終了")
@@ -265,6 +267,7 @@ Public Class frmCMSR010001
             FormMenu.Show()
 
         Catch ex As Exception
+            clsCommon.subException(Me, ex)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMSR010001][学校選択画面]btnSettishaMst_Click：終了")
@@ -292,6 +295,7 @@ Public Class frmCMSR010001
             FormMenu.Show()
 
         Catch ex As Exception
+            clsCommon.subException(Me, ex)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMSR010001][学校選択画面]btnSchoolMst_Click：終了")
@@ -319,6 +323,7 @@ Public Class frmCMSR010001
             FormMenu.Show()
 
         Catch ex As Exception
+            clsCommon.subException(Me, ex)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMSR010001][学校選択画面]btnBackup_Click：終了")
@@ -346,6 +351,7 @@ Public Class frmCMSR010001
             FormMenu.Show()
 
         Catch ex As Exception
+            clsCommon.subException(Me, ex)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMSR010001][学校選択画面]btnConfiguration_Click：終了")
@@ -473,7 +479,7 @@ Public Class frmCMSR010001
     '                   	False：コピー失敗
     '****************************
     Private Function setSchoolDB() As Boolean
-        ' blnRetInit and strDBFileName are locals. The return value of InsertDbInfo is not kept.
+        ' blnRetInit and strDBFileName are locals. A False from InsertDbInfo makes this return False.
         Dim blnRetInit As Boolean                        '初期処理戻り値
         Dim strDBFileName As String = Nothing           'DB名
         Dim strSchoolDbFileName As String = Nothing     'DBフルパス
@@ -498,7 +504,7 @@ Public Class frmCMSR010001
             'DB情報が未登録のとき
             If strSchoolDBName = "" Then
 
-                Call InsertDbInfo(strDBFileName)
+                If InsertDbInfo(strDBFileName) = False Then Return False
 
             End If
 
