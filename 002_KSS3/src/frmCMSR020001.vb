@@ -236,6 +236,7 @@ Public Class frmCMSR020001
             frmJIDO.Show()
 
         Catch ex As Exception
+            subException(Me, ex)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMSR020001][学校選択画面]btnApplication_Click：終了")
@@ -257,6 +258,7 @@ Public Class frmCMSR020001
             frmTDFKMST.Show()
 
         Catch ex As Exception
+            subException(Me, ex)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMSR020001][学校選択画面]btnTDFKMst_Click：終了")
@@ -278,6 +280,7 @@ Public Class frmCMSR020001
             frmSettishaMST.Show()
 
         Catch ex As Exception
+            subException(Me, ex)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMSR020001][学校選択画面]btnSettishaMst_Click：終了")
@@ -299,6 +302,7 @@ Public Class frmCMSR020001
             frmSchoolMST.Show()
 
         Catch ex As Exception
+            subException(Me, ex)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMSR020001][学校選択画面]btnSchoolMst_Click：終了")
@@ -320,6 +324,7 @@ Public Class frmCMSR020001
             frmBackup.Show()
 
         Catch ex As Exception
+            subException(Me, ex)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMSR020001][学校選択画面]btnBackup_Click：終了")
@@ -341,7 +346,7 @@ Public Class frmCMSR020001
             frmKankyouSettei.Show()
 
         Catch ex As Exception
-
+            subException(Me, ex)
         Finally
             Cursor.Current = Cursors.Default
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMSR020001][学校選択画面]btnConfiguration_Click：終了")
@@ -429,6 +434,7 @@ Public Class frmCMSR020001
             cmbSchoolCourse.SelectedIndex = 0
 
         Catch ex As System.Exception
+            Throw ex
         Finally
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMSR020001][学校選択画面]dataInitialView：終了")
 
@@ -505,7 +511,9 @@ Public Class frmCMSR020001
             If strDBName = "" Then
                 'M_DATABASE_INFOにタイトルIDで登録されている場合、そのDBファイルをロードする。
                 'M_DATABASE_INFOに該当タイトルIDが存在しない場合、新規登録を行う
-                Call InsertDbInfo(strSchoolDBFilename)
+                If Not InsertDbInfo(strSchoolDBFilename) Then
+                    Return False
+                End If
             End If
 
             'メインDBはきたけど、学校ＤＢはきていない場合新規ＤＢを作成してコピーする。
