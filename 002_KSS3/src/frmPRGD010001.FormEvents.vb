@@ -203,9 +203,11 @@ Partial Public Class frmPRGD010001
 
             '件数のカウント(0の場合はエラー 1件以上はOK)
             Call dataSearch(g_dstData, 3)
-            ' Both tables must have at least one row before the screen is filled.
+            ' These tables, including those read for display, must have at least one row before the screen is filled.
             If (g_dstData.Tables("T_JKSDAITYO_BASE").Rows.Count > 0) AndAlso _
-                                                        (g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Count > 0) Then
+                                                        (g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Count > 0) AndAlso _
+                                                        (g_dstData.Tables("T_KOUFUINFO").Rows.Count > 0) AndAlso _
+                                                        (g_dstData.Tables("T_KANENDO_SIKYU_INFO").Rows.Count > 0) Then
 
                 'データが存在する場合は、画面表示する
                 g_iDispMode = C_DISP_MODE
@@ -377,8 +379,9 @@ Partial Public Class frmPRGD010001
             Call subProgress(Me, 1)
 
             'レポートID以外は設定済み
-            Dim dlgSubForm As New frmCMFP020001(g_arReportID, g_arReportsParam, True)
-            dlgSubForm.ShowDialog()
+            Using dlgSubForm As New frmCMFP020001(g_arReportID, g_arReportsParam, True)
+                dlgSubForm.ShowDialog()
+            End Using
 
         Catch ex As Exception
             '例外があればエラーメッセージを出して落とす
