@@ -70,7 +70,8 @@ Partial Public Class frmPRGD020001
             Call dataSearch(g_dstData, 3)
 
             ' テーブルに１行以上データあるなら
-            If g_dstData.Tables("T_JKSDAITYO_BASE").Rows.Count > 0 AndAlso g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Count > 0 Then
+            If g_dstData.Tables("T_JKSDAITYO_BASE").Rows.Count > 0 AndAlso g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Count > 0 _
+                AndAlso g_dstData.Tables("T_KOUFUINFO").Rows.Count > 0 AndAlso g_dstData.Tables("T_KANENDO_SIKYU_INFO").Rows.Count > 0 Then
                 ' Mode 3 is also passed to dataInsert when the decision is registered.
                 g_iDispMode = 3
                 Call setDispData(g_iDispMode)
@@ -182,7 +183,7 @@ Partial Public Class frmPRGD020001
     '機能：ファイル出力ボタンクリック時処理
     '******************************************************************************
     Private Sub btnFileOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFileOut.Click
-        Dim frm As frmCMFP020001
+        Dim frm As frmCMFP020001 = Nothing
         Dim frmData As New Collections.Hashtable
 
         Try
@@ -202,6 +203,9 @@ Partial Public Class frmPRGD020001
             '== プログレスバー非表示（終了） ==
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             clsCommon.subProgress(Me, 2)
+            If frm IsNot Nothing Then
+                frm.Dispose()
+            End If
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRGD020001][変更交付申請確認 ]btnFileOut_Click：終了", Nothing)
         End Try
     End Sub
