@@ -45,10 +45,9 @@ Partial Public Class frmPRGD020001
 
             If bret = True Then
 
-                ' Rows 0 to 3 are header rows and students start at row 4. With four rows or fewer
-                ' nothing is merged, but the code still accepts changes, refreshes the screen,
-                ' deletes the CSV and reports MSG_004.
-                If ary.Count > 4 Then
+                ' Rows 0 to 3 are header rows and students start at row 4, so a file with the
+                ' header rows alone is checked and merged with no student.
+                If ary.Count >= 4 Then
                     g_strInCsvFileName = ary(0).strCSVFileName
 
                     ' Unparseable values leave these at 0. A parsed value outside Integer range
@@ -264,11 +263,12 @@ Partial Public Class frmPRGD020001
                                             MessageBoxDefaultButton.Button1)
                 g_iDispMode = 0
                 Call dispParts(g_iDispMode)
+                Return CsvFileInput
             End If
 
-            ' True is returned both after a merge and after a read failure that only showed
-            ' MSG_005; only the early exits for an empty base table or a failed serial or
-            ' change-count check return False.
+            ' True is returned after a merge; a read failure that showed MSG_005 and the
+            ' early exits for an empty base table or a failed serial or change-count check
+            ' return False.
             CsvFileInput = True
         Catch ex As Exception
             CsvFileInput = False
