@@ -363,10 +363,11 @@ Partial Public Class frmPRMD020001
             End If
 
             '帳票印刷プレビュー
-            Dim Repo As New frmCMFP020001(g_alReportID, g_alReportsParam, bolKakuteiFlg)
-            ' ShowDialog blocks until the preview closes. The Finally block runs only after that,
-            ' so the double-click lock stays on while the preview is open.
-            Repo.ShowDialog()
+            Using Repo As New frmCMFP020001(g_alReportID, g_alReportsParam, bolKakuteiFlg)
+                ' ShowDialog blocks until the preview closes. The Finally block runs only after that,
+                ' so the double-click lock stays on while the preview is open.
+                Repo.ShowDialog()
+            End Using
 
         Catch ex As Exception
             clsCommon.subException(Me, ex)
@@ -493,7 +494,7 @@ Partial Public Class frmPRMD020001
 
                     ' Only the value "1" shows a name from the code master. Any other value leaves
                     ' the credit column blank instead of showing its code.
-                    If drJyougenDaityou(0)("CREDIT_FLAG") = "1" Then
+                    If drJyougenDaityou(0)("CREDIT_FLAG").ToString() = "1" Then
                         'コード名称変換（単位制フラグ）
                         strCreditFlag = clsCommon.ConvCodeMaster(C_CATEGORY_CREDIT_FLAG, drJyougenDaityou(0)("CREDIT_FLAG").ToString)
                     Else
