@@ -421,6 +421,7 @@ Partial Public Class frmPRMD030001
             frmFile = New frmCMFP020001(g_alReportID, g_alReportsParam, blnChk)
 
             frmFile.ShowDialog()
+            frmFile.Dispose()
         Catch ex As Exception
             subException(Me, ex)
         Finally
@@ -524,7 +525,7 @@ Partial Public Class frmPRMD030001
 
                     ' Only a flag of "1" is converted to a label. Any other value leaves the
                     ' credit column blank.
-                    If drData(0)("CREDIT_FLAG") = "1" Then
+                    If drData(0)("CREDIT_FLAG").ToString() = "1" Then
                         strCreditFlag = clsCommon.ConvCodeMaster(C_CATEGORY_CREDIT_FLAG, drData(0)("CREDIT_FLAG").ToString())
                     Else
                         strCreditFlag = ""
