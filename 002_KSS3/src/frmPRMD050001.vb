@@ -400,7 +400,7 @@ Public Class frmPRMD050001
                     drSinseiInfo = g_dstCopy.Tables("T_JKSDAITYO_BASE").Select("CERTIFICATION_ID = '" + strCertificateID + "'")
                     ' The credit text is shown only for "1"; any other value leaves the cell
                     ' blank.
-                    If drJksDaityoBase(0)("CREDIT_FLAG") = "1" Then
+                    If drJksDaityoBase(0)("CREDIT_FLAG").ToString() = "1" Then
                         'コードマスタを検索データを取得
                         strCreditFlag = ConvCodeMaster(C_CATEGORY_CREDIT_FLAG, drJksDaityoBase(0)("CREDIT_FLAG").ToString())
                     Else
@@ -767,11 +767,12 @@ Public Class frmPRMD050001
         Dim strColumnName As String
         Dim j As Integer
         Dim objType As Type
+        Dim objReader As Microsoft.VisualBasic.FileIO.TextFieldParser = Nothing
 
         Try
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRMD050001][支給情報変更登録]setDataSetFromSyoumetsumaeInfo：開始")
 
-            Dim objReader As New Microsoft.VisualBasic.FileIO.TextFieldParser _
+            objReader = New Microsoft.VisualBasic.FileIO.TextFieldParser _
                 (p_strFullFilePath, System.Text.Encoding.GetEncoding(932))
 
             Dim strLine As String = objReader.ReadLine()
@@ -852,6 +853,9 @@ Public Class frmPRMD050001
             'Exceptionが発生した時の処理
             Throw ex
         Finally
+            If objReader IsNot Nothing Then
+                objReader.Close()
+            End If
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRMD050001][支給情報変更登録]setDataSetFromSyoumetsumaeInfo：終了")
         End Try
 
