@@ -1414,9 +1414,9 @@ Public Class frmPRPD010002
                     clsCommon.dgvReadOnlyColumn(dgvEdit4, 6, False)
                 Else
                     clsCommon.dgvReadOnlyColumn(dgvEdit4, 2, False)
-                    clsCommon.dgvReadOnlyColumn(dgvEdit4, 3, False)
-                    clsCommon.dgvReadOnlyColumn(dgvEdit4, 5, True)
-                    dgvEdit4(5, 0).Value = ""
+                    clsCommon.dgvReadOnlyColumn(dgvEdit4, 3, True)
+                    dgvEdit4(3, 0).Value = ""
+                    clsCommon.dgvReadOnlyColumn(dgvEdit4, 5, False)
                     clsCommon.dgvReadOnlyColumn(dgvEdit4, 6, True)
                     dgvEdit4(6, 0).Value = ""
                 End If
