@@ -100,7 +100,7 @@ Partial Public Class frmPRPR010001
                 ' count, target year and file name, item 2 the school keys, item 3 the results
                 ' figures and item 4 the in-year payment. Student records start at item 5, so a
                 ' file with five or fewer records loads no student.
-                If arrCsv.Count > 5 Then
+                If arrCsv.Count >= 5 Then
                     ' CSVファイル上のシリアルNo
                     g_iCsvSchoolSerialNo = 0
                     ' A missing or non-numeric value leaves zero; a value outside the Integer
@@ -628,7 +628,7 @@ Partial Public Class frmPRPR010001
 
             ' Cleared first so that an empty or non-numeric in-year amount leaves the decided
             ' amount empty instead of keeping an earlier value.
-            drKanendo.Item("DECIDE_KINGAKU") = Nothing
+            drKanendo.Item("DECIDE_KINGAKU") = DBNull.Value
             ''年度内支給額記載
             If clsCommon.CheckSetValue(txtKanendoSum.Text) = True Then
                 ' The amount format on this screen puts a backslash before the number, so the
@@ -644,7 +644,7 @@ Partial Public Class frmPRPR010001
             If clsCommon.CheckSetValue(txtBikou.Text) = True Then
                 drKanendo.Item("BIKOU") = txtBikou.Text
             Else
-                drKanendo.Item("BIKOU") = Nothing
+                drKanendo.Item("BIKOU") = DBNull.Value
             End If
 
             ' SETVALUE9 is what setDispData reads back as the notice day; SETVALUE10 copies the
