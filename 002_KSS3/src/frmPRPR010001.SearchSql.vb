@@ -183,6 +183,9 @@ Partial Public Class frmPRPR010001
 
                     Next
 
+                    ' p_strFileName is removed only after Commit returns.
+                    cnDB.Commit()
+
                     'completeメッセージ表示
                     clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_018", "", "", ""), MessageBoxIcon.Asterisk, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
 
@@ -190,9 +193,6 @@ Partial Public Class frmPRPR010001
                     ClearDispData()
                     '表示制御処理
                     DispParts(g_iDispMode)
-
-                    ' p_strFileName is removed only after Commit returns.
-                    cnDB.Commit()
 
                     'CSV削除
                     clsCsvCommon.funcRemoveFolderCSV(CStr(p_strFileName))
