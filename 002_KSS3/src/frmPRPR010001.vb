@@ -243,7 +243,7 @@ Partial Public Class frmPRPR010001
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub btnFileOut_Click(sender As Object, e As System.EventArgs) Handles btnFileOut.Click
-        Dim printParam As frmCMFP020001
+        Dim printParam As frmCMFP020001 = Nothing
         Dim ParamList As New Hashtable
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][実績確認]btnFileOut_Click：開始", Nothing)
@@ -257,6 +257,7 @@ Partial Public Class frmPRPR010001
         Catch ex As Exception
             Call clsCommon.subException(Me, ex)
         Finally
+            If printParam IsNot Nothing Then printParam.Dispose()
             ' The cursor is reset even if the dialog threw.
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             clsCommon.subProgress(Me, 2)
