@@ -60,6 +60,7 @@ Partial Public Class frmPRRA010001
             '帳票画面起動
             Dim frmCMFP020001Obj As New frmCMFP020001(arReportID, arReportsParam, bDispFlg)
             frmCMFP020001Obj.ShowDialog()
+            frmCMFP020001Obj.Dispose()
 
         Catch ex As Exception
             subException(Me, ex)
@@ -88,6 +89,7 @@ Partial Public Class frmPRRA010001
 
                 Dim frmObj As New frmPRRA010002(dstData, e.RowIndex)
                 frmObj.ShowDialog()
+                frmObj.Dispose()
 
                 '表示データ設定
                 setDataGridView()
@@ -291,7 +293,7 @@ Partial Public Class frmPRRA010001
                             ' A''1.
                             strSqlID = Replace(strCertification_ID, "'", "''")
                             strRowID = drBaseRecord("ROW_ID")
-                            strDataStatus = drBaseRecord("STATUS")
+                            strDataStatus = drBaseRecord("STATUS").ToString
 
                             objDB.Execute("DELETE FROM T_SHINSEIINFO WHERE CERTIFICATION_ID = '" & strSqlID & "'")   '申請情報の削除
                             '申請情報に現在登録されているデータのSERIAL_NOの最大値を取得する
