@@ -35,7 +35,7 @@ Partial Public Class frmPRRA010001
 
                     If dvRow("CERTIFICATE_STATUS") = "99" Then '認定状況⇒対象外の場合
 
-                        If dvRow("REASON") = "" Then '事由が未入力だったら
+                        If dvRow("REASON").ToString = "" Then '事由が未入力だったら
 
                             clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage("frmPRRA010001", "MSG_019", dvRow("CERTIFICATION_ID").ToString, "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                             Exit Sub
@@ -255,6 +255,7 @@ Partial Public Class frmPRRA010001
                 Catch ex As Exception
                     '更新状況管理テーブルをロールバック
                     db.Rollback()
+                    Throw ex
                 Finally
                     db.Close()
                 End Try
