@@ -604,9 +604,9 @@ Public Class frmPRRA010002
 
 
     ''' <summary>
-    ''' Runs on user clicks and also when setDataGridView changes Checked while loading a record, so
-    ''' a loaded decision can be replaced here. setCellValidated(False) runs first, so the category
-    ''' it recomputes is the one read below.
+    ''' Runs on user clicks; setDataGridView detaches it while loading a record, so a loaded
+    ''' decision is kept. setCellValidated(False) runs first, so the category it recomputes is the
+    ''' one read below.
     ''' </summary>
     Private Sub chkShinseiShinaiHito_CheckedChanged(sender As Object, e As EventArgs) Handles chkShinseiShinaiHito.CheckedChanged
         Try
@@ -831,13 +831,18 @@ Public Class frmPRRA010002
             Next
 
             ' チェックボックスON/OFF
-            If dtSet.Tables(T_JKSDAITYO_SYUNYU).Rows(dtIndex).Item("SHINSEI_SHINAI_FLG").ToString = clsCommon.ConvCodeMasterValue(C_CATEGORY_SHINSEI_SHINAI_HITO, C_CATEGORY_SHINSEI_SHINAI_HITO).ToString Then
-                ' Assigning Checked raises CheckedChanged only when the value differs from the
-                ' previous record's.
-                Me.chkShinseiShinaiHito.Checked = True
-            Else
-                Me.chkShinseiShinaiHito.Checked = False
-            End If
+            RemoveHandler chkShinseiShinaiHito.CheckedChanged, AddressOf chkShinseiShinaiHito_CheckedChanged
+            Try
+                If dtSet.Tables(T_JKSDAITYO_SYUNYU).Rows(dtIndex).Item("SHINSEI_SHINAI_FLG").ToString = clsCommon.ConvCodeMasterValue(C_CATEGORY_SHINSEI_SHINAI_HITO, C_CATEGORY_SHINSEI_SHINAI_HITO).ToString Then
+                    ' CheckedChanged is detached while Checked is assigned, so the stored
+                    ' category and decision are kept.
+                    Me.chkShinseiShinaiHito.Checked = True
+                Else
+                    Me.chkShinseiShinaiHito.Checked = False
+                End If
+            Finally
+                AddHandler chkShinseiShinaiHito.CheckedChanged, AddressOf chkShinseiShinaiHito_CheckedChanged
+            End Try
 
         Catch ex As Exception
             clsCommon.subException(Me, ex)
@@ -1297,7 +1302,7 @@ Public Class frmPRRA010002
 
             ' 抹消の場合、登録済みデータの有無をチェックする。
             If dgvEdit4.Rows(0).Cells(0).Value = "抹消" AndAlso chkExistDBData() = True Then
-                ' The decision "抹消" is refused while the record already exists once in the school
+                ' The decision "抹消" is refused while the record already exists in the school
                 ' database.
                 clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_008", "", "", ""), _
                                                    Windows.Forms.MessageBoxIcon.Exclamation, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxDefaultButton.Button1)
@@ -1571,6 +1576,7 @@ Public Class frmPRRA010002
 
         Catch ex As Exception
             clsCommon.subException(Me, ex)
+            Return False
         End Try
 
         Return True ' 20150428
@@ -1578,7 +1584,7 @@ Public Class frmPRRA010002
 
     ''データベースの登録有無チェック用関数
     Private Function chkExistDBData() As Boolean
-        ' Returns True only when the COUNT query returns exactly 1; 0 or more than 1 give False.
+        ' Returns True when the COUNT query returns 1 or more; 0 gives False.
         ' Errors are rethrown to chkDgvAllVal.
         Dim bolRtn As Boolean = False
         Dim cntDt As New DataTable
@@ -1598,7 +1604,7 @@ Public Class frmPRRA010002
             End Using
 
             ' COUNT(*) always yields one row, so Rows(0) exists.
-            If cntDt.Rows(0)("COUNT") = 1 Then
+            If cntDt.Rows(0)("COUNT") >= 1 Then
                 bolRtn = True
             End If
 
