@@ -178,6 +178,7 @@ Partial Public Class frmPRRA020001
                 ' only while grid rows stay in BASE table order.
                 Dim _frmPRRA020002 As New frmPRRA020002(dstData, e.RowIndex)
                 _frmPRRA020002.ShowDialog()
+                _frmPRRA020002.Dispose()
 
                 ' Redraw after the dialog closes so edits written into dstData appear in the grid.
                 setDataGridView()
@@ -230,11 +231,15 @@ Partial Public Class frmPRRA020001
                 ' Exit Sub inside Try still runs Finally, so the progress bar is hidden and the
                 ' end log line is written.
                 If clsCommon.funcCheckFolder(strPath) = False Then
+                    btnDecide.Hide()
+                    btnPrint.Hide()
                     Exit Sub
                 End If
 
                 '出力先フォルダの存在チェック
                 If clsCommon.funcCheckFolder(Path.Combine(strPath, "99_取込済みCSV")) = False Then
+                    btnDecide.Hide()
+                    btnPrint.Hide()
                     Exit Sub
                 End If
 
@@ -263,6 +268,7 @@ Partial Public Class frmPRRA020001
                     btnDecide.Show()
                     clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_004"), MessageBoxIcon.Asterisk, MessageBoxButtons.OK, System.Windows.Forms.MessageBoxDefaultButton.Button1)
                 Else
+                    btnDecide.Hide()
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_005"), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 End If
 
