@@ -497,8 +497,9 @@ Partial Public Class frmPRRA020001
             End If
 
         Catch ex As Exception
-            ' Any exception is turned into False. Tables cleared or partly filled before the
-            ' failure remain as they are.
+            ' Any exception is logged and turned into False. Tables cleared or partly filled
+            ' before the failure remain as they are.
+            Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_ERROR, "[例外処理]", ex)
             setCsv2DSet = False
         Finally
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRRA020001][支給資格審査（単位制）画面]setCsv2DSet：終了", Nothing)
