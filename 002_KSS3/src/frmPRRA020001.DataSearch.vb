@@ -517,6 +517,7 @@ Partial Public Class frmPRRA020001
 
                 Catch exSQLite As Exception
                     dbCommon.Rollback()
+                    Throw exSQLite
                 Finally
                     dbCommon.Close()
                 End Try
