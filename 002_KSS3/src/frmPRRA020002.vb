@@ -946,11 +946,16 @@ Public Class frmPRRA020002
             Next
 
             '申請しない人
-            If dtSet.Tables(T_JKSDAITYO_SYUNYU).Rows(dtIndex)("SHINSEI_SHINAI_FLG").ToString = clsCommon.ConvCodeMasterValue(C_CATEGORY_SHINSEI_SHINAI_HITO, C_CATEGORY_SHINSEI_SHINAI_HITO).ToString Then
-                chkShinseiShinaiHito.Checked = True
-            Else
-                chkShinseiShinaiHito.Checked = False
-            End If
+            RemoveHandler chkShinseiShinaiHito.CheckedChanged, AddressOf chkShinseiShinaiHito_CheckedChanged
+            Try
+                If dtSet.Tables(T_JKSDAITYO_SYUNYU).Rows(dtIndex)("SHINSEI_SHINAI_FLG").ToString = clsCommon.ConvCodeMasterValue(C_CATEGORY_SHINSEI_SHINAI_HITO, C_CATEGORY_SHINSEI_SHINAI_HITO).ToString Then
+                    chkShinseiShinaiHito.Checked = True
+                Else
+                    chkShinseiShinaiHito.Checked = False
+                End If
+            Finally
+                AddHandler chkShinseiShinaiHito.CheckedChanged, AddressOf chkShinseiShinaiHito_CheckedChanged
+            End Try
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
@@ -1909,6 +1914,7 @@ Public Class frmPRRA020002
 
         Catch ex As Exception
             clsCommon.subException(Me, ex)
+            Return False
         End Try
         Return True
     End Function
@@ -1935,9 +1941,9 @@ Public Class frmPRRA020002
                 End Try
             End Using
 
-            ' COUNT(*) without GROUP BY always returns one row. The result is True only for
-            ' exactly one match; two or more matches give False.
-            If sqlDt.Rows(0)("COUNT") = 1 Then
+            ' COUNT(*) without GROUP BY always returns one row. The result is True for one or
+            ' more matches.
+            If sqlDt.Rows(0)("COUNT") >= 1 Then
                 chkExistDBData = True
             End If
 
