@@ -951,6 +951,8 @@ Public Class frmPRSS020001
                 .AppendLine("     T_KAKUTEIRECORD.COURSE = T_JISSEIKIINFO.COURSE ")
                 .AppendLine("AND ")
                 .AppendLine("     T_KAKUTEIRECORD.TARGET_YEAR = T_JISSEIKIINFO.TARGET_YEAR ")
+                .AppendLine("AND ")
+                .AppendLine("     T_JISSEIKIINFO.DELETE_FLG = 0 ")
                 .AppendLine("WHERE ")
                 .AppendLine("     T_KOJINKOUFUINFO.TARGET_YEAR ='" & clsDefine._intShoriNendo & "' ")
                 .AppendLine("AND ")
