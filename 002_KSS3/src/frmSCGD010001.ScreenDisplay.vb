@@ -171,6 +171,7 @@ Partial Public Class frmSCGD010001
 
             ' The dialog is modal, and nothing on this screen is refreshed after it closes.
             frmCMFP_010001.ShowDialog()
+            frmCMFP_010001.Dispose()
 
         Catch exp As Exception
             subException(Me, exp)
@@ -210,6 +211,7 @@ Partial Public Class frmSCGD010001
                 '' 選択行（申請済）の表示
                 frmGrntDisp_Entry = New frmSCGD010002(g_dstData, CStr(dgvRegister.Rows(e.RowIndex).Cells("CERTIFICATION_ID").Value))
                 frmGrntDisp_Entry.ShowDialog()
+                frmGrntDisp_Entry.Dispose()
 
                 ''獲得した情報を表示
                 setDispData(g_iDispMode, False)
