@@ -90,7 +90,7 @@ Partial Public Class frmSCGD010001
             End If
 
             '認定額
-            If (clsCommon.CheckSetValue(rowsKjnKoufu(0).Item("DECIDE_SUM")) _
+            If (rowsKjnKoufu.Length > 0 AndAlso clsCommon.CheckSetValue(rowsKjnKoufu(0).Item("DECIDE_SUM")) _
                 AndAlso Long.TryParse(CStr(rowsKjnKoufu(0).Item("DECIDE_SUM")), lngDecideSum)) Then
                 arGridValue.Add(lngDecideSum)
             Else
@@ -125,7 +125,7 @@ Partial Public Class frmSCGD010001
                 If (rowsKjnKoufu.Length > 0) Then
                     ' createKojinInfoTable adds a personal row only where a state row exists, so
                     ' rowsJksState(0) is present for rows built that way.
-                    Dim strJukyuState As String = CType(rowsJksState(0).Item("JUKYU_STATE_" & index.ToString), String)
+                    Dim strJukyuState As String = rowsJksState(0).Item("JUKYU_STATE_" & index.ToString).ToString
                     Dim strKasanKbn As String = ""
                     If (rowsJksKasan.Length > 0) Then
                         strKasanKbn = rowsJksKasan(0).Item("KASAN_KBN_" & index).ToString
