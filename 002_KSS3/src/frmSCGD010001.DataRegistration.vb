@@ -115,10 +115,9 @@ Partial Public Class frmSCGD010001
                     End If
                 Next
             End If
-            ' On failure this returns without writing and without an exception, so the caller goes
-            ' on and commits.
+            ' On failure this throws without writing, so the caller rolls back.
             If funcCheckFolder(g_OutputPath) = False Then
-                Exit Sub
+                Throw New IO.DirectoryNotFoundException(g_OutputPath)
             End If
             ' After this the field holds the full path, which is the path dataInsert deletes on
             ' failure.
@@ -665,10 +664,6 @@ Partial Public Class frmSCGD010001
                     Dim sqlDtShinseiInfoInsert As String = createSQL_InsertKoufuInfo(g_dstData.Tables("T_KOUFUINFO").Rows(0), koufuAPPLY_TIMES)
                     myDbAccess.Execute(createSQL_InsertKoufuInfo(g_dstData.Tables("T_KOUFUINFO").Rows(0), koufuAPPLY_TIMES))
                     myDbAccess.Execute(createSQL_InsertKanendoSikyuInfo(g_dstData.Tables("T_KANENDO_SIKYU_INFO").Rows(0), koufuAPPLY_TIMES))
-                    ' This message is shown before the CSV and the commit. A later failure still
-                    ' rolls everything back.
-                    funcShowMsgInformation(GetMessage(FRM_ID, "MSG_009", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-
                     '更新後のデータを取得する
                     g_iDispMode = 2
                     ' The new school serial is passed on so later screen reads use the record just
@@ -689,6 +684,8 @@ Partial Public Class frmSCGD010001
                     workDataDelete(myDbAccess)
 
                     myDbAccess.Commit()
+                    ' This message is shown only after the CSV and the commit have succeeded.
+                    funcShowMsgInformation(GetMessage(FRM_ID, "MSG_009", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     Return 0
 
                 Catch ex As Exception
