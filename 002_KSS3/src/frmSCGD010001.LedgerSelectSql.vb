@@ -61,16 +61,10 @@ Partial Public Class frmSCGD010001
 
                     Next
 
-                    'メッセージ
-                    Call clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_027", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-
                     g_iDispMode = 5
 
                     'CSV出力
                     Call csvFileOut(g_iDispMode)
-
-                    '画面を初期化
-                    Call clearDispData()
 
                     Call clsLoc1.Commit()
 
@@ -84,6 +78,12 @@ Partial Public Class frmSCGD010001
                     Call clsLoc1.Close()
                 End Try
             End Using
+
+            'メッセージ
+            Call clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_027", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
+
+            '画面を初期化
+            Call clearDispData()
 
         Catch ex As Exception
             Throw ex
