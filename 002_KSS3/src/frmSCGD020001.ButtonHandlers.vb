@@ -83,7 +83,7 @@ Partial Public Class frmSCGD020001
     Private Sub btnFileOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFileOut.Click
 
         Dim hashOption As New Hashtable       'オプション設定 
-        Dim frm As frmCMFP010001   'ファイル出力指定画面クラス
+        Dim frm As frmCMFP010001 = Nothing   'ファイル出力指定画面クラス
 
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD020001][変更交付申請 ]btnFileOut_Click：開始", Nothing)
@@ -101,6 +101,7 @@ Partial Public Class frmSCGD020001
             ' Reset in Finally so the cursor returns to normal after the dialog closes or an
             ' exception is handled.
             System.Windows.Forms.Cursor.Current = Cursors.Default
+            If frm IsNot Nothing Then frm.Dispose()
             ' Paired with subProgress(Me, 1) above. Because it is in Finally, it runs on every
             ' path out of the handler.
             clsCommon.subProgress(Me, 2)
