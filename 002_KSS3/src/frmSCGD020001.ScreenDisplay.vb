@@ -233,6 +233,7 @@ Partial Public Class frmSCGD020001
                 ' closes.
                 Dim frm As New frmSCGD020002(g_dstData, g_dtKojinKoufuGokeiInfo, dgvRegister.Rows(e.RowIndex).Cells("CERTIFICATION_ID").Value)
                 frm.ShowDialog()
+                frm.Dispose()
 
                 ' With bSet False only the grid and g_lChgApplyAmount are refreshed. The amount,
                 ' count and balance text boxes keep their previous values.
