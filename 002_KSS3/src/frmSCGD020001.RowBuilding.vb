@@ -90,7 +90,7 @@ Partial Public Class frmSCGD020001
             End If
 
             '年度交付額
-            If (clsCommon.CheckSetValue(drKoujinInfo(0)("DECIDE_SUM"))) Then
+            If (drKoujinInfo.Length > 0 AndAlso clsCommon.CheckSetValue(drKoujinInfo(0)("DECIDE_SUM"))) Then
                 Dim strYear As String = CStr(drKoujinInfo(0)("DECIDE_SUM"))
                 Dim iYear As Integer
                 ' A non-numeric yearly sum shows as 0.
@@ -133,7 +133,7 @@ Partial Public Class frmSCGD020001
                 cells.Add(meiSai)  '行を追加(月ごとの交付額明細)
 
                 If (drKoujinInfo.Length > 0) Then
-                    Dim strJukyuState As String = CStr(drJksDaityoState(0)("JUKYU_STATE_" & intloop.ToString))
+                    Dim strJukyuState As String = drJksDaityoState(0)("JUKYU_STATE_" & intloop.ToString).ToString
                     Dim strRitsu As String = ""
                     ' The rate stays empty when the student has no addition record.
                     If (drJksDaityoKasan.Length > 0) Then
