@@ -694,9 +694,9 @@ Public Class frmSCGD020002
             Dim intTargetIndex As Integer
             Dim strCerId As String = g_dstData.Tables("T_JKSDAITYO_BASE").Rows(intBaseIndex).Item("CERTIFICATION_ID").ToString
 
-            '件数が0件ならデータ作成
-            If g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Count = 0 Then
-                ' A row is created only when T_KOJINKOUFUINFO has no rows at all.
+            '該当データが無ければデータ作成
+            If g_dstData.Tables("T_KOJINKOUFUINFO").Select("CERTIFICATION_ID='" & strCerId & "'").Length = 0 Then
+                ' A row is created only when T_KOJINKOUFUINFO has no row for this student.
                 initMakeInfo(strCerId)
             End If
 
@@ -725,10 +725,10 @@ Public Class frmSCGD020002
 
         Try
 
-            ' The table was empty, so the new row is Rows(0).
-            g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Add()
+            ' The new row is added at the end of the table.
+            Dim drNew As DataRow = g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Add()
 
-            With g_dstData.Tables("T_KOJINKOUFUINFO").Rows(0)
+            With drNew
                 .Item("CERTIFICATION_ID") = strCerId               '認定ID
                 .Item("TARGET_YEAR") = clsDefine._intShoriNendo          '対象年度
                 .Item("APPLY_TIMES") = 1                           '申請回数
