@@ -427,7 +427,12 @@ Public Class frmSCMD010002
 
             If Not e.Exception Is Nothing Then
 
-                strCellValue = CType(dgView.EditingControl, DataGridViewTextBoxEditingControl).EditingControlFormattedValue.ToString
+                Dim txtEditing As DataGridViewTextBoxEditingControl = TryCast(dgView.EditingControl, DataGridViewTextBoxEditingControl)
+                If txtEditing Is Nothing Then
+                    e.Cancel = True
+                    Exit Try
+                End If
+                strCellValue = txtEditing.EditingControlFormattedValue.ToString
 
                 Select Case objColType
                     Case GetType(Int32)
@@ -1790,7 +1795,7 @@ Public Class frmSCMD010002
                                                             MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                             Return False
                         ' Reduction may not exceed fees; equal values pass.
-                        ElseIf .Rows(0).Cells(1).Value < .Rows(0).Cells(2).Value Then
+                        ElseIf CDec(.Rows(0).Cells(1).Value) < CDec(.Rows(0).Cells(2).Value) Then
                             'エラー
                             clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_012", "減免額（月額）", "授業料（月額）", ""), _
                                                             MessageBoxIcon.Exclamation, _
@@ -1988,12 +1993,13 @@ Public Class frmSCMD010002
     ''' <param name="p_strFullFilePath">CSVファイルパス</param>
     Private Function setDataSetFromSyoumetsumaeInfo(ByVal p_strCertificationId As String, ByVal p_strFullFilePath As String, ByRef p_intShinseiCount As Integer) As Boolean
         Dim Res As Boolean = True
+        Dim tfCsv As Microsoft.VisualBasic.FileIO.TextFieldParser = Nothing
         Try
 
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCMD010002][" & FRM_NAME & "]setDataSetFromSyoumetsumaeInfo：開始", Nothing)
 
             'CSV読み込み
-            Dim tfCsv As New Microsoft.VisualBasic.FileIO.TextFieldParser(p_strFullFilePath, System.Text.Encoding.GetEncoding(932))
+            tfCsv = New Microsoft.VisualBasic.FileIO.TextFieldParser(p_strFullFilePath, System.Text.Encoding.GetEncoding(932))
             Dim strInput As String = tfCsv.ReadLine
             Dim intRowCount As Integer = 0
             Dim strParentTable As String = ""
@@ -2050,11 +2056,7 @@ Public Class frmSCMD010002
                 Not strCsvTableName = "T_SHINSEIINFO_BEF_KINGAKU" AndAlso
                 g_dstData.Tables.Contains(strCsvTableName) Then '審査金額を取り込まない
 
-                    '対象証明書IDのレコードをすべて削除
-                    For Each dr In g_dstData.Tables(strCsvTableName).Select("CERTIFICATION_ID = '" & p_strCertificationId & "'")
-                        dr.Delete()
-                    Next
-                    g_dstData.Tables(strCsvTableName).AcceptChanges()
+                    Dim alNewRows As New ArrayList
 
                     'データセットに行追加
                     alTmp = CType(hsCsv.Item(strCsvTableName), ArrayList)
@@ -2095,12 +2097,22 @@ Public Class frmSCMD010002
 
                             Next
 
-                            dtPP.Rows.Add(drPP)
+                            alNewRows.Add(drPP)
                             dtPP = Nothing
                             drPP = Nothing
                         Next
-                        g_dstData.Tables(strCsvTableName).AcceptChanges()
                     End If
+
+                    '対象証明書IDのレコードをすべて削除
+                    For Each dr In g_dstData.Tables(strCsvTableName).Select("CERTIFICATION_ID = '" & p_strCertificationId & "'")
+                        dr.Delete()
+                    Next
+                    g_dstData.Tables(strCsvTableName).AcceptChanges()
+
+                    For Each drNew As DataRow In alNewRows
+                        g_dstData.Tables(strCsvTableName).Rows.Add(drNew)
+                    Next
+                    g_dstData.Tables(strCsvTableName).AcceptChanges()
                 End If
 
             Next
@@ -2116,6 +2128,7 @@ Public Class frmSCMD010002
         Catch ex As Exception
             Throw ex
         Finally
+            If tfCsv IsNot Nothing Then tfCsv.Close()
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCMD010002][" & FRM_NAME & "]setDataSetFromSyoumetsumaeInfo：終了", Nothing)
         End Try
 
