@@ -310,7 +310,12 @@ Public Class frmSCMD020002
 
                 If e.Exception IsNot Nothing Then
                     ' 入力値を取得
-                    strInputVal = CType(dgvCurrent.EditingControl, DataGridViewTextBoxEditingControl).EditingControlFormattedValue.ToString
+                    Dim txtEditing As DataGridViewTextBoxEditingControl = TryCast(dgvCurrent.EditingControl, DataGridViewTextBoxEditingControl)
+                    If txtEditing Is Nothing Then
+                        e.Cancel = True
+                        Exit Try
+                    End If
+                    strInputVal = txtEditing.EditingControlFormattedValue.ToString
                     Select Case typValue
                         Case GetType(Int32)
                             ' Column 6 of dgvEdit3 is displayed with the "0月" format, so edited
@@ -1897,7 +1902,7 @@ Public Class frmSCMD020002
                                 Else
                                     With dgvEdit3.Rows(0)
                                         ' 減免額＞授業料の場合エラー
-                                        If .Cells(1).Value < .Cells(2).Value Then
+                                        If CDec(.Cells(1).Value) < CDec(.Cells(2).Value) Then
                                             funcShowMsgWarning(GetMessage(FRM_ID, "MSG_012",
                                                                             "減免額（月額）",
                                                                             "授業料（月額）"),
@@ -2317,16 +2322,7 @@ Public Class frmSCMD020002
                  AndAlso strKey <> "T_SHINSEIINFO_BEF_KINGAKU" Then
 
                     If g_dstData.Tables.Contains(strKey) = True Then
-                        ' 同一証書IDのデータをdsDataから削除する
-                        drsData = g_dstData.Tables(strKey).Select("CERTIFICATION_ID = '" & p_strCertificationId & "'")
-
-                        ' Existing rows are deleted even when the section has only a header line,
-                        ' so a header-only section clears that table for the certificate.
-                        For Each drDelete As DataRow In drsData
-                            drDelete.Delete()
-                        Next
-
-                        g_dstData.Tables(strKey).AcceptChanges()
+                        Dim arrNewRows As New ArrayList
 
                         arrList = CType(dicTable.Item(strKey), ArrayList)
 
@@ -2358,11 +2354,26 @@ Public Class frmSCMD020002
                                     End If
                                 Next
 
-                                g_dstData.Tables(strKey).Rows.Add(rowData)
+                                arrNewRows.Add(rowData)
                             Next
-
-                            g_dstData.Tables(strKey).AcceptChanges()
                         End If
+
+                        ' 同一証書IDのデータをdsDataから削除する
+                        drsData = g_dstData.Tables(strKey).Select("CERTIFICATION_ID = '" & p_strCertificationId & "'")
+
+                        ' Existing rows are deleted even when the section has only a header line,
+                        ' so a header-only section clears that table for the certificate.
+                        For Each drDelete As DataRow In drsData
+                            drDelete.Delete()
+                        Next
+
+                        g_dstData.Tables(strKey).AcceptChanges()
+
+                        For Each drNew As DataRow In arrNewRows
+                            g_dstData.Tables(strKey).Rows.Add(drNew)
+                        Next
+
+                        g_dstData.Tables(strKey).AcceptChanges()
                     End If
                 End If
             Next
@@ -2372,6 +2383,7 @@ Public Class frmSCMD020002
             p_intShinseiCount = (CType(dicTable.Item("T_SHINSEIINFO"), ArrayList).Count - 1)
 
         Catch ex As Exception
+            If tfpReadFile IsNot Nothing Then tfpReadFile.Close()
             Throw ex
         Finally
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]setDataSetFromSyoumetsumaeInfo：終了")
