@@ -111,7 +111,7 @@ Partial Public Class frmSCPR010001
     '******************************************************************************
     Private Sub btnFileOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFileOut.Click
 
-        Dim frm As frmCMFP010001
+        Dim frm As frmCMFP010001 = Nothing
         Dim hstDispData As New Hashtable
 
         Try
@@ -138,6 +138,7 @@ Partial Public Class frmSCPR010001
             'カーソル戻し
             Cursor.Current = Cursors.Default
             subProgress(Me, 2)
+            If frm IsNot Nothing Then frm.Dispose()
 
             WriteLog(enmLogType.LOG_TRACE, "[frmSCPR010001][実績報告 ]btnFileOut_Click：終了", Nothing)
 
