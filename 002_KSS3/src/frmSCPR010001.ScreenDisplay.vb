@@ -292,11 +292,11 @@ Partial Public Class frmSCPR010001
 
             ' The detail dialog receives the same DataSet objects as this form. After it closes,
             ' setDispData with False redraws only the grid from them.
-            With New frmSCPR010002(g_dstData, g_dstDecide, g_dstTeishiInfo, CStr(Me.dgvList.Rows(e.RowIndex).Cells("CERTIFICATION_ID").Value))
+            Using frmDetail As New frmSCPR010002(g_dstData, g_dstDecide, g_dstTeishiInfo, CStr(Me.dgvList.Rows(e.RowIndex).Cells("CERTIFICATION_ID").Value))
 
-                .ShowDialog()
+                frmDetail.ShowDialog()
 
-            End With
+            End Using
 
 
             ' データ表示処理
