@@ -260,7 +260,7 @@ Partial Public Class frmSCPR010001
             '(9)給付額
             ' データ有り
             Dim lngKihuAmountDecide As Long = 0
-            If clsCommon.CheckSetValue(arrKojinKifuRow(0).Item("DECIDE_SUM")) Then ' 数値の場合
+            If arrKojinKifuRow.Length > 0 AndAlso clsCommon.CheckSetValue(arrKojinKifuRow(0).Item("DECIDE_SUM")) Then ' 数値の場合
                 strTmp = arrKojinKifuRow(0).Item("DECIDE_SUM")
                 If Long.TryParse(strTmp, tki) = True Then ' Long型に変換可能の場合
                     'No.72 add start （必須、フォーマットチェック追加）
@@ -669,11 +669,16 @@ Partial Public Class frmSCPR010001
                 'データ格納
                 With wGokeiRow
                     .Item("CERTIFICATION_ID") = wZandaichoRow.Item("CERTIFICATION_ID")
-                    ' Needs a benefit row for every base ID. CreateKojinInfoTable creates one only
-                    ' for IDs with state data, so it must run first, and an ID with neither raises
-                    ' IndexOutOfRangeException here.
-                    .Item("TARGET_YEAR") = arrKifuinfoRows(0).Item("TARGET_YEAR")
-                    .Item("APPLY_TIMES") = arrKifuinfoRows(0).Item("APPLY_TIMES")
+                    ' Takes year and times from the benefit row. CreateKojinInfoTable creates one only
+                    ' for IDs with state data, so it must run first; an ID with neither gets the
+                    ' same defaults that CreateKojinInfoTable uses for a new row.
+                    If arrKifuinfoRows.Length > 0 Then
+                        .Item("TARGET_YEAR") = arrKifuinfoRows(0).Item("TARGET_YEAR")
+                        .Item("APPLY_TIMES") = arrKifuinfoRows(0).Item("APPLY_TIMES")
+                    Else
+                        .Item("TARGET_YEAR") = clsDefine._intShoriNendo
+                        .Item("APPLY_TIMES") = 0
+                    End If
                     .Item("DELETE_FLG") = 0
                     ' 月別支給額
                     If arrZandaichoDetailRows.Length > 0 Then
