@@ -86,7 +86,7 @@ Partial Public Class frmSCPR010001
                 'STATUS取得処理変更
                 If Me.g_iSchoolSerialNo > 0 Then
                     '確定済みの場合
-                    If strStatus = "1" Then
+                    If strStatus = "3" Then
                         funcShowMsgInformation(GetMessage(FRM_ID, "MSG_022", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     Else
                         funcShowMsgInformation(GetMessage(FRM_ID, "MSG_023", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
