@@ -243,12 +243,6 @@ Partial Public Class frmSCPR010001
                     '基金／補助金積み残し登録
                     cls_DB.Execute(CreateSQL_InsertKanendoSikyuInfo(g_dstData.Tables("T_KANENDO_SIKYU_INFO").Rows(0)))
 
-                    '登録完了メッセージ
-                    Call clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_009", "", "", ""), _
-                                                        MessageBoxIcon.Information, _
-                                                        MessageBoxButtons.OK, _
-                                                        MessageBoxDefaultButton.Button1)
-
                     '表示モード変更（データ登録済）
                     g_iDispMode = 2
 
@@ -273,6 +267,12 @@ Partial Public Class frmSCPR010001
 
                     ' トランザクション終了
                     cls_DB.Commit()
+
+                    '登録完了メッセージ
+                    Call clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_009", "", "", ""), _
+                                                        MessageBoxIcon.Information, _
+                                                        MessageBoxButtons.OK, _
+                                                        MessageBoxDefaultButton.Button1)
 
                     ' Reached only after Commit. The search, CSV export and work-data cleanup all
                     ' run inside the transaction, so a failure in any of them rolls the saved rows
