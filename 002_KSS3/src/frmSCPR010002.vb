@@ -96,7 +96,12 @@ Public Class frmSCPR010002
                 ' on screen. At index 0 the remark is still saved and the screen is not redrawn.
                 Me.intBaseIndex = Me.intBaseIndex - 1
                 '再表示
-                Call Me.setDataGridView()
+                Try
+                    Call Me.setDataGridView()
+                Catch
+                    Me.intBaseIndex = Me.intBaseIndex + 1
+                    Throw
+                End Try
             End If
 
         Catch ex As Exception
@@ -136,7 +141,12 @@ Public Class frmSCPR010002
                 ' remark is saved and nothing is redrawn.
                 Me.intBaseIndex = Me.intBaseIndex + 1
                 '再表示
-                Call Me.setDataGridView()
+                Try
+                    Call Me.setDataGridView()
+                Catch
+                    Me.intBaseIndex = Me.intBaseIndex - 1
+                    Throw
+                End Try
             End If
 
         Catch ex As Exception
@@ -412,8 +422,8 @@ Public Class frmSCPR010002
 
             Dim strCerId As String = dstData.Tables("T_JKSDAITYO_BASE").Rows(Me.intBaseIndex).Item("CERTIFICATION_ID").ToString
 
-            ' drBase(0), drState(0) and drKojin(0) are read without a length check, so a base,
-            ' state and personal row must exist for the current ID.
+            ' drBase(0) and drState(0) are read without a length check, so a base and state row
+            ' must exist for the current ID.
             drBase = dstData.Tables("T_JKSDAITYO_BASE").Select("CERTIFICATION_ID='" & strCerId & "'")
             drState = dstData.Tables("T_JKSDAITYO_STATE").Select("CERTIFICATION_ID='" & strCerId & "'")
             drKasan = dstData.Tables("T_JKSDAITYO_KASAN").Select("CERTIFICATION_ID='" & strCerId & "'")
@@ -530,7 +540,7 @@ Public Class frmSCPR010002
                 ' The base amount is looked up with no category. ADDA, ADDB and ADDC pass the
                 ' month's KASAN_KBN together with "3", "4" and "5" respectively.
                 NormalValue = clsCommon.ConvNullToZeroByJukyuStatus(JukyuStatus, _
-                                                                    drKojin(0).Item("BASE_" & intKyuCnt.ToString).ToString, _
+                                                                    If(drKojin.Length > 0, drKojin(0).Item("BASE_" & intKyuCnt.ToString).ToString, ""), _
                                                                     "", "")
 
                 If clsCommon.CheckSetValue(NormalValue) Then
@@ -541,7 +551,7 @@ Public Class frmSCPR010002
                 End If
 
                 NormalValue = clsCommon.ConvNullToZeroByJukyuStatus(JukyuStatus, _
-                                                                    drKojin(0).Item("ADDA_" & intKyuCnt.ToString).ToString, _
+                                                                    If(drKojin.Length > 0, drKojin(0).Item("ADDA_" & intKyuCnt.ToString).ToString, ""), _
                                                                     KasanKbn, "3")
 
                 If clsCommon.CheckSetValue(NormalValue) Then
@@ -550,7 +560,7 @@ Public Class frmSCPR010002
                 End If
 
                 NormalValue = clsCommon.ConvNullToZeroByJukyuStatus(JukyuStatus, _
-                                                                    drKojin(0).Item("ADDB_" & intKyuCnt.ToString).ToString, _
+                                                                    If(drKojin.Length > 0, drKojin(0).Item("ADDB_" & intKyuCnt.ToString).ToString, ""), _
                                                                     KasanKbn, "4")
 
                 If clsCommon.CheckSetValue(NormalValue) Then
@@ -559,7 +569,7 @@ Public Class frmSCPR010002
                 End If
 
                 NormalValue = clsCommon.ConvNullToZeroByJukyuStatus(JukyuStatus, _
-                                                                    drKojin(0).Item("ADDC_" & intKyuCnt.ToString).ToString, _
+                                                                    If(drKojin.Length > 0, drKojin(0).Item("ADDC_" & intKyuCnt.ToString).ToString, ""), _
                                                                     KasanKbn, "5")
 
                 If clsCommon.CheckSetValue(NormalValue) Then
@@ -576,7 +586,7 @@ Public Class frmSCPR010002
             decideSum2 = 0
             ' This DECIDE_SUM comes from g_dstData and becomes index 25, shown under 実績額. A
             ' non-numeric value leaves it 0.
-            If clsCommon.CheckSetValue(drKojin(0).Item("DECIDE_SUM")) Then
+            If drKojin.Length > 0 AndAlso clsCommon.CheckSetValue(drKojin(0).Item("DECIDE_SUM")) Then
                 Dim decideString As String = CType(drKojin(0).Item("DECIDE_SUM"), String)
                 If Long.TryParse(decideString, decideSum) Then
                     decideSum2 = CType(decideSum, Long)
@@ -627,9 +637,9 @@ Public Class frmSCPR010002
             '備考の更新
             Dim strCerId As String = Me.g_dstData.Tables("T_JKSDAITYO_BASE").Rows(Me.intBaseIndex).Item("CERTIFICATION_ID").ToString
             '個人交付情報テーブルに当該データがない場合はここで作成する
-            If Me.g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Count = 0 Then
-                ' Only an entirely empty table triggers creation. When the table already holds
-                ' rows, getInfoIndex decides which row receives the remark.
+            If Me.g_dstData.Tables("T_KOJINKOUFUINFO").Select("CERTIFICATION_ID='" & strCerId & "'").Length = 0 Then
+                ' Creation happens when no row carries the current ID. getInfoIndex then decides
+                ' which row receives the remark.
                 Me.InitMakeInfo(strCerId)
             End If
             intInfoIndex = Me.getInfoIndex(strCerId)
@@ -654,8 +664,8 @@ Public Class frmSCPR010002
 
         Try
             Me.g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Add()
-            ' Rows(0) is the new row because this is only called when the table was empty.
-            With Me.g_dstData.Tables("T_KOJINKOUFUINFO").Rows(0)
+            ' The last row is the new row because Rows.Add appends at the end.
+            With Me.g_dstData.Tables("T_KOJINKOUFUINFO").Rows(Me.g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Count - 1)
                 .Item("CERTIFICATION_ID") = strCerId
                 .Item("TARGET_YEAR") = clsDefine._intShoriNendo
                 .Item("APPLY_TIMES") = 1
