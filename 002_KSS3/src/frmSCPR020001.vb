@@ -948,6 +948,10 @@ Public Class frmSCPR020001
             Me.txtKanendoSum.Text = String.Empty
             Me.txtApplySum.Text = String.Empty
             Me.txtBikou.Text = String.Empty
+            Me.txtDecideSum.Text = String.Empty
+            Me.txtShortSum.Text = String.Empty
+            g_lKoufuDecideAmount = 0
+            g_lJissekiAmount = 0
 
         Catch ex As Exception
             Throw ex
