@@ -214,7 +214,7 @@ Partial Public Class frmSCRA010001
                         ''事業者IDを取得する
                         Dim strShogaiID As String = drBase.Item("CERTIFICATION_ID")
                         Dim strROWID As String = drBase.Item("ROW_ID")
-                        Dim iStatus As String = drBase.Item("STATUS")
+                        Dim iStatus As String = drBase.Item("STATUS").ToString()
                         ' Doubling single quotes keeps an ID like O'Neil inside its quoted
                         ' literal. This applies both to the SQL text and to the DataTable.Select
                         ' filters below, which use the same escape.
@@ -224,7 +224,7 @@ Partial Public Class frmSCRA010001
                         ' T_ rows are left as they are. Any other status clears the W_ rows for
                         ' the ID and rewrites the T_ rows, so afterwards the ID sits only in the
                         ' main tables. CDbl throws if STATUS is not numeric.
-                        If CDbl(iStatus) <> 4 Then
+                        If iStatus = "" OrElse CDbl(iStatus) <> 4 Then
 
                             ''-----------------------
                             ''通常の申請情報なら削除処理を実行
