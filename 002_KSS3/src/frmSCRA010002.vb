@@ -994,7 +994,7 @@ Public Class frmSCRA010002
             End If
 
         Catch ex As Exception
-            Call clsCommon.subException(Me, ex)
+            Throw
         Finally
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[" & FRM_NAME & "]" & "updateDataRow：終了", Nothing)
         End Try
@@ -1173,7 +1173,7 @@ Public Class frmSCRA010002
                     Call clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_004", "通し番号", "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
 
                     Return False
-                ElseIf Not clsCommon.CheckNumRange(.Value, 0, 9999) Then
+                ElseIf Not clsCommon.CheckNumRange(.Value, 1, 9999) Then
                     Call clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "通し番号", "1", "9999"), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
 
                     Return False
@@ -1643,6 +1643,7 @@ Public Class frmSCRA010002
 
         Catch ex As Exception
             Call clsCommon.subException(Me, ex)
+            Return False
         End Try
         Return True
     End Function
@@ -1835,7 +1836,7 @@ Public Class frmSCRA010002
             End If
 
         Catch ex As Exception
-            Call clsCommon.subException(Me, ex)
+            Throw
         Finally
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[" & FRM_NAME & "]" & "CalcData：終了", Nothing)
         End Try
