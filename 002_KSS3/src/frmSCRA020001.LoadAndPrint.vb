@@ -187,6 +187,7 @@ Partial Public Class frmSCRA020001
 
             '帳票出力設定:画面表示
             frmTmpPrt.ShowDialog()
+            frmTmpPrt.Dispose()
 
         Catch ex As Exception
             clsCommon.subException(Me, ex)
