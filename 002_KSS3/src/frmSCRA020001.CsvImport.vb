@@ -400,6 +400,7 @@ Partial Public Class frmSCRA020001
                 clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_004", "", "", ""), MessageBoxIcon.Asterisk, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
             Else
                 clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_005", mansyu, "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
+                Me.btnDecide.Hide()
             End If
             ' Printing stays hidden after an import; it is shown only after a display or save that
             ' returns rows.
