@@ -43,6 +43,7 @@ Partial Public Class frmSCRA030001
             ' successful insert.
             Dim frm As New frmCMFP010001(arReportID, arReportsParam, bDispFlg)
             frm.ShowDialog()
+            frm.Dispose()
 
         Catch ex As Exception
             '例外が発生した時の処理
@@ -83,6 +84,7 @@ Partial Public Class frmSCRA030001
                 ' made there. intDicideFlg is 1 once confirmation has run.
                 Dim frm As New frmSCRA030002(dstData, e.RowIndex, bDispFlg, intDicideFlg)
                 frm.ShowDialog()
+                frm.Dispose()
                 setDataGridView()
                 subProgress(Me, 2)
             End If
@@ -94,6 +96,7 @@ Partial Public Class frmSCRA030001
                     subProgress(Me, 1)
                     Dim frm As New frmSCRA030003(dstData, e.RowIndex, bDispFlg)
                     frm.ShowDialog()
+                    frm.Dispose()
                     setDataGridView()
                     subProgress(Me, 2)
                 Else
@@ -135,7 +138,7 @@ Partial Public Class frmSCRA030001
 
         Catch ex As Exception
             '例外が発生した時の処理
-            Throw ex
+            subException(Me, ex)
         Finally
             subProgress(Me, 2)
 
