@@ -496,7 +496,7 @@ Partial Public Class frmSCRA030001
                 If drJks.Item("STATUS") <> 4 Then   '削除
 
                     Dim strCertificationId As String = drJks.Item("CERTIFICATION_ID")
-                    foundJKSRow = oldJksTable.Tables(T_JKSDAITYO_BASE).Select("CERTIFICATION_ID = '" & strCertificationId & "'")
+                    foundJKSRow = oldJksTable.Tables(T_JKSDAITYO_BASE).Select("CERTIFICATION_ID = '" & Replace(strCertificationId, "'", "''") & "'")
 
                     If foundJKSRow.Length <> 0 Then
                         registerId = foundJKSRow(0).Item("REGISTER_ID")
