@@ -782,7 +782,7 @@ Public Class frmSCRA030002
             End If
 
         Catch ex As Exception
-            subException(Me, ex)
+            Throw
         Finally
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]updateDataRow：終了", FRM_ID, FRM_NAME), Nothing)
         End Try
@@ -922,8 +922,8 @@ Public Class frmSCRA030002
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_004", "通し番号", "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     Return False
                 End If
-                ' Accepts 0 through 9999, which fits the four-digit padding applied on save.
-                If Not CheckNumRange(.Value, 0, 9999) Then
+                ' Accepts 1 through 9999, which fits the four-digit padding applied on save.
+                If Not CheckNumRange(.Value, 1, 9999) Then
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "通し番号", "1", "9999"), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     Return False
                 End If
@@ -1220,6 +1220,7 @@ Public Class frmSCRA030002
 
         Catch ex As Exception
             subException(Me, ex)
+            Return False
         End Try
 
         Return True
@@ -1692,7 +1693,7 @@ Public Class frmSCRA030002
             End If
 
         Catch ex As Exception
-            subException(Me, ex)
+            Throw
         Finally
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]CalcData：終了", FRM_ID, FRM_NAME), Nothing)
         End Try
