@@ -660,6 +660,7 @@ Public Class frmSCRA030003
                 Return False
             End If
         Catch ex As Exception
+            Call subException(Me, ex)
             Return False
         Finally
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA030003][受給資格申請(単位制) 単位情報]DataCheck：終了", Nothing)
