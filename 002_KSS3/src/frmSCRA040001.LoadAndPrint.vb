@@ -293,10 +293,11 @@ Partial Public Class frmSCRA040001
             End If
 
             '印刷フォームへ
-            Dim objfrmCMFP010001 As New frmCMFP010001(arReportID, arReportsParam, bDispFlg)
-            ' The dialog is modal, so Finally, and with it the end of the progress display, waits
-            ' until the print form closes.
-            objfrmCMFP010001.ShowDialog()
+            Using objfrmCMFP010001 As New frmCMFP010001(arReportID, arReportsParam, bDispFlg)
+                ' The dialog is modal, so Finally, and with it the end of the progress display, waits
+                ' until the print form closes.
+                objfrmCMFP010001.ShowDialog()
+            End Using
 
         Catch ex As Exception
             Throw ex
