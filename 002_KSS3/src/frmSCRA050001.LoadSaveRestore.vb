@@ -99,6 +99,7 @@ Partial Public Class frmSCRA050001
             ' data is loaded, passes True.
             frmNew = New frmCMFP010001(g_arReportID, g_arReportsParam, bln印刷可能)
             frmNew.ShowDialog()
+            frmNew.Dispose()
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
@@ -172,8 +173,9 @@ Partial Public Class frmSCRA050001
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_005", "", "", ""), MessageBoxIcon.Warning, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     '画面モードを更新
                     g_intDispMode = 0
-                    ' Exit Sub still runs Finally; the mode goes back to 0, but setDisplayMode is
-                    ' not called on this path.
+                    setDisplayMode(g_intDispMode)
+                    ' Exit Sub still runs Finally; the mode goes back to 0 and the display is
+                    ' set to match it on this path.
                     Exit Sub
                 End If
 
