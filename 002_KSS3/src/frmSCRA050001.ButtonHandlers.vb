@@ -522,10 +522,11 @@ Partial Public Class frmSCRA050001
 
                     ' The edit form gets both the working data set and g_dstCopy. The grid is
                     ' rebuilt after the dialog closes so that any edits made there are shown.
-                    Dim frmEdit As New frmSCRA050002(g_dstData, g_dstCopy, e.RowIndex)
+                    Using frmEdit As New frmSCRA050002(g_dstData, g_dstCopy, e.RowIndex)
 
-                    'frmEditの表示
-                    frmEdit.ShowDialog()
+                        'frmEditの表示
+                        frmEdit.ShowDialog()
+                    End Using
 
                     ' データグリッドをセット
                     setDataGridView()
