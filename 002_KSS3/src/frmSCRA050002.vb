@@ -1160,7 +1160,7 @@ Public Class frmSCRA050002
             '初期設定
             Dim blnIsDofukenminzeiUse As Boolean = CBool(clsCommon.IsDofukenminzeiUse(dgvEdit3(0, 0).Value.tostring))
             With dgvEdit3.Columns(0).DefaultCellStyle
-                ' Checked: the guardian 1 amounts stay open, and the guardian 2 amounts stay open
+                ' Checked: the municipal amounts stay open, and the prefectural amounts stay open
                 ' only when the prefectural tax applies; otherwise they are cleared and locked.
                 ' The category is emptied and locked, and the total reflects whatever amounts
                 ' remain.
@@ -1173,11 +1173,11 @@ Public Class frmSCRA050002
                         clsCommon.dgvReadOnlyColumn(dgvEdit3, 6, False)
                     Else
                         clsCommon.dgvReadOnlyColumn(dgvEdit3, 2, False)
-                        clsCommon.dgvReadOnlyColumn(dgvEdit3, 3, False)
-                        clsCommon.dgvReadOnlyColumn(dgvEdit3, 5, True)
+                        clsCommon.dgvReadOnlyColumn(dgvEdit3, 3, True)
                         ' Assigning a dgvEdit3 cell raises CellValueChanged, which re-enters this
                         ' method with flg False.
-                        dgvEdit3(5, 0).Value = ""
+                        dgvEdit3(3, 0).Value = ""
+                        clsCommon.dgvReadOnlyColumn(dgvEdit3, 5, False)
                         clsCommon.dgvReadOnlyColumn(dgvEdit3, 6, True)
                         dgvEdit3(6, 0).Value = ""
                     End If
