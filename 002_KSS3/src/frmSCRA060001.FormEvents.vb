@@ -265,6 +265,7 @@ Partial Public Class frmSCRA060001
             ' This opens whether or not UpdatePrintData succeeded, because the message above does
             ' not stop the flow.
             objfrmCMFP010001.ShowDialog()
+            objfrmCMFP010001.Dispose()
 
         Catch ex As Exception
             '例外情報発生時の処理を行う
