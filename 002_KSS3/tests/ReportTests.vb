@@ -145,6 +145,18 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub ApprovalListPrintsAStudentWithoutRemainingPeriod()
+        Dim db = SelectSchool("04")                                   ' KokusiYoshiki05-1.rpx
+        Student(db, "C0005", "高橋四郎", "0", 31, "01", "2")
+        Student(db, "C0005", "高橋四郎", "0", 32, "04", "2")
+        Sql(db, "UPDATE T_SHINSEIINFO SET SETVALUE='2', SETVALUE2=NULL WHERE SERIAL_NUMBER=31")
+        Sql(db, "INSERT INTO T_JKSDAITYO_SYUNYU (CERTIFICATION_ID,SERIAL_NUMBER,KASAN_KBN) VALUES ('C0005',32,'2')")
+        Export({"051"})
+        Dim list = PdfText(OutFile("帳票_*資格認定結果一覧_*.pdf"), 2)
+        Assert.Contains("高橋四郎", list)
+    End Sub
+
+    <Fact>
     Public Sub ReportWithoutDataIsReportedAndWritesNoFile()
         SelectSchool("04")
         Dim msgs = Export({"230"})
