@@ -199,6 +199,20 @@ Public Class SelectionMasterTests
     End Sub
 
     <Fact>
+    Public Sub SchoolMasterDoesNotCarryThePreviousRowsCourseToARowWhoseCourseIsNotListed()
+        Sql("MASTER.db", "INSERT INTO M_SCHOOL (TDFK_ID,SCHOOL_SYU,SCHOOL_ID,COURSE,SCHOOL_NAME,SETTISYA_KBN,SETTISYA_ID,DELETE_FLG) VALUES ('013','02','0004','99','南風高等学校','','',0)")
+        Using New MsgCatcher
+            Dim frm As New frmCMMM020001
+            frm.Show()
+            Pick(frm.dgvMain, Function(r) CStr(r.Cells(0).Value) = "0103")
+            Pick(frm.dgvMain, Function(r) CStr(r.Cells(0).Value) = "0004")
+            Assert.Equal(-1, frm.cmbCourse.SelectedIndex)
+            frm.btnUpdate.PerformClick()
+            Assert.Equal("0", Q("MASTER.db", "SELECT COUNT(*) FROM M_SCHOOL WHERE SCHOOL_ID='0004' AND COURSE='02'"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DeletingASchoolAsksAgainWhenItsLedgerHasRowsAndKeepsItsDatabase()
         Sql("MASTER.db", "INSERT INTO M_DATABASE_INFO (TDFK_ID,SCHOOL_SYU,SCHOOL_ID,COURSE,DATABASE_NAME) VALUES ('013','02','0001','01','013020001.db')")
         Sql(SchoolDb("013020001.db"), "INSERT INTO T_JKSDAITYO_BASE (SCHOOL_SYU,SCHOOL_ID,COURSE,DELETE_FLG) VALUES ('02','0001','01','0')")
