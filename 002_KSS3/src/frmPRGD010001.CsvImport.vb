@@ -20,8 +20,7 @@ Partial Public Class frmPRGD010001
     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
     Private Function CsvFileInput(ByVal p_strFileName As String) As Boolean
 
-        ' Returns False only when the school is gone or a count check fails. Reaching the end
-        ' gives True, even after a failed CSV read, where the MSG_005 warning is the only sign.
+        ' Returns False when the school is gone, a count check fails or the CSV read fails.
         Dim bolRtn As Boolean = False
         'メソッド名
         Const THIS_METHOD_NAME As String = "CsvFileInput"
@@ -59,10 +58,9 @@ Partial Public Class frmPRGD010001
             bFlg = clsCsvCommon.InputCSV(11, p_strFileName, ArryHEADWK, iIncnt, strErrInf)
 
             If bFlg = True Then
-                ' Rows 0 to 3 are header rows and rows from 4 on are students. With four rows or
-                ' fewer nothing is written, yet the code below still commits, refreshes, deletes
-                ' the file and shows MSG_004.
-                If ArryHEADWK.Count > 4 Then
+                ' Rows 0 to 3 are header rows and rows from 4 on are students, so a file with the
+                ' header rows alone is checked and written with no student.
+                If ArryHEADWK.Count >= 4 Then
 
                     g_strInCsvFileName = ArryHEADWK(0).strCSVFileName
                     '申請回数
@@ -266,6 +264,7 @@ Partial Public Class frmPRGD010001
                 clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_005", iIncnt.ToString, strErrInf, ""), MessageBoxIcon.Warning, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 g_iDispMode = 0
                 dispParts(g_iDispMode)
+                Return bolRtn
             End If
 
             bolRtn = True
