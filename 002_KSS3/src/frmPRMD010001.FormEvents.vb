@@ -457,6 +457,7 @@ Partial Public Class frmPRMD010001
                                         g_alReportsParam, _
                                         blnDispSakuseiHidden)
             frmForm.ShowDialog()
+            frmForm.Dispose()
 
         Catch ex As Exception
             Call clsCommon.subException(Me, ex)
@@ -607,7 +608,7 @@ Partial Public Class frmPRMD010001
                 aryTKSDAITYO_BK = g_dstCopy.Tables("T_JKSDAITYO_BASE").Select("CERTIFICATION_ID = '" & strRowId & "'")
                 ' Only a credit flag of "1" gets its master label, and any other value shows
                 ' blank.
-                If aryTKSDAITYO(0)("CREDIT_FLAG") = "1" Then
+                If aryTKSDAITYO(0)("CREDIT_FLAG").ToString() = "1" Then
                     strCreditFlag = clsCommon.ConvCodeMaster(C_CATEGORY_CREDIT_FLAG, aryTKSDAITYO(0)("CREDIT_FLAG").ToString())
                 Else
                     strCreditFlag = ""
