@@ -110,6 +110,7 @@ Partial Public Class frmPRPD010001
             '認定書出力画面を表示
             frmDisplay = New frmCMFP020001(g_arReportID, g_arReportsParam, blnSyneinFlg)
             frmDisplay.ShowDialog()
+            frmDisplay.Dispose()
 
         Catch ex As System.Exception
             '例外エラー発生時の処理
@@ -151,6 +152,7 @@ Partial Public Class frmPRPD010001
                 frmDisplay = New frmPRPD010002(g_dstData, g_dstCopy, e.RowIndex)
                 'モーダル
                 frmDisplay.ShowDialog()
+                frmDisplay.Dispose()
                 '終了後、収入状況審査画面の一覧を更新
                 SetDataGridView()
                 '進捗非表示
