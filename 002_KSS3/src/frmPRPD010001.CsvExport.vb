@@ -179,7 +179,7 @@ Partial Public Class frmPRPD010001
                 For Each drGridView As DataRow In g_dstData.Tables("T_SHINSEIINFO").Rows
                     ' One application with kubun "01", value "99" and an empty reason stops the
                     ' whole save. The message names the first such ID found.
-                    If drGridView("CURRENT_APPLY_KUBUN") = "01" AndAlso drGridView("SETVALUE") = "99" AndAlso drGridView("REASON") = "" Then
+                    If drGridView("CURRENT_APPLY_KUBUN") = "01" AndAlso drGridView("SETVALUE") = "99" AndAlso drGridView("REASON").ToString = "" Then
                         clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_019", drGridView("CERTIFICATION_ID").ToString, "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                         Exit Sub
                     End If
