@@ -397,6 +397,25 @@ Public Class PrefectureReviewTests
     End Sub
 
     <Fact>
+    Public Sub NotApplyingBeforeThePrefecturalTaxStartLocksOnlyThePrefecturalAmounts()
+        Using msgs As New MsgCatcher
+            Dim frm = ImportIncome()
+            clsDefine._dtSyunyuDofukenminzeiStartYm = New Date(_nendo + 1, 4, 1)  ' the start month lies before it
+            Dim locked As Boolean() = Nothing
+            OnDialog(Of frmPRPD010002)(
+                Sub(d)
+                    d.chkShinseiShinaiHito.Checked = True   ' 申請しない人
+                    locked = {2, 3, 5, 6}.Select(Function(c) d.dgvEdit4(c, 0).ReadOnly).ToArray()
+                    d.btnClose.PerformClick()
+                End Sub)
+            ClickCell(frm, frm.dgvRegister, 1, 0)
+            Assert.Empty(DialogTrouble)
+            ' guardian 1 and 2: municipal amount open, prefectural amount locked
+            Assert.Equal({False, True, False, True}, locked)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub IncomeReviewPrintsTheResultListAndTheLimitNotices()
         Dim frm As frmPRPD010001
         Using msgs As New MsgCatcher
