@@ -188,6 +188,7 @@ Partial Public Class frmPRRA020001
             ' ShowDialog blocks until the report dialog is closed, so the progress bar stays on
             ' until then.
             frm.ShowDialog()
+            frm.Dispose()
 
         Catch ex As Exception
             '例外エラー
