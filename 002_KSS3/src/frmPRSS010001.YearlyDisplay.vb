@@ -230,6 +230,7 @@ Partial Public Class frmPRSS010001
                     '子画面の表示
                     Dim frmPRSS010002 As New frmPRSS010002(g_dstData, alSelect)
                     frmPRSS010002.ShowDialog()
+                    frmPRSS010002.Dispose()
 
                     ' The first entry the dialog places in alSelect is used, and if the dialog
                     ' closes without adding one, "" is returned.
