@@ -219,12 +219,6 @@ Partial Public Class frmSCGD020001
                     'T_KANENDO_SIKYU_INFO登録、修正処理
                     clsDBC.Execute(createSQL_InsertKanendoSikyuInfo(g_dstData.Tables("T_KANENDO_SIKYU_INFO").Rows(0), iKoufu))
 
-
-                    clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_009"), _
-                                                                             MessageBoxIcon.Information, _
-                                                                             MessageBoxButtons.OK, _
-                                                                             MessageBoxDefaultButton.Button1) 'MSG_009:登録しました。
-
                     ' After saving, the screen switches to reference mode. The report parameter at
                     ' index 4 takes the saved school serial.
                     g_iDispMode = 2
@@ -248,6 +242,11 @@ Partial Public Class frmSCGD020001
 
                     'コミット
                     clsDBC.Commit()
+                    ' The message is shown only after the CSV and the commit have succeeded.
+                    clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_009"), _
+                                                                             MessageBoxIcon.Information, _
+                                                                             MessageBoxButtons.OK, _
+                                                                             MessageBoxDefaultButton.Button1) 'MSG_009:登録しました。
                     Return 0
 
                 Catch ex As Exception
@@ -398,12 +397,6 @@ Partial Public Class frmSCGD020001
 
                     Next
 
-                    '取消完了メッセージを表示する
-                    clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_027"), _
-                                                                  MessageBoxIcon.Information, _
-                                                                  MessageBoxButtons.OK, _
-                                                                  MessageBoxDefaultButton.Button1)
-
                     ' Mode 4 is passed to csvFileOut so the exported file reflects the cancel. As
                     ' in dataInsert, it is written before the commit and deleted if the commit
                     ' fails.
@@ -411,12 +404,8 @@ Partial Public Class frmSCGD020001
                     '20140108 CSVファイル出力文字コード対応
                     csvFileOut(g_iDispMode)
 
-                    'データクリア
-                    clearDispData()
-
                     'コミット
                     clsDBC.Commit()
-                    Return 0
 
                 Catch ex As Exception
                     'ロールバック
@@ -431,6 +420,16 @@ Partial Public Class frmSCGD020001
                     clsDBC.Close()
                 End Try
             End Using
+
+            '取消完了メッセージを表示する
+            clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_027"), _
+                                                          MessageBoxIcon.Information, _
+                                                          MessageBoxButtons.OK, _
+                                                          MessageBoxDefaultButton.Button1)
+
+            'データクリア
+            clearDispData()
+            Return 0
 
         Catch ex As Exception
             Throw ex
