@@ -311,10 +311,9 @@ Partial Public Class frmSCGD020001
 
             End If
 
-            ' When the output folder check fails the export ends quietly without writing and
-            ' without an error.
+            ' On failure this throws without writing, so the caller rolls back.
             If Not (clsCommon.funcCheckFolder(g_OutputPath)) Then
-                Exit Sub
+                Throw New DirectoryNotFoundException(g_OutputPath)
             End If
             g_strCsvFullFileName = Path.Combine(g_OutputPath, g_strCsvFullFileName)
             clsCsvCommon.OutputCSV(g_strCsvFullFileName, arHeaderInfo, False, True)
