@@ -336,6 +336,28 @@ Public Class PrefectureReviewTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PagingPastARecordMarkedNotApplyingKeepsTheNextRecordsDecision()
+        ' 田中 comes marked as not applying (申請しない人); 中村 is refused by hand in the detail
+        PutCsv("01_資格認定申請", "A-1-2", Header(1, 0).Concat(A12Student("0130400040000000011", "田中　一郎", 20, 100000, "2").Select(Function(l) l.Replace("|74||", "|74|1|"))).
+                                                    Concat(A12Student("0130400040000000012", "中村　二郎", 10, 100000, "2")))
+        Dim frm = OpenForm(Of frmPRRA020001)()
+        Using msgs As New MsgCatcher
+            frm.btnCsvIn.PerformClick()
+            OnDialog(Of frmPRRA020002)(
+                Sub(d)
+                    d.dgvEdit4(0, 0).Value = "不可"
+                    d.dgvEdit4(1, 0).Value = "書類確認中"
+                    d.btnDecideFront.PerformClick()         ' 反映して戻る: 田中
+                    d.btnDecideBack.PerformClick()          ' 反映して次へ: 中村 again
+                    d.btnDecideEnd.PerformClick()
+                End Sub)
+            ClickCell(frm, frm.dgvRegister, 0, 1)
+            Assert.Empty(DialogTrouble)
+            Assert.Equal("不可", frm.dgvRegister(5, 1).Value)
+        End Using
+    End Sub
+
     ''' <summary>An A-15 income notification for the two confirmed applicants (37 fields a record).</summary>
     Private Function A15(serial As Integer, studentSerial As Integer, income1 As Integer) As String()
         ' applicant 1 comes with the income limit category (1), applicant 2 without an addition (2)
