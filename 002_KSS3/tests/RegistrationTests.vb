@@ -335,6 +335,24 @@ Public Class RegistrationTests
     End Sub
 
     <Fact>
+    Public Sub FeeAndReductionTypedWithTheMonthSuffixAreComparedAsAmounts()
+        ' the grid takes "10000月" as 10000; a reduction of 9,000 below a fee of 10,000 is a valid change
+        Dim sent = AtSchool(Sub() SchoolApplies(
+            Change(3, "授業料変更", Sub(d)
+                                    ' the columns the kind opens, as picking it in the combo does
+                                    d.GetType().GetMethod("setDgvReadOnlyColumnWithEvent", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(d, Nothing)
+                                    For Each typed In {Tuple.Create(1, "10000月"), Tuple.Create(2, "9000月")}
+                                        d.dgvEdit3.CurrentCell = d.dgvEdit3(typed.Item1, 0)
+                                        d.dgvEdit3.BeginEdit(True)
+                                        d.dgvEdit3.EditingControl.Text = typed.Item2
+                                        d.dgvEdit3.EndEdit()
+                                    Next
+                                    d.dgvEdit4(1, 0).Value = New Date(2024, 10, 1)
+                                End Sub)))
+        Assert.Single(sent, Function(f) f.EndsWith("_A-14.csv"))
+    End Sub
+
+    <Fact>
     Public Sub ImportRefusesMissingFileUnknownStudentOlderApplicationAndQuotedRow()
         Using msgs As New MsgCatcher
             ' no A-10 at all
