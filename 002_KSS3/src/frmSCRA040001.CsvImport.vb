@@ -461,6 +461,7 @@ Partial Public Class frmSCRA040001
             Else
                 '指定されたCSVファイルが存在しません。
                 clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_005", strTargetFormNm, "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
+                btnDecide.Hide()
             End If
 
             ' Print stays hidden after both a successful import and a failed one.
