@@ -422,6 +422,7 @@ Partial Public Class frmSCRA010001
 
             frmPrint = New frmCMFP010001(arReportID, arReportsParam, bDispFlg)
             frmPrint.ShowDialog()
+            frmPrint.Dispose()
 
         Catch ex As Exception
             clsCommon.subException(Me, ex)
@@ -468,6 +469,7 @@ Partial Public Class frmSCRA010001
 
                 frmResult = New frmSCRA010002(dstData, e.RowIndex, bDispFlg, intDicideFlg)
                 frmResult.ShowDialog()
+                frmResult.Dispose()
 
                 ' The grid is rebuilt after the dialog closes, so changes made on the detail
                 ' screen appear in the list.
