@@ -590,6 +590,25 @@ Public Class SchoolResultTests
     End Sub
 
     <Fact>
+    Public Sub CertificationResultThatFailsToReadAfterAnImportCannotBeConfirmed()
+        Round(1, "01")
+        Applicant("1301010001", "山田一郎", 1, 1)
+        PutCsv("02_資格認定結果", "_A-5.csv", {Header(1), A5Row("1301010001", "山田一郎", "2")})
+        Using msgs As New MsgCatcher(DialogResult.Yes)
+            Dim frm As New frmSCRA020001
+            frm.Show()
+            frm.btnCsvIn.PerformClick()
+            Assert.Equal(1, frm.dgvRegister.Rows.Count)
+            PutCsv("02_資格認定結果", "_A-5.csv", {Header(1), A5Row("1301010001", "山田一郎", "2").Substring(2)})
+            frm.btnCsvIn.PerformClick()                                     ' a row short of one field empties the list
+            frm.txtCBunSyoNoOk.Text = "教第1号"
+            frm.txtCBunSyoNoNg.Text = "教第2号"
+            frm.btnDecide.PerformClick()
+            Assert.Equal("1", Value("SELECT STATUS FROM T_STATE_MANAGE WHERE SERIAL_NUMBER=1"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub IncomeCsvWithABrokenRowIsNotRead()
         Certified("山田一郎")
         File.WriteAllLines(Path.Combine(clsDefine._strConfCsvInFolder, "00_生徒情報", "syunyu.csv"),
