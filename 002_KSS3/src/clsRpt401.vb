@@ -294,7 +294,8 @@ Public Class clsRpt401
             sql.AppendLine("AND (T_JKSDAITYO_BASE.COURSE = M_SCHOOL.COURSE)) ")
             sql.AppendLine("INNER JOIN ")
             sql.AppendLine("MASTERDB.M_SCL_SETTISYA AS M_SCL_SETTISYA ")
-            sql.AppendLine("ON (M_SCHOOL.SETTISYA_KBN = M_SCL_SETTISYA.SETTISYA_KBN) ")
+            sql.AppendLine("ON (M_SCHOOL.TDFK_ID = M_SCL_SETTISYA.TDFK_ID) ")
+            sql.AppendLine("AND (M_SCHOOL.SETTISYA_KBN = M_SCL_SETTISYA.SETTISYA_KBN) ")
             sql.AppendLine("AND (M_SCHOOL.SETTISYA_ID = M_SCL_SETTISYA.SETTISYA_ID)) ")
             ''''''-->当初
             sql.AppendLine("LEFT JOIN ")
@@ -495,7 +496,8 @@ Public Class clsRpt401
             sql.AppendLine("AND (T_JKSDAITYO_BASE.COURSE = M_SCHOOL.COURSE)) ")
             sql.AppendLine("INNER JOIN ")
             sql.AppendLine("MASTERDB.M_SCL_SETTISYA AS M_SCL_SETTISYA ")
-            sql.AppendLine("ON (M_SCHOOL.SETTISYA_KBN = M_SCL_SETTISYA.SETTISYA_KBN) ")
+            sql.AppendLine("ON (M_SCHOOL.TDFK_ID = M_SCL_SETTISYA.TDFK_ID) ")
+            sql.AppendLine("AND (M_SCHOOL.SETTISYA_KBN = M_SCL_SETTISYA.SETTISYA_KBN) ")
             sql.AppendLine("AND (M_SCHOOL.SETTISYA_ID = M_SCL_SETTISYA.SETTISYA_ID)) ")
             ''''''-->当初
             sql.AppendLine("LEFT JOIN ")
