@@ -259,11 +259,15 @@ Public Class clsRpt262
                 strKey = dsReport.Tables("REPORT_TABLE").Rows(i).Item("CERTIFICATION_ID").ToString
 
                 'strKeyに該当する行数を取得する
-                cnt = dsReport.Tables("REPORT_TABLE").Select("CERTIFICATION_ID = '" & strKey.Replace("'", "''") & "'").Count
+                ' Counts this row and the rows directly after it that carry the same ID.
+                cnt = 1
+                Do While i + cnt < dsReport.Tables("REPORT_TABLE").Rows.Count AndAlso dsReport.Tables("REPORT_TABLE").Rows(i + cnt).Item("CERTIFICATION_ID").ToString = strKey
+                    cnt += 1
+                Loop
 
-                ' Counts every row with this ID in the whole table and assumes they sit at i to
-                ' i+cnt-1, which relies on the SQL ordering rows by certification ID. For an ID on
-                ' rows 4, 5 and 6, cnt is 3, rows 5 and 6 are blanked and rowCount drops by 2.
+                ' The range i to i+cnt-1 covers only the adjacent rows with this ID, which the SQL
+                ' ordering groups together. For an ID on rows 4, 5 and 6, cnt is 3, rows 5 and 6
+                ' are blanked and rowCount drops by 2.
                 If cnt >= 2 Then
                     For j = i + 1 To i + cnt - 1
 
