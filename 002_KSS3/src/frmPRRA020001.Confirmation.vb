@@ -377,7 +377,7 @@ Partial Public Class frmPRRA020001
                     ' The first row still under review ("99") that has an empty rejection reason
                     ' stops the whole confirmation, and its ID is shown in MSG_019.
                     If drBase("CERTIFICATE_STATUS") = "99" Then '認定結果が審査中のもの
-                        If drBase("REASON") = "" Then '不認可区分が空であれば、警告メッセージを出す
+                        If drBase("REASON").ToString = "" Then '不認可区分が空であれば、警告メッセージを出す
                             clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_019", drBase("CERTIFICATION_ID").ToString()), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                             Exit Sub
                         End If
