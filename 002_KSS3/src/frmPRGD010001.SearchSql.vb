@@ -47,9 +47,10 @@ Partial Public Class frmPRGD010001
 
                         Dim i64TempNo As Int64 = 0
                         g_iCsvSchoolSerialNo = 0
+                        g_iSchoolSerialNo = 0
                         ' Only the first CSV row is read. The parsed value goes to
                         ' g_iSchoolSerialNo, which every check below compares against. If parsing
-                        ' fails, it keeps whatever value it had before. CType throws
+                        ' fails, it stays at 0 and the serial checks below reject it. CType throws
                         ' OverflowException for a number outside the Integer range.
                         If Int64.TryParse(ALTable(0).strSinSeiKai, i64TempNo) = True Then
                             g_iSchoolSerialNo = CType(i64TempNo, Integer)
