@@ -177,6 +177,7 @@ Public Class frmSCMD010001
                 clsCommon.subProgress(Me, 1)
                 Dim frmEdit As New frmSCMD010002(g_dstData, e.RowIndex, g_intDispMode, g_dstCopy)
                 frmEdit.ShowDialog()
+                frmEdit.Dispose()
                 setDataGridView()
                 clsCommon.subProgress(Me, 2)
             End If
