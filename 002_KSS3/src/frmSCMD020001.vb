@@ -165,6 +165,7 @@ Public Class frmSCMD020001
                     clsCommon.subProgress(Me, 1)
                     Dim frmEdit As New frmSCMD020002(g_dstData, e.RowIndex, g_intDispMode, g_dstCopy)
                     frmEdit.ShowDialog()
+                    frmEdit.Dispose()
                     setDataGridView()
                     clsCommon.subProgress(Me, 2)
                 Else
@@ -176,6 +177,7 @@ Public Class frmSCMD020001
                     clsCommon.subProgress(Me, 1)
                     Dim frmUnit As New frmSCMD020003(g_dstData, e.RowIndex, g_intDispMode, g_dstCopy)
                     frmUnit.ShowDialog()
+                    frmUnit.Dispose()
                     setDataGridView()
                     clsCommon.subProgress(Me, 2)
                 End If
