@@ -388,6 +388,7 @@ Public Class frmSCMD030001
             '帳票プレビュー画面オープン
             formFP = New frmCMFP010001(g_alReportID, g_alReportsParam, blnisDirectExport)
             formFP.ShowDialog()
+            formFP.Dispose()
 
         Catch ex As Exception
             clsCommon.subException(Me, ex)
