@@ -325,6 +325,7 @@ Partial Public Class frmSCSS020001
                 Dim ofrmSCSS020002 As frmSCSS020002
                 ofrmSCSS020002 = New frmSCSS020002(g_dstData, arr)
                 ofrmSCSS020002.ShowDialog()
+                ofrmSCSS020002.Dispose()
                 ' The chosen ID is read from the list filled by the selection screen. If the list
                 ' is still empty, an empty ID is returned.
                 If arr.Count > 0 Then
