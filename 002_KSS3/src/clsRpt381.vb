@@ -145,13 +145,13 @@ Public Class clsRpt381
                         ' Source columns are indexed by j, but the target column name comes from
                         ' funcGetMonth(j). Which report month a value lands in therefore follows
                         ' that function's mapping.
-                        .Rows(k)(funcGetMonth(j).ToString & "MONTH_1") = ConvNullToZeroByJukyuStatus(dtRow("JUKYU_STATE_" & j.ToString).ToString, convReportDispZeroAmountComma(dtRow("BASE_" & j.ToString.ToString), True), "", "")
+                        .Rows(k)(funcGetMonth(j).ToString & "MONTH_1") = ConvNullToZeroByJukyuStatus(dtRow("JUKYU_STATE_" & j.ToString).ToString, convReportDispZeroAmountComma(dtRow("BASE_" & j.ToString), True), "", "")
                         ' Additional slots pass KASAN_KBN_n with their own code ("3", "4", "5" for
                         ' ADDA, ADDB, ADDC). Base and SUM slots pass empty strings instead.
-                        .Rows(k)(funcGetMonth(j).ToString & "MONTH_2") = ConvNullToZeroByJukyuStatus(dtRow("JUKYU_STATE_" & j.ToString).ToString, convReportDispZeroAmountComma(dtRow("ADDA_" & j.ToString.ToString), True), dtRow("KASAN_KBN_" & j.ToString).ToString, "3")
-                        .Rows(k)(funcGetMonth(j).ToString & "MONTH_3") = ConvNullToZeroByJukyuStatus(dtRow("JUKYU_STATE_" & j.ToString).ToString, convReportDispZeroAmountComma(dtRow("ADDB_" & j.ToString.ToString), True), dtRow("KASAN_KBN_" & j.ToString).ToString, "4")
-                        .Rows(k)(funcGetMonth(j).ToString & "MONTH_4") = ConvNullToZeroByJukyuStatus(dtRow("JUKYU_STATE_" & j.ToString).ToString, convReportDispZeroAmountComma(dtRow("ADDC_" & j.ToString.ToString), True), dtRow("KASAN_KBN_" & j.ToString).ToString, "5")
-                        .Rows(k)(funcGetMonth(j).ToString & "MONTH_5") = ConvNullToZeroByJukyuStatus(dtRow("JUKYU_STATE_" & j.ToString).ToString, convReportDispZeroAmountComma(dtRow("SUM_" & j.ToString.ToString), True), "", "")
+                        .Rows(k)(funcGetMonth(j).ToString & "MONTH_2") = ConvNullToZeroByJukyuStatus(dtRow("JUKYU_STATE_" & j.ToString).ToString, convReportDispZeroAmountComma(dtRow("ADDA_" & j.ToString), True), dtRow("KASAN_KBN_" & j.ToString).ToString, "3")
+                        .Rows(k)(funcGetMonth(j).ToString & "MONTH_3") = ConvNullToZeroByJukyuStatus(dtRow("JUKYU_STATE_" & j.ToString).ToString, convReportDispZeroAmountComma(dtRow("ADDB_" & j.ToString), True), dtRow("KASAN_KBN_" & j.ToString).ToString, "4")
+                        .Rows(k)(funcGetMonth(j).ToString & "MONTH_4") = ConvNullToZeroByJukyuStatus(dtRow("JUKYU_STATE_" & j.ToString).ToString, convReportDispZeroAmountComma(dtRow("ADDC_" & j.ToString), True), dtRow("KASAN_KBN_" & j.ToString).ToString, "5")
+                        .Rows(k)(funcGetMonth(j).ToString & "MONTH_5") = ConvNullToZeroByJukyuStatus(dtRow("JUKYU_STATE_" & j.ToString).ToString, convReportDispZeroAmountComma(dtRow("SUM_" & j.ToString), True), "", "")
                     Next
                     ' Totals come from the stored DECIDE_* sums and are not recomputed from the
                     ' monthly cells above.

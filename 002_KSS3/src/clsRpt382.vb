@@ -274,19 +274,19 @@ Public Class clsRpt382
 
                         '各月[基本額]受給対象額 - 空白 or [0]円 設定変更２０１３/１１/１２
                         .Rows(lngCount)(clsReportcommon.funcGetMonth(intMonth).ToString & "MONTH_5") _
-                        = clsCommon.ConvNullToZeroByJukyuStatus(drRecord("JUKYU_STATE_" & intMonth.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(drRecord("BASE_" & intMonth.ToString.ToString), True), "", "")
+                        = clsCommon.ConvNullToZeroByJukyuStatus(drRecord("JUKYU_STATE_" & intMonth.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(drRecord("BASE_" & intMonth.ToString), True), "", "")
                         'AddA
                         .Rows(lngCount)(clsReportcommon.funcGetMonth(intMonth).ToString & "MONTH_6") _
-                        = clsCommon.ConvNullToZeroByJukyuStatus(drRecord("JUKYU_STATE_" & intMonth.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(drRecord("ADDA_" & intMonth.ToString.ToString), True), drRecord("KASAN_KBN_" & intMonth.ToString).ToString, "3")
+                        = clsCommon.ConvNullToZeroByJukyuStatus(drRecord("JUKYU_STATE_" & intMonth.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(drRecord("ADDA_" & intMonth.ToString), True), drRecord("KASAN_KBN_" & intMonth.ToString).ToString, "3")
                         'AddB
                         .Rows(lngCount)(clsReportcommon.funcGetMonth(intMonth).ToString & "MONTH_7") _
-                        = clsCommon.ConvNullToZeroByJukyuStatus(drRecord("JUKYU_STATE_" & intMonth.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(drRecord("ADDB_" & intMonth.ToString.ToString), True), drRecord("KASAN_KBN_" & intMonth.ToString).ToString, "4")
+                        = clsCommon.ConvNullToZeroByJukyuStatus(drRecord("JUKYU_STATE_" & intMonth.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(drRecord("ADDB_" & intMonth.ToString), True), drRecord("KASAN_KBN_" & intMonth.ToString).ToString, "4")
                         'AddC
                         .Rows(lngCount)(clsReportcommon.funcGetMonth(intMonth).ToString & "MONTH_8") _
-                        = clsCommon.ConvNullToZeroByJukyuStatus(drRecord("JUKYU_STATE_" & intMonth.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(drRecord("ADDC_" & intMonth.ToString.ToString), True), drRecord("KASAN_KBN_" & intMonth.ToString).ToString, "5")
+                        = clsCommon.ConvNullToZeroByJukyuStatus(drRecord("JUKYU_STATE_" & intMonth.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(drRecord("ADDC_" & intMonth.ToString), True), drRecord("KASAN_KBN_" & intMonth.ToString).ToString, "5")
                         '各月 月合計
                         .Rows(lngCount)(clsReportcommon.funcGetMonth(intMonth).ToString & "MONTH_TOTAL") _
-                        = clsCommon.ConvNullToZeroByJukyuStatus(drRecord("JUKYU_STATE_" & intMonth.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(drRecord("SUM_" & intMonth.ToString.ToString), True), "", "")
+                        = clsCommon.ConvNullToZeroByJukyuStatus(drRecord("JUKYU_STATE_" & intMonth.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(drRecord("SUM_" & intMonth.ToString), True), "", "")
 
                     Next
 

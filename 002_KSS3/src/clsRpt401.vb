@@ -145,11 +145,11 @@ Public Class clsRpt401
                         ' return 1 to 12 for every i, or the column lookup throws. Slots 2 to 4
                         ' pair ADDA, ADDB and ADDC with the codes "3", "4" and "5", which are
                         ' checked against KASAN_KBN. Base and sum pass empty codes.
-                        .Rows(index)(clsReportcommon.funcGetMonth(i).ToString & "MONTH_1") = clsCommon.ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(dr("BASE_" & i.ToString.ToString), True), "", "")
-                        .Rows(index)(clsReportcommon.funcGetMonth(i).ToString & "MONTH_2") = clsCommon.ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(dr("ADDA_" & i.ToString.ToString), True), dr("KASAN_KBN_" & i.ToString).ToString, "3")
-                        .Rows(index)(clsReportcommon.funcGetMonth(i).ToString & "MONTH_3") = clsCommon.ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(dr("ADDB_" & i.ToString.ToString), True), dr("KASAN_KBN_" & i.ToString).ToString, "4")
-                        .Rows(index)(clsReportcommon.funcGetMonth(i).ToString & "MONTH_4") = clsCommon.ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(dr("ADDC_" & i.ToString.ToString), True), dr("KASAN_KBN_" & i.ToString).ToString, "5")
-                        .Rows(index)(clsReportcommon.funcGetMonth(i).ToString & "MONTH_5") = clsCommon.ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(dr("SUM_" & i.ToString.ToString), True), "", "")
+                        .Rows(index)(clsReportcommon.funcGetMonth(i).ToString & "MONTH_1") = clsCommon.ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(dr("BASE_" & i.ToString), True), "", "")
+                        .Rows(index)(clsReportcommon.funcGetMonth(i).ToString & "MONTH_2") = clsCommon.ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(dr("ADDA_" & i.ToString), True), dr("KASAN_KBN_" & i.ToString).ToString, "3")
+                        .Rows(index)(clsReportcommon.funcGetMonth(i).ToString & "MONTH_3") = clsCommon.ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(dr("ADDB_" & i.ToString), True), dr("KASAN_KBN_" & i.ToString).ToString, "4")
+                        .Rows(index)(clsReportcommon.funcGetMonth(i).ToString & "MONTH_4") = clsCommon.ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(dr("ADDC_" & i.ToString), True), dr("KASAN_KBN_" & i.ToString).ToString, "5")
+                        .Rows(index)(clsReportcommon.funcGetMonth(i).ToString & "MONTH_5") = clsCommon.ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, clsReportcommon.convReportDispZeroAmountComma(dr("SUM_" & i.ToString), True), "", "")
                     Next
 
                     '異動後計セット

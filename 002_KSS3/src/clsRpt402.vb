@@ -291,15 +291,15 @@ Public Class clsRpt402
                         End If
 
                         ''加算内容か計画外サービスの場合は0を入れない
-                        .Rows(intIdx)(clsReportcommon.funcGetMonth(i).ToString() + "MONTH_5") = clsCommon.ConvNullToZeroByJukyuStatus(rowData("JUKYU_STATE_" + i.ToString).ToString(), clsReportcommon.convReportDispZeroAmountComma(rowData("BASE_" + i.ToString.ToString), True), "", "")
+                        .Rows(intIdx)(clsReportcommon.funcGetMonth(i).ToString() + "MONTH_5") = clsCommon.ConvNullToZeroByJukyuStatus(rowData("JUKYU_STATE_" + i.ToString).ToString(), clsReportcommon.convReportDispZeroAmountComma(rowData("BASE_" + i.ToString), True), "", "")
                         ''加月計算算定
-                        .Rows(intIdx)(clsReportcommon.funcGetMonth(i).ToString() + "MONTH_6") = clsCommon.ConvNullToZeroByJukyuStatus(rowData("JUKYU_STATE_" + i.ToString).ToString(), clsReportcommon.convReportDispZeroAmountComma(rowData("ADDA_" + i.ToString.ToString), True), rowData("KASAN_KBN_" + i.ToString()).ToString(), "3")
+                        .Rows(intIdx)(clsReportcommon.funcGetMonth(i).ToString() + "MONTH_6") = clsCommon.ConvNullToZeroByJukyuStatus(rowData("JUKYU_STATE_" + i.ToString).ToString(), clsReportcommon.convReportDispZeroAmountComma(rowData("ADDA_" + i.ToString), True), rowData("KASAN_KBN_" + i.ToString()).ToString(), "3")
                         ''加算内容か計画外サービスの場合は0を入れない
-                        .Rows(intIdx)(clsReportcommon.funcGetMonth(i).ToString() + "MONTH_7") = clsCommon.ConvNullToZeroByJukyuStatus(rowData("JUKYU_STATE_" + i.ToString).ToString(), clsReportcommon.convReportDispZeroAmountComma(rowData("ADDB_" + i.ToString.ToString), True), rowData("KASAN_KBN_" + i.ToString()).ToString(), "4")
+                        .Rows(intIdx)(clsReportcommon.funcGetMonth(i).ToString() + "MONTH_7") = clsCommon.ConvNullToZeroByJukyuStatus(rowData("JUKYU_STATE_" + i.ToString).ToString(), clsReportcommon.convReportDispZeroAmountComma(rowData("ADDB_" + i.ToString), True), rowData("KASAN_KBN_" + i.ToString()).ToString(), "4")
                         ''加算内容か計画外サービスの場合は0を入れない
-                        .Rows(intIdx)(clsReportcommon.funcGetMonth(i).ToString() + "MONTH_8") = clsCommon.ConvNullToZeroByJukyuStatus(rowData("JUKYU_STATE_" + i.ToString).ToString(), clsReportcommon.convReportDispZeroAmountComma(rowData("ADDC_" + i.ToString.ToString), True), rowData("KASAN_KBN_" + i.ToString()).ToString(), "5")
+                        .Rows(intIdx)(clsReportcommon.funcGetMonth(i).ToString() + "MONTH_8") = clsCommon.ConvNullToZeroByJukyuStatus(rowData("JUKYU_STATE_" + i.ToString).ToString(), clsReportcommon.convReportDispZeroAmountComma(rowData("ADDC_" + i.ToString), True), rowData("KASAN_KBN_" + i.ToString()).ToString(), "5")
                         ''合計
-                        .Rows(intIdx)(clsReportcommon.funcGetMonth(i).ToString() + "MONTH_TOTAL") = clsCommon.ConvNullToZeroByJukyuStatus(rowData("JUKYU_STATE_" + i.ToString).ToString(), clsReportcommon.convReportDispZeroAmountComma(rowData("SUM_" + i.ToString.ToString), True), "", "")
+                        .Rows(intIdx)(clsReportcommon.funcGetMonth(i).ToString() + "MONTH_TOTAL") = clsCommon.ConvNullToZeroByJukyuStatus(rowData("JUKYU_STATE_" + i.ToString).ToString(), clsReportcommon.convReportDispZeroAmountComma(rowData("SUM_" + i.ToString), True), "", "")
 
                     Next
 

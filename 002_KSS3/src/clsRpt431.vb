@@ -193,28 +193,28 @@ Public Class clsRpt431
                     For i = 1 To 12
                         '暫定で実績のみの対応 確定額なし
                         .Rows(rowIdx)(funcGetMonth(i).ToString & "MONTH_1") = ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, _
-                                                                                                        convReportDispZeroAmountComma(dr("BASE_" & i.ToString.ToString), True), _
+                                                                                                        convReportDispZeroAmountComma(dr("BASE_" & i.ToString), True), _
                                                                                                         "", _
                                                                                                         "")
                         '加算額A設定
                         .Rows(rowIdx)(funcGetMonth(i).ToString & "MONTH_2") = ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, _
-                                                                                              convReportDispZeroAmountComma(dr("ADDA_" & i.ToString.ToString), True), _
+                                                                                              convReportDispZeroAmountComma(dr("ADDA_" & i.ToString), True), _
                                                                                               dr("KASAN_KBN_" & i.ToString).ToString, _
                                                                                               "3")
                         '加算額B設定
                         .Rows(rowIdx)(funcGetMonth(i).ToString & "MONTH_3") = ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, _
-                                                          convReportDispZeroAmountComma(dr("ADDB_" & i.ToString.ToString), True), _
+                                                          convReportDispZeroAmountComma(dr("ADDB_" & i.ToString), True), _
                                                           dr("KASAN_KBN_" & i.ToString).ToString, _
                                                           "4")
                         '加算額C設定
                         .Rows(rowIdx)(funcGetMonth(i).ToString & "MONTH_4") = ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, _
-                                                          convReportDispZeroAmountComma(dr("ADDC_" & i.ToString.ToString), True), _
+                                                          convReportDispZeroAmountComma(dr("ADDC_" & i.ToString), True), _
                                                           dr("KASAN_KBN_" & i.ToString).ToString, _
                                                           "5")
                         '月計設定
                         '実績項目に値を持っている場合、月計の値を表示
                         .Rows(rowIdx)(funcGetMonth(i).ToString & "MONTH_5") = ConvNullToZeroByJukyuStatus(dr("JUKYU_STATE_" & i.ToString).ToString, _
-                                                                                              convReportDispZeroAmountComma(dr("SUM_" & i.ToString.ToString), True), _
+                                                                                              convReportDispZeroAmountComma(dr("SUM_" & i.ToString), True), _
                                                                                               "", _
                                                                                               "")
                     Next
