@@ -107,9 +107,9 @@ Public Class frmCMFO010001
     Private Sub btnPDF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPDF.Click
         Try
             WriteLog(enmLogType.LOG_TRACE, FRM_ID & "[" & FRM_NAME & "]btnPDF_Click：開始")
-            ' Exit Sub below still runs Finally, so subProgress(Me, 2) always undoes this, even
+            ' Exit Sub below still runs Finally, so subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE) always undoes this, even
             ' when validation fails.
-            Call subProgress(Me, 1)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             Dim strDataName As String = ""          'データ名
             Dim strFullPath As String = ""          'フルパス
@@ -138,7 +138,7 @@ Public Class frmCMFO010001
             ' MSG_004.
             Call funcShowMsgErr(GetMessage(FRM_ID, "MSG_004", "", "", ""), MessageBoxIcon.Error, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
         Finally
-            Call subProgress(Me, 2)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, FRM_ID & "[" & FRM_NAME & "]btnPDF_Click：終了")
         End Try
     End Sub
@@ -154,7 +154,7 @@ Public Class frmCMFO010001
     Private Sub btnExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExcel.Click
         Try
             WriteLog(enmLogType.LOG_TRACE, FRM_ID & "[" & FRM_NAME & "]btnExcel_Click：開始")
-            Call subProgress(Me, 1)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
             If Not chkCmbValue() Then
                 Exit Sub
             End If
@@ -174,7 +174,7 @@ Public Class frmCMFO010001
             Call subException(Me, ex)
             Call funcShowMsgErr(GetMessage(FRM_ID, "MSG_004", "", "", ""), MessageBoxIcon.Error, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
         Finally
-            Call subProgress(Me, 2)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, FRM_ID & "[" & FRM_NAME & "]btnExcel_Click：終了")
         End Try
     End Sub

@@ -202,7 +202,7 @@ Public Class frmCMLG010001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]funcLogin：開始", Nothing)
 
             ' 進捗開始
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'ログイン画面の入力チェック
             If Not funcChkInput() Then
@@ -229,7 +229,7 @@ Public Class frmCMLG010001
             Throw ex
         Finally
             ' 進捗終了
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             ' ログ出力終了
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]funcLogin：終了", Nothing)

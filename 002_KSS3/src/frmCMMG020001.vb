@@ -62,13 +62,13 @@ Public Class frmCMMG020001
 
             '入力チェック
             If Me.DataCheck() = False Then
-                ' Exit Sub inside Try still runs Finally, so subProgress(Me, 2) is called although
-                ' subProgress(Me, 1) was not.
+                ' Exit Sub inside Try still runs Finally, so subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE) is called although
+                ' subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW) was not.
                 Exit Sub
             End If
 
             '進捗開始
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'Dgv初期化 + 検索実行
             dgvSchoolList.Rows.Clear()
@@ -87,7 +87,7 @@ Public Class frmCMMG020001
 
         Finally
             '進捗終了
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             '終了ログ
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMMG020001][" & FRM_NAME & "]" & System.Reflection.MethodInfo.GetCurrentMethod().Name & "：終了")
         End Try
@@ -153,12 +153,12 @@ Public Class frmCMMG020001
                                             MessageBoxIcon.Question, _
                                             MessageBoxButtons.OKCancel, _
                                             MessageBoxDefaultButton.Button2)) <> Windows.Forms.DialogResult.OK Then
-                ' Cancelling also goes through Finally, including subProgress(Me, 2).
+                ' Cancelling also goes through Finally, including subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE).
                 Exit Sub
             End If
 
             '進捗開始
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'バックアップフォルダパス取得
             strTargetBackUpPath = IO.Path.Combine(clsDefine._strConfDbFolder, strBackupFolder)
@@ -238,7 +238,7 @@ Public Class frmCMMG020001
 
         Finally
             '進捗終了
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             '終了ログ
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMMG020001][" & FRM_NAME & "]" & System.Reflection.MethodInfo.GetCurrentMethod().Name & "：終了")
         End Try
@@ -346,7 +346,7 @@ Public Class frmCMMG020001
             End If
 
             '進捗開始
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'マスキング処理：スタート
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMMG020001][" & FRM_NAME & "]【マスキング処理】：開始")
@@ -605,7 +605,7 @@ Public Class frmCMMG020001
 
         Finally
             '進捗終了
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             '終了ログ
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmCMMG020001][" & FRM_NAME & "]" & System.Reflection.MethodInfo.GetCurrentMethod().Name & "：終了")
         End Try

@@ -76,7 +76,7 @@ Partial Public Class frmPRGD010001
             clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[frmPRGD010001][交付申請確認 ]btnCsvIn_Click：開始", Nothing)
 
             'プログレスバー スタート
-            Call subProgress(Me, 1)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'CSV取込しますか
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_002", "", "", ""), _
@@ -169,7 +169,7 @@ Partial Public Class frmPRGD010001
             Call subException(Me, ex)
         Finally
             'プログレスバー ストップ
-            Call subProgress(Me, 2)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[frmPRGD010001][交付申請確認 ]btnCsvIn_Click：終了", Nothing)
         End Try
@@ -189,7 +189,7 @@ Partial Public Class frmPRGD010001
             clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[frmPRGD010001][交付申請確認 ]btnDisp_Click：開始", Nothing)
 
             'プログレスバー スタート
-            Call subProgress(Me, 1)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_006", "", "", ""), _
                                    MessageBoxIcon.Question, _
@@ -233,7 +233,7 @@ Partial Public Class frmPRGD010001
             Call subException(Me, ex)
         Finally
             'プログレスバー ストップ
-            Call subProgress(Me, 2)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[frmPRGD010001][交付申請確認 ]btnDisp_Click：終了", Nothing)
         End Try
@@ -253,7 +253,7 @@ Partial Public Class frmPRGD010001
             clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[frmPRGD010001][交付申請確認 ]btnDecide_Click：開始", Nothing)
 
             'プログレスバー スタート
-            Call subProgress(Me, 1)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_008", "", "", ""), _
                                    MessageBoxIcon.Question, _
@@ -323,7 +323,7 @@ Partial Public Class frmPRGD010001
             Call subException(Me, ex)
         Finally
             'プログレスバー ストップ
-            Call subProgress(Me, 2)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[frmPRGD010001][交付申請確認 ]btnDecide_Click：終了", Nothing)
         End Try
@@ -376,7 +376,7 @@ Partial Public Class frmPRGD010001
             clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[frmPRGD010001][交付申請確認 ]btnFileOut_Click：開始", Nothing)
 
             'プログレスバー スタート
-            Call subProgress(Me, 1)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'レポートID以外は設定済み
             Using dlgSubForm As New frmCMFP020001(g_arReportID, g_arReportsParam, True)
@@ -391,7 +391,7 @@ Partial Public Class frmPRGD010001
             Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
 
             'プログレスバー ストップ
-            Call subProgress(Me, 2)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[frmPRGD010001][交付申請確認 ]btnFileOut_Click：終了", Nothing)
         End Try

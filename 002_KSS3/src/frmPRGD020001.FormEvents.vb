@@ -55,7 +55,7 @@ Partial Public Class frmPRGD020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRGD020001][変更交付申請確認 ]btnDisp_Click：開始", Nothing)
 
             ' 処理進行表示
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "", "", ""), System.Windows.Forms.MessageBoxIcon.Question, System.Windows.Forms.MessageBoxButtons.OKCancel, System.Windows.Forms.MessageBoxDefaultButton.Button2) <> System.Windows.Forms.DialogResult.OK Then
                 ' Exit Sub inside Try still runs Finally, which ends the progress display and
@@ -87,7 +87,7 @@ Partial Public Class frmPRGD020001
             Call clsCommon.subException(Me, ex)
         Finally
             ' 処理進行表示
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRGD020001][変更交付申請確認 ]btnDisp_Click：終了", Nothing)
         End Try
     End Sub
@@ -100,7 +100,7 @@ Partial Public Class frmPRGD020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRGD020001][変更交付申請確認 ]btnDecide_Click：開始", Nothing)
 
             ' 処理進行表示
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_008", "", "", ""), System.Windows.Forms.MessageBoxIcon.Question, System.Windows.Forms.MessageBoxButtons.OKCancel, System.Windows.Forms.MessageBoxDefaultButton.Button2) <> System.Windows.Forms.DialogResult.OK Then
                 Exit Sub
@@ -161,7 +161,7 @@ Partial Public Class frmPRGD020001
             Call clsCommon.subException(Me, ex)
         Finally
             ' 処理進行表示
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRGD020001][変更交付申請確認 ]btnDecide_Click：終了", Nothing)
         End Try
     End Sub
@@ -190,7 +190,7 @@ Partial Public Class frmPRGD020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRGD020001][変更交付申請確認 ]btnFileOut_Click：開始", Nothing)
 
             '==プログレスバー表示（開始）==
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '***ファイルプレビュー***
             frm = New frmCMFP020001(g_arReportID, g_arReportsParam, True)
@@ -202,7 +202,7 @@ Partial Public Class frmPRGD020001
         Finally
             '== プログレスバー非表示（終了） ==
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             If frm IsNot Nothing Then
                 frm.Dispose()
             End If
@@ -220,7 +220,7 @@ Partial Public Class frmPRGD020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRGD020001][変更交付申請確認 ]btnCsvIn_Click：開始", Nothing)
 
             '処理進行表示
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '実行前にメッセージボックスを出して、OK: 続行　キャンセル：中断
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_002", "", "", ""), System.Windows.Forms.MessageBoxIcon.Question, System.Windows.Forms.MessageBoxButtons.OKCancel, System.Windows.Forms.MessageBoxDefaultButton.Button2) <> System.Windows.Forms.DialogResult.OK Then
@@ -302,7 +302,7 @@ Partial Public Class frmPRGD020001
             Call clsCommon.subException(Me, ex)
         Finally
             ' 処理進行表示
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRGD020001][変更交付申請確認 ]btnCsvIn_Click：終了", Nothing)
         End Try
     End Sub

@@ -95,7 +95,7 @@ Partial Public Class frmPRMD010001
 
             '__________
             ' プログレスバー
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '****************************************
             ' ＣＳＶ取込処理
@@ -174,7 +174,7 @@ Partial Public Class frmPRMD010001
         Finally
             ' This runs on every exit, including Cancel and the early Exit Sub paths, so the
             ' progress display opened above is always closed.
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][資格消滅登録]btnCsvIn_Click：終了", Nothing)
         End Try
 
@@ -192,7 +192,7 @@ Partial Public Class frmPRMD010001
 
             '__________
             ' プログレスバー
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '****************************************
             ' 表示処理
@@ -238,7 +238,7 @@ Partial Public Class frmPRMD010001
         Finally
             '__________
             ' プログレスバーを閉じる
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][資格消滅登録]btnDisp_Click：終了", Nothing)
         End Try
     End Sub
@@ -263,7 +263,7 @@ Partial Public Class frmPRMD010001
 
             '__________
             ' プログレスバー
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '****************************************
             ' 確定処理
@@ -347,7 +347,7 @@ Partial Public Class frmPRMD010001
         Finally
             '__________
             ' プログレスバーを閉じる
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][資格消滅登録]btnDecide_Click：終了", Nothing)
         End Try
 
@@ -389,7 +389,7 @@ Partial Public Class frmPRMD010001
 
             '__________
             ' プログレスバー
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '****************************************
             ' 帳票出力処理(表示と同時に印刷する)
@@ -465,7 +465,7 @@ Partial Public Class frmPRMD010001
             Cursor.Current = Cursors.Default
             '__________
             ' プログレスバーを閉じる
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][資格消滅登録]btnFileOut_Click：終了", Nothing)
         End Try
 

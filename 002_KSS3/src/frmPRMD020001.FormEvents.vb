@@ -99,7 +99,7 @@ Partial Public Class frmPRMD020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][支給停止登録]btnCsvIn_Click：開始", Nothing)
 
             ' ボタン二度押し防止
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' 確認メッセージ
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_001", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
@@ -164,7 +164,7 @@ Partial Public Class frmPRMD020001
             clsCommon.subException(Me, ex)
         Finally
             ' ボタン二度押し防止
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][支給停止登録]btnCsvIn_Click：終了", Nothing)
         End Try
 
@@ -179,7 +179,7 @@ Partial Public Class frmPRMD020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][支給停止登録]btnDisp_Click：開始", Nothing)
 
             ' ボタン二度押し防止
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'メッセージ表示
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_004", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
@@ -212,7 +212,7 @@ Partial Public Class frmPRMD020001
             clsCommon.subException(Me, ex)
         Finally
             ' ボタン二度押し防止
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][支給停止登録]btnDisp_Click：終了", Nothing)
         End Try
 
@@ -232,7 +232,7 @@ Partial Public Class frmPRMD020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][支給停止登録]btnDecide_Click：開始", Nothing)
 
             ' ボタン二度押し防止
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'メッセージ表示
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
@@ -284,7 +284,7 @@ Partial Public Class frmPRMD020001
             clsCommon.subException(Me, ex)
         Finally
             ' ボタン二度押し防止
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][支給停止登録]btnDecide_Click：終了", Nothing)
         End Try
     End Sub
@@ -311,7 +311,7 @@ Partial Public Class frmPRMD020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][支給停止登録]btnFileOut_Click：開始", Nothing)
 
             ' ボタン二度押し防止
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' Only mode 3 (after a search) writes application data before the preview. In mode 2
             ' the decision is already stored, so the preview opens directly. Answering No or a
@@ -374,7 +374,7 @@ Partial Public Class frmPRMD020001
         Finally
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             ' ボタン二度押し防止
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][支給停止登録]btnFileOut_Click：終了", Nothing)
         End Try
     End Sub

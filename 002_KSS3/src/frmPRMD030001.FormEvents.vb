@@ -149,7 +149,7 @@ Partial Public Class frmPRMD030001
             WriteLog(enmLogType.LOG_TRACE, "[frmPRMD030001][支給再開登録]btnCsvIn_Click：開始")
 
             'プログレスバーの初期化(値のセットと表示)
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '確認メッセージ（「CSVファイルを取込みますか？」）
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_001"), _
@@ -220,7 +220,7 @@ Partial Public Class frmPRMD030001
             subException(Me, ex)
         Finally
             'プログレスバーの非表示化
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, "[frmPRMD030001][支給再開登録]btnCsvIn_Click：終了")
         End Try
     End Sub
@@ -233,7 +233,7 @@ Partial Public Class frmPRMD030001
             WriteLog(enmLogType.LOG_TRACE, "[frmPRMD030001][支給再開登録]btnDisp_Click：開始")
 
             'プログレスバーの初期化(値のセットと表示)
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '確認メッセージ（「表示ます。よろしいですか？」）
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_004"), _
@@ -272,7 +272,7 @@ Partial Public Class frmPRMD030001
             subException(Me, ex)
         Finally
             'プログレスバーの非表示化
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, "[frmPRMD030001][支給再開登録]btnDisp_Click：終了")
         End Try
     End Sub
@@ -289,7 +289,7 @@ Partial Public Class frmPRMD030001
             WriteLog(enmLogType.LOG_TRACE, "[frmPRMD030001][支給再開登録]btnDecide_Click：開始")
 
             'プログレスバーの初期化(値のセットと表示)
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '確認メッセージ
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_006"), _
@@ -340,7 +340,7 @@ Partial Public Class frmPRMD030001
             subException(Me, ex)
         Finally
             'プログレスバーの非表示化
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, "[frmPRMD030001][支給再開登録]btnDecide_Click：終了")
         End Try
     End Sub
@@ -373,7 +373,7 @@ Partial Public Class frmPRMD030001
         Try
             WriteLog(enmLogType.LOG_TRACE, "[frmPRMD030001][支給再開登録]btnFileOut_Click：開始")
             'プログレスバーの初期化(値のセットと表示)
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'ファイル出力
             If g_intDispMode = 3 Then
@@ -427,7 +427,7 @@ Partial Public Class frmPRMD030001
         Finally
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             'プログレスバーの非表示化
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, "[frmPRMD030001][支給再開登録]btnFileOut_Click：終了")
         End Try
     End Sub

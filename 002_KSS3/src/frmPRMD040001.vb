@@ -107,7 +107,7 @@ Public Class frmPRMD040001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnCsvIn_Click：開始", Nothing)
 
             ' ボタン二度押し防止
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_001", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
 
@@ -159,7 +159,7 @@ Public Class frmPRMD040001
             clsCommon.subException(Me, ex)
         Finally
             ' ボタン二度押し防止
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnCsvIn_Click：終了", Nothing)
         End Try
     End Sub
@@ -173,7 +173,7 @@ Public Class frmPRMD040001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnDisp_Click：開始", Nothing)
 
             ' ボタン二度押し防止
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_004", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
 
@@ -200,7 +200,7 @@ Public Class frmPRMD040001
             clsCommon.subException(Me, ex)
         Finally
             ' ボタン二度押し防止
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnDisp_Click：終了", Nothing)
         End Try
     End Sub
@@ -216,7 +216,7 @@ Public Class frmPRMD040001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnDecide_Click：開始", Nothing)
 
             ' ボタン二度押し防止
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
 
@@ -237,7 +237,7 @@ Public Class frmPRMD040001
             clsCommon.subException(Me, ex)
         Finally
             ' ボタン二度押し防止
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnDecide_Click：終了", Nothing)
         End Try
     End Sub

@@ -113,7 +113,7 @@ Public Class frmPRMD050001
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRMD050001][支給情報変更登録]btnCsvIn_Click：開始")
 
             'プログレスバー初期化
-            Call subProgress(Me, 1)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' Cancel leaves the current grid and data as they are.
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_001"), MessageBoxIcon.Question, vbOKCancel, _
@@ -186,7 +186,7 @@ Public Class frmPRMD050001
             Call subException(Me, ex)
 
         Finally
-            Call subProgress(Me, 2)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRMD050001][支給情報変更登録]btnCsvIn_Click：終了")
         End Try
     End Sub
@@ -203,7 +203,7 @@ Public Class frmPRMD050001
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRMD050001][支給情報変更登録]btnDisp_Click：開始")
 
             'プログレスバー初期化
-            Call subProgress(Me, 1)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_004"), MessageBoxIcon.Question, vbOKCancel, _
                                MessageBoxDefaultButton.Button2) = vbOK Then
@@ -235,7 +235,7 @@ Public Class frmPRMD050001
             Call subException(Me, ex)
 
         Finally
-            Call subProgress(Me, 2)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRMD050001][支給情報変更登録]btnDisp_Click：終了")
         End Try
 
@@ -257,7 +257,7 @@ Public Class frmPRMD050001
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRMD050001][支給情報変更登録]btnDecide_Click：開始")
 
             'プログレスバー初期化
-            Call subProgress(Me, 1)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_006"), MessageBoxIcon.Question, vbOKCancel, _
                                  MessageBoxDefaultButton.Button2) = vbOK Then
@@ -283,7 +283,7 @@ Public Class frmPRMD050001
             Call subException(Me, ex)
 
         Finally
-            Call subProgress(Me, 2)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRMD050001][支給情報変更登録]btnDecide_Click：終了")
         End Try
     End Sub

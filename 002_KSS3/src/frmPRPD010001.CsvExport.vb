@@ -166,7 +166,7 @@ Partial Public Class frmPRPD010001
 
             ' Finally resets the progress display with mode 2, so every Exit Sub below also
             ' restores it.
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(
                                 clsMsgCommon.GetMessage(FRM_ID, "MSG_009", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
@@ -260,7 +260,7 @@ Partial Public Class frmPRPD010001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRPD010001][収入状況審査画面]btnDecide_Click：終了", Nothing)
 
         End Try

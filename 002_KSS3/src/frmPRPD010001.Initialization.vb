@@ -195,7 +195,7 @@ Partial Public Class frmPRPD010001
 
             ' Progress starts before the confirmation dialog. It is reset to 2 in Finally on every
             ' path, whether the user cancels, a check fails, or an error is thrown.
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'CSV読み込み時の処理
             '確認メッセージを表示
@@ -285,7 +285,7 @@ Partial Public Class frmPRPD010001
         Finally
 
             '画面プログレスの初期化
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRPD010001]" &
                                   "[収入状況審査画面]btnCsvIn_Click：終了")

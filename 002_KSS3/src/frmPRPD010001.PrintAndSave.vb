@@ -40,7 +40,7 @@ Partial Public Class frmPRPD010001
             WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRPD010001][収入状況審査画面]btnPrint_Click：開始")
 
             '進捗表示
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' Only mode 3 (applicant list) offers automatic numbering. In every other mode the
             ' certificate screen opens directly with the flag True.
@@ -119,7 +119,7 @@ Partial Public Class frmPRPD010001
             '砂時計処理を戻す
             System.Windows.Forms.Cursor.Current = Cursors.Default
             '進捗非表示
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             'ログ出力
             WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRPD010001][収入状況審査画面]btnPrint_Click：終了")
@@ -147,7 +147,7 @@ Partial Public Class frmPRPD010001
             If e.ColumnIndex = 1 AndAlso e.RowIndex >= 0 Then
                 '収入状況審査編集画面を表示
                 '進捗表示
-                subProgress(Me, 1)
+                subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
                 '基幹テーブル、写しデータとCSV行番号を渡す
                 frmDisplay = New frmPRPD010002(g_dstData, g_dstCopy, e.RowIndex)
                 'モーダル
@@ -156,7 +156,7 @@ Partial Public Class frmPRPD010001
                 '終了後、収入状況審査画面の一覧を更新
                 SetDataGridView()
                 '進捗非表示
-                subProgress(Me, 2)
+                subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             End If
         Catch ex As System.Exception
             '例外エラー発生時の処理
@@ -187,7 +187,7 @@ Partial Public Class frmPRPD010001
             WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRPD010001][収入状況審査画面]btnDisp_Click：開始")
 
             '進捗表示
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '「受付は終了しています。表示を終了します。よろしいですか？」を表示
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_007"), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = DialogResult.OK Then
@@ -233,7 +233,7 @@ Partial Public Class frmPRPD010001
             subException(Me, ex)
         Finally
             '進捗非表示
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             'ログ出力
             WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRPD010001][収入状況審査画面]btnDisp_Click：終了")

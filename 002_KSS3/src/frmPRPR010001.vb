@@ -124,7 +124,7 @@ Partial Public Class frmPRPR010001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][実績確認]btnDisp_Click：開始", Nothing)
 
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
             ' The default button is Cancel, so pressing Enter on the prompt does not clear and
             ' reload the screen.
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.OK Then
@@ -151,7 +151,7 @@ Partial Public Class frmPRPR010001
         Catch ex As Exception
             Call clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][実績確認]btnDisp_Click：終了", Nothing)
         End Try
     End Sub
@@ -170,7 +170,7 @@ Partial Public Class frmPRPR010001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][実績確認]btnDecide_Click：開始", Nothing)
 
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
             ' Cancel is the default, so Enter alone never saves.
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_008", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.OK Then
 
@@ -217,7 +217,7 @@ Partial Public Class frmPRPR010001
         Catch ex As Exception
             Call clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][実績確認]btnDecide_Click：終了", Nothing)
         End Try
     End Sub
@@ -248,7 +248,7 @@ Partial Public Class frmPRPR010001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][実績確認]btnFileOut_Click：開始", Nothing)
 
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' Opened modally, so this handler returns only after the print dialog closes.
             printParam = New frmCMFP020001(g_arReportID, g_arReportsParam, True)
@@ -260,7 +260,7 @@ Partial Public Class frmPRPR010001
             If printParam IsNot Nothing Then printParam.Dispose()
             ' The cursor is reset even if the dialog threw.
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][実績確認]btnFileOut_Click：終了", Nothing)
         End Try
     End Sub
@@ -279,7 +279,7 @@ Partial Public Class frmPRPR010001
         Dim bCancel As Boolean = False
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][実績確認]btnCsvIn_Click：開始", Nothing)
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_002", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
 
@@ -348,7 +348,7 @@ Partial Public Class frmPRPR010001
         Catch ex As Exception
             Call clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][実績確認]btnCsvIn_Click：終了", Nothing)
         End Try
     End Sub

@@ -23,7 +23,7 @@ Partial Public Class frmPRRA010001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRRA010001][支給資格審査画面]btnDecide_Click：開始", Nothing)
 
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_009", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = DialogResult.OK Then
 
                 'チェック「認定状況」 
@@ -71,7 +71,7 @@ Partial Public Class frmPRRA010001
 
                 'データ取得済チェック
                 If DuplicateStateManegeSearch() = False Then
-                    subProgress(Me, 2)
+                    subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                     Exit Sub
                 End If
 
@@ -134,7 +134,7 @@ Partial Public Class frmPRRA010001
         Finally
             ' The Exit Sub paths inside Try also pass through here, so the progress bar is always
             ' reset.
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRRA010001][支給資格審査画面]btnDecide_Click：終了", Nothing)
         End Try
 
@@ -179,7 +179,7 @@ Partial Public Class frmPRRA010001
                     MessageBoxDefaultButton.Button1)
 
                 'ステータスバー初期化
-                subProgress(Me, 2)
+                subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
 
                 chkParam = False
@@ -236,7 +236,7 @@ Partial Public Class frmPRRA010001
                                     blnFlg = StudentShinseiCheck()
                                     If blnFlg = False Then
                                         'ステータスバー初期化
-                                        subProgress(Me, 2)
+                                        subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                                         Return False
                                     End If
                                     ' This runs only after StudentShinseiCheck passes. Returning

@@ -48,7 +48,7 @@ Partial Public Class frmPRRA010001
         Try
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRRA010001][支給資格審査画面]btnCsvIn_Click：開始", Nothing)
 
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '　取込CSVファイル名
             Dim strInCsvFileName As String
@@ -136,8 +136,8 @@ Partial Public Class frmPRRA010001
             Call clsCommon.subException(Me, ex)
         Finally
             ' This runs on every path, including the early Exit Sub returns, so it pairs with the
-            ' subProgress(Me, 1) call above.
-            Call clsCommon.subProgress(Me, 2)
+            ' subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW) call above.
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             Call clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRRA010001][支給資格審査画面]btnCsvIn_Click：終了", Nothing)
         End Try
     End Sub

@@ -17,7 +17,7 @@ Partial Public Class frmPRRA010001
         Try
             clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[frmPRRA010001][支給資格審査画面]btnPrint_Click：開始", Nothing)
 
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '表示中の場合、処理実施確認
             If bDispFlg = False Then
@@ -66,7 +66,7 @@ Partial Public Class frmPRRA010001
             subException(Me, ex)
         Finally
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[frmPRRA010001][支給資格審査画面]btnPrint_Click：終了", Nothing)
         End Try
 
@@ -85,7 +85,7 @@ Partial Public Class frmPRRA010001
             '編集カラムを選択時起動
             If e.ColumnIndex = 1 AndAlso e.RowIndex >= 0 Then
 
-                subProgress(Me, 1)
+                subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
                 Dim frmObj As New frmPRRA010002(dstData, e.RowIndex)
                 frmObj.ShowDialog()
@@ -93,7 +93,7 @@ Partial Public Class frmPRRA010001
 
                 '表示データ設定
                 setDataGridView()
-                subProgress(Me, 2)
+                subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             End If
         Catch ex As Exception
             subException(Me, ex)
@@ -115,7 +115,7 @@ Partial Public Class frmPRRA010001
         Try
             clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[frmPRRA010001][支給資格審査画面]btnDisp_Click：開始", Nothing)
 
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '確認メッセージ
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_007", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) <> Windows.Forms.DialogResult.OK Then
@@ -168,7 +168,7 @@ Partial Public Class frmPRRA010001
         Catch ex As Exception
             subException(Me, ex)
         Finally
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[frmPRRA010001][支給資格審査画面]btnDisp_Click：終了", Nothing)
         End Try
 

@@ -362,7 +362,7 @@ Partial Public Class frmPRRA020001
 
             ' The Finally block closes this progress display on every path, including each early
             ' Exit Sub.
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '認定上進行をしますか？
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_009"), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = DialogResult.OK Then
@@ -418,7 +418,7 @@ Partial Public Class frmPRRA020001
 
                 '状態管理テーブルから削除
                 If Not DuplicateStateManegeSearch() Then
-                    clsCommon.subProgress(Me, 2)
+                    clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                     Exit Sub
                 End If
 
@@ -480,7 +480,7 @@ Partial Public Class frmPRRA020001
         Catch ex As Exception
             Throw ex
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRRA020001][支給資格審査（単位制）画面]btnDecide_Click：終了")
         End Try
 
@@ -505,7 +505,7 @@ Partial Public Class frmPRRA020001
             If Not DuplicateDataSearch() Then
                 'アラームで一旦前処理まで戻してから異動モードでやり直す
                 Call clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_015"), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                clsCommon.subProgress(Me, 2)
+                clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                 Return False
             End If
 

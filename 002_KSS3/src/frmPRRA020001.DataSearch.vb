@@ -499,7 +499,7 @@ Partial Public Class frmPRRA020001
 
                                     ''個別決定で使用する学生申請情報がある場合、一括不可
                                     If StudentShinseiCheck() = False Then
-                                        Call clsCommon.subProgress(Me, 2)
+                                        Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                                         bolRet = False
                                     Else
                                         ' The earlier state-management data is deleted and

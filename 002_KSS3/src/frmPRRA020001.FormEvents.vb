@@ -119,7 +119,7 @@ Partial Public Class frmPRRA020001
                                   "[frmPRRA020001][支給資格審査（単位制）画面]btnPrint_Click：開始", Nothing)
 
             'プログレスバー開始
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' The checks and the save run only when bDispFlg is False. If it is True, the report
             ' dialog opens straight away. If the user answers No to the question, nothing is
@@ -197,7 +197,7 @@ Partial Public Class frmPRRA020001
             'カーソルをもとに戻す
             Cursor.Current = Cursors.Default
             'プログレスバー終了
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, _
                                   "[frmPRRA020001][支給資格審査（単位制）画面]btnPrint_Click：終了", Nothing)

@@ -24,7 +24,7 @@ Partial Public Class frmPRRA020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRRA020001][支給資格審査（単位制）画面]btnDisp_Click：開始")
 
             'プログレスバーの表示
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' The default button is Cancel, so nothing is cleared unless the user explicitly picks
             ' OK.
@@ -73,7 +73,7 @@ Partial Public Class frmPRRA020001
             clsCommon.subException(Me, ex)
         Finally
             'プログレスバーの非表示
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             'ログ出力
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRRA020001][支給資格審査（単位制）画面]btnDisp_Click：終了")
@@ -172,7 +172,7 @@ Partial Public Class frmPRRA020001
             ' Column 0 holds the "編集" link. RowIndex is -1 for header clicks, which are ignored.
             If e.ColumnIndex = 0 AndAlso e.RowIndex >= 0 Then
                 'プログレスバーの表示
-                clsCommon.subProgress(Me, 1)
+                clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
                 ' The edit form gets the shared dataset and the clicked grid row index. This holds
                 ' only while grid rows stay in BASE table order.
@@ -183,7 +183,7 @@ Partial Public Class frmPRRA020001
                 ' Redraw after the dialog closes so edits written into dstData appear in the grid.
                 setDataGridView()
                 'プログレスバーの非表示
-                clsCommon.subProgress(Me, 2)
+                clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             End If
 
         Catch ex As Exception
@@ -206,7 +206,7 @@ Partial Public Class frmPRRA020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRRA020001][支給資格審査（単位制）画面]btnCsvIn_Click：開始")
 
             'プログレスバーの表示
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             Dim res As DialogResult = clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_002"), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2)
             If res = System.Windows.Forms.DialogResult.OK Then
@@ -280,7 +280,7 @@ Partial Public Class frmPRRA020001
             clsCommon.subException(Me, ex)
         Finally
             'プログレスバーの非表示
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             'ログ出力
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRRA020001][支給資格審査（単位制）画面]btnCsvIn_Click：終了")

@@ -25,7 +25,7 @@ Partial Public Class frmPRSS010001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRSS010001][支給実績照会]btnClear_Click：開始", Nothing)
 
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '確認メッセージを表示
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_001", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
@@ -60,7 +60,7 @@ Partial Public Class frmPRSS010001
         Finally
             ' Runs in Finally so the progress display started with 1 is always ended with 2, even
             ' when the user cancels or an exception was handled.
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRSS010001][支給実績照会]btnClear_Click：終了", Nothing)
         End Try
     End Sub
@@ -81,7 +81,7 @@ Partial Public Class frmPRSS010001
         Dim ds As New DataSet
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRSS010001][支給実績照会]btnCsvOut_Click：開始", Nothing)
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'データが存在する場合
             If dgvList1.Rows.Count > 0 Then
@@ -113,7 +113,7 @@ Partial Public Class frmPRSS010001
             Call clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "", "", ""), MessageBoxIcon.Asterisk, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
             Call clsCommon.subException(Me, ex)
         Finally
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRSS010001][支給実績照会]btnCsvOut_Click：終了", Nothing)
         End Try
     End Sub
@@ -129,7 +129,7 @@ Partial Public Class frmPRSS010001
         Dim strCertificationId As String '認定ID
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRSS010001][支給実績照会]cmbNendo_SelectedIndexChanged：開始", Nothing)
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If dgvList1.Rows.Count > 0 Then
                 '一覧の一番上部に表示されている認定IDを取得
@@ -144,7 +144,7 @@ Partial Public Class frmPRSS010001
             ' log is written.
             Return
         Finally
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRSS010001][支給実績照会]cmbNendo_SelectedIndexChanged：終了", Nothing)
         End Try
 

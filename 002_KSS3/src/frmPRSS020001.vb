@@ -116,9 +116,9 @@ Public Class frmPRSS020001
     Private Sub btnSearch_Click(sender As System.Object, e As System.EventArgs) Handles btnSearch.Click
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]btnSearch_Click：開始", FRM_ID, FRM_NAME), Nothing)
-            ' Paired with subProgress(Me, 2) in Finally, which runs even on Cancel or an
+            ' Paired with subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE) in Finally, which runs even on Cancel or an
             ' exception.
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_002", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
 
@@ -144,7 +144,7 @@ Public Class frmPRSS020001
         Catch ex As Exception
             Call clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]btnSearch_Click：終了", FRM_ID, FRM_NAME), Nothing)
         End Try
     End Sub
@@ -158,7 +158,7 @@ Public Class frmPRSS020001
     Private Sub btnClear_Click(sender As System.Object, e As System.EventArgs) Handles btnClear.Click
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]btnClear_Click：開始", FRM_ID, FRM_NAME), Nothing)
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_001", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
 
                 g_dstData.Clear()
@@ -168,7 +168,7 @@ Public Class frmPRSS020001
         Catch ex As Exception
             Call clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]btnClear_Click：終了", FRM_ID, FRM_NAME), Nothing)
         End Try
     End Sub
@@ -187,7 +187,7 @@ Public Class frmPRSS020001
 
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]btnCsvOut_Click：開始", FRM_ID, FRM_NAME), Nothing)
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
             ' Decides on the grid, not the DataSet, so the export is what is currently shown.
             If dgvList.Rows.Count > 0 Then '一覧にデータがある
                 If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_004", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
@@ -217,7 +217,7 @@ Public Class frmPRSS020001
             clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
             Call clsCommon.subException(Me, exSql)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]btnCsvOut_Click：終了", FRM_ID, FRM_NAME), Nothing)
         End Try
     End Sub

@@ -104,7 +104,7 @@ Public Class frmPRSS060001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRSS060001][支給者台帳検索]btnSearch_Click：開始")
 
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'メッセージ出力
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_002")) = System.Windows.Forms.DialogResult.OK Then
@@ -138,7 +138,7 @@ Public Class frmPRSS060001
         Finally
             ' Runs in Finally so the progress state is ended even when the question is cancelled
             ' or the search throws.
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRSS060001][支給者台帳検索]btnSearch_Click：終了")
         End Try
 
@@ -155,7 +155,7 @@ Public Class frmPRSS060001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRSS060001][支給者台帳検索]btnClear_Click：開始")
 
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'メッセージ出力
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_001")) = System.Windows.Forms.DialogResult.OK Then
@@ -180,7 +180,7 @@ Public Class frmPRSS060001
             '例外処理
             subException(Me, ex)
         Finally
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRSS060001][支給者台帳検索]btnClear_Click：終了")
         End Try
 
@@ -201,7 +201,7 @@ Public Class frmPRSS060001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRSS060001][支給者台帳検索]btnCsvOut_Click：開始")
 
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'CSV作成
             If dgvList.Rows.Count > 0 Then
@@ -233,7 +233,7 @@ Public Class frmPRSS060001
             '例外処理
             subException(Me, ex)
         Finally
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRSS060001][支給者台帳検索]btnCsvOut_Click：終了")
         End Try

@@ -110,7 +110,7 @@ Public Class frmPRSS080001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnSearch_Click：開始", Nothing)
 
             'プログレスバー表示
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '検索ボタンをクリックされたところ
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_002", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
@@ -143,7 +143,7 @@ Public Class frmPRSS080001
 
         Finally
             'プログレスバー非表示
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnSearch_Click：終了", Nothing)
         End Try
@@ -155,7 +155,7 @@ Public Class frmPRSS080001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnClear_Click：開始", Nothing)
 
             'プログレスバー表示
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' On Cancel nothing is reset, neither the grid nor the conditions.
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_001", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
@@ -182,7 +182,7 @@ Public Class frmPRSS080001
 
         Finally
             'プログレスバー非表示
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnClear_Click：終了", Nothing)
 
@@ -202,7 +202,7 @@ Public Class frmPRSS080001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnCsvOut_Click：開始", Nothing)
 
             'プログレスバー表示
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'データグリッドビューの件数を確認
             If Me.dgvList.Rows.Count > 0 Then
@@ -244,7 +244,7 @@ Public Class frmPRSS080001
 
         Finally
             'プログレスバー非表示
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnCsvOut_Click：終了", Nothing)
 

@@ -57,11 +57,11 @@ Partial Public Class frmSCGD010001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD010001][交付申請 ]btnStore_Click：開始", Nothing)
             'ボタンの活性を制御し、進捗バーを起動
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '保存確認メッセージ
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_002", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) <> Windows.Forms.DialogResult.OK Then
-                ' Leaving here still runs the Finally block, so subProgress(Me, 2) re-enables the
+                ' Leaving here still runs the Finally block, so subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE) re-enables the
                 ' buttons and stops the progress bar even when the user cancels.
                 Exit Sub
             End If
@@ -92,7 +92,7 @@ Partial Public Class frmSCGD010001
             Call clsCommon.subException(Me, ex)
         Finally
             'ボタンの活性を制御し、進捗バーを停止
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD010001][交付申請 ]btnStore_Click：終了", Nothing)
         End Try
     End Sub
@@ -110,7 +110,7 @@ Partial Public Class frmSCGD010001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD010001][交付申請 ]btnRestore_Click：開始", Nothing)
             'ボタンの活性を制御し、進捗バーを起動
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' In an OK/Cancel box Button2 is Cancel, so pressing Enter does not start the restore.
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_004", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) <> Windows.Forms.DialogResult.OK Then
@@ -158,7 +158,7 @@ Partial Public Class frmSCGD010001
             Call clsCommon.subException(Me, ex)
         Finally
             'ボタンの活性を制御し、進捗バーを停止
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD010001][交付申請 ]btnRestore_Click：終了", Nothing)
         End Try
     End Sub
@@ -206,7 +206,7 @@ Partial Public Class frmSCGD010001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD010001][交付申請 ]btnSum_Click：開始", Nothing)
             'ボタンの活性を制御し、進捗バーを起動
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_012", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) <> Windows.Forms.DialogResult.OK Then
                 Exit Sub
@@ -252,7 +252,7 @@ Partial Public Class frmSCGD010001
             Call clsCommon.subException(Me, ex)
         Finally
             'ボタンの活性を制御し、進捗バーを停止
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD010001][交付申請 ]btnSum_Click：終了", Nothing)
         End Try
     End Sub
@@ -267,7 +267,7 @@ Partial Public Class frmSCGD010001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD010001][交付申請 ]btnDisp_Click：開始", Nothing)
             'ボタンの活性を制御し、進捗バーを起動
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) <> Windows.Forms.DialogResult.OK Then
                 Exit Sub
@@ -300,7 +300,7 @@ Partial Public Class frmSCGD010001
             Call clsCommon.subException(Me, ex)
         Finally
             'ボタンの活性を制御し、進捗バーを停止
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD010001][交付申請 ]btnDisp_Click：終了", Nothing)
         End Try
     End Sub

@@ -49,7 +49,7 @@ Partial Public Class frmSCGD010001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][交付申請 ]btnDecide_Click：開始", Nothing)
 
             ''開始
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' Cancel is the default button, so pressing Enter does not confirm the decide.
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_008", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = DialogResult.OK Then
@@ -117,7 +117,7 @@ Partial Public Class frmSCGD010001
             subException(Me, exp)
         Finally
             ''終了
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][交付申請 ]btnDecide_Click：終了", Nothing)
         End Try
 
@@ -164,7 +164,7 @@ Partial Public Class frmSCGD010001
 
             ''出力指示（設定処理）
             '' 開始
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ''画面起動
             frmCMFP_010001 = New frmCMFP010001(g_arReportID, g_arReportsParam, True)
@@ -178,7 +178,7 @@ Partial Public Class frmSCGD010001
         Finally
             ' The cursor is reset in Finally so it is restored even when the dialog throws.
             Cursor.Current = Cursors.Default
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][交付申請 ]btnFileOut_Click：終了", Nothing)
         End Try
 
@@ -206,7 +206,7 @@ Partial Public Class frmSCGD010001
             If e.ColumnIndex = 0 AndAlso e.RowIndex > -1 Then
 
                 ''開始
-                subProgress(Me, 1)
+                subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
                 '' 選択行（申請済）の表示
                 frmGrntDisp_Entry = New frmSCGD010002(g_dstData, CStr(dgvRegister.Rows(e.RowIndex).Cells("CERTIFICATION_ID").Value))
@@ -217,7 +217,7 @@ Partial Public Class frmSCGD010001
                 setDispData(g_iDispMode, False)
 
                 ''終了
-                subProgress(Me, 2)
+                subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             End If
         Catch exp As Exception
             subException(Me, exp)
@@ -379,7 +379,7 @@ Partial Public Class frmSCGD010001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][交付申請 ]btnCancel_Click：開始", Nothing)
 
             '' 開始
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' Cancel is the default button, so pressing Enter does not confirm the withdraw.
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_026", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = DialogResult.OK Then
@@ -410,7 +410,7 @@ Partial Public Class frmSCGD010001
         Catch exp As Exception
             subException(Me, exp)
         Finally
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][交付申請 ]btnCancel_Click：終了", Nothing)
         End Try
     End Sub

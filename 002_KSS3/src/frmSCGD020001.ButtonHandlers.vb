@@ -88,7 +88,7 @@ Partial Public Class frmSCGD020001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD020001][変更交付申請 ]btnFileOut_Click：開始", Nothing)
 
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' The dialog is modal, so the progress indicator stays on until it is closed.
             frm = New frmCMFP010001(g_arReportID, g_arReportsParam, True)
@@ -102,9 +102,9 @@ Partial Public Class frmSCGD020001
             ' exception is handled.
             System.Windows.Forms.Cursor.Current = Cursors.Default
             If frm IsNot Nothing Then frm.Dispose()
-            ' Paired with subProgress(Me, 1) above. Because it is in Finally, it runs on every
+            ' Paired with subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW) above. Because it is in Finally, it runs on every
             ' path out of the handler.
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD020001][変更交付申請 ]btnFileOut_Click：終了", Nothing)
         End Try
     End Sub
@@ -121,7 +121,7 @@ Partial Public Class frmSCGD020001
 
             ' Shown before the confirmation question and removed in Finally, whether the user
             ' confirms, cancels or the save fails.
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'メッセージ表示（登録処理を行ってもよいか？）
             If (clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_002", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = DialogResult.OK) Then
@@ -150,7 +150,7 @@ Partial Public Class frmSCGD020001
             ' 例外処理
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD020001][変更交付申請 ]btnStore_Click：終了", Nothing)
         End Try
     End Sub
@@ -167,7 +167,7 @@ Partial Public Class frmSCGD020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD020001][変更交付申請 ]btnRestore_Click：開始", Nothing)
 
             '進捗アイコン表示
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' Cancelling leaves the screen untouched, because the display is cleared only after
             ' OK.
@@ -210,7 +210,7 @@ Partial Public Class frmSCGD020001
             clsCommon.subException(Me, ex)
         Finally
             '進捗アイコン消去
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD020001][変更交付申請 ]btnRestore_Click：終了", Nothing)
         End Try
     End Sub

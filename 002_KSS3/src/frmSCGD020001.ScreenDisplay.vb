@@ -15,7 +15,7 @@ Partial Public Class frmSCGD020001
     Private Sub btnSum_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSum.Click
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[変更交付申請 ]" & "btnSum_Click：開始")
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '確認メッセージ呼び出し
             'Return値によって処理を分岐
@@ -51,7 +51,7 @@ Partial Public Class frmSCGD020001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[変更交付申請 ]" & "btnSum_Click：終了")
         End Try
     End Sub
@@ -69,7 +69,7 @@ Partial Public Class frmSCGD020001
 
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[変更交付申請 ]" & "btnDisp_Click：開始")
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '確認メッセージ呼び出し
             'Return値によって処理を分岐
@@ -103,7 +103,7 @@ Partial Public Class frmSCGD020001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[変更交付申請 ]" & "btnDisp_Click：終了")
         End Try
     End Sub
@@ -122,7 +122,7 @@ Partial Public Class frmSCGD020001
 
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[変更交付申請 ]" & "btnDecide_Click：開始")
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '確認メッセージ呼び出し
             'Return値によって処理を分岐
@@ -182,7 +182,7 @@ Partial Public Class frmSCGD020001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[変更交付申請 ]" & "btnDecide_Click：終了")
         End Try
     End Sub
@@ -226,7 +226,7 @@ Partial Public Class frmSCGD020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[変更交付申請 ]" & "dgvRegister_CellContentClick：開始")
 
             If e.ColumnIndex = 0 AndAlso e.RowIndex > -1 Then
-                clsCommon.subProgress(Me, 1)
+                clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
                 ' The form's data set and totals table are passed together with the
                 ' CERTIFICATION_ID of the clicked row, and the grid is rebuilt after the dialog
@@ -241,7 +241,7 @@ Partial Public Class frmSCGD020001
 
                 ' This step is reached only when no exception occurs. Finally resets the cursor in
                 ' every case.
-                clsCommon.subProgress(Me, 2)
+                clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             End If
         Catch ex As Exception
             clsCommon.subException(Me, ex)
@@ -350,7 +350,7 @@ Partial Public Class frmSCGD020001
 
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[変更交付申請 ]" & "btnCancel_Click：開始")
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '確認メッセージ呼び出し
             'Return値によって処理を分岐
@@ -374,7 +374,7 @@ Partial Public Class frmSCGD020001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[変更交付申請 ]" & "btnCancel_Click：終了")
         End Try
     End Sub

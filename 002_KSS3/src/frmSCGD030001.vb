@@ -91,7 +91,7 @@ Public Class frmSCGD030001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]" & "btnCsvIn_Click" _
                           & "：" _
                           & "開始", Nothing)
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_002", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
 
@@ -271,7 +271,7 @@ Public Class frmSCGD030001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]" & "btnCsvIn_Click" _
                           & "：" _
                           & "終了", Nothing)
@@ -283,7 +283,7 @@ Public Class frmSCGD030001
                           & "：" _
                           & "開始", Nothing)
 
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
 
@@ -303,7 +303,7 @@ Public Class frmSCGD030001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]" & "btnDisp_Click" _
                           & "：" _
                           & "終了", Nothing)
@@ -316,7 +316,7 @@ Public Class frmSCGD030001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]" & "btnDecide_Click" _
                           & "：" _
                           & "開始", Nothing)
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_008", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
                 'データ登録処理
@@ -335,7 +335,7 @@ Public Class frmSCGD030001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]" & "btnDecide_Click" _
                           & "：" _
                           & "終了", Nothing)

@@ -103,7 +103,7 @@ Public Class frmSCGD040001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD040001][変更交付決定通知確認 ]btnCsvIn_Click：開始")
 
             'プログレス開始
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' Nothing is cleared or read until the user confirms; Cancel is the default button.
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_002"), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
@@ -287,7 +287,7 @@ Public Class frmSCGD040001
             Call clsCommon.subException(Me, ex)
         Finally
             'プログレス終了
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             'Log
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD040001][変更交付決定通知確認 ]btnCsvIn_Click：終了")
@@ -304,7 +304,7 @@ Public Class frmSCGD040001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD040001][変更交付決定通知確認 ]btnDisp_Click：開始")
 
             'プログレス開始
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_006"), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
 
@@ -333,7 +333,7 @@ Public Class frmSCGD040001
             Call clsCommon.subException(Me, ex)
         Finally
             'プログレス終了
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             'Log
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD040001][変更交付決定通知確認 ]btnDisp_Click：終了")
@@ -350,7 +350,7 @@ Public Class frmSCGD040001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD040001][変更交付決定通知確認 ]btnDecide_Click：開始")
 
             'プログレス開始
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' dataInsert receives the current mode, so its file checks apply only when the screen
             ' came from an import.
@@ -378,7 +378,7 @@ Public Class frmSCGD040001
             Call clsCommon.subException(Me, ex)
         Finally
             'プログレス終了
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             'Log
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCGD040001][変更交付決定通知確認 ]btnDecide_Click：終了")

@@ -85,7 +85,7 @@ Public Class frmSCMD010001
     Private Sub btnDisp_Click(sender As Object, e As EventArgs) Handles btnDisp.Click
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnDisp_Click：開始", Nothing)
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '「表示しますか？」
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_001", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = DialogResult.OK Then
@@ -95,7 +95,7 @@ Public Class frmSCMD010001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnDisp_Click：終了", Nothing)
         End Try
     End Sub
@@ -109,7 +109,7 @@ Public Class frmSCMD010001
 
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnDecide_Click：開始", Nothing)
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '「確定しますか？」
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_003", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) <> DialogResult.OK Then
@@ -140,7 +140,7 @@ Public Class frmSCMD010001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnDecide_Click：終了", Nothing)
         End Try
     End Sub
@@ -174,12 +174,12 @@ Public Class frmSCMD010001
                     Exit Sub
                 End If
 
-                clsCommon.subProgress(Me, 1)
+                clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
                 Dim frmEdit As New frmSCMD010002(g_dstData, e.RowIndex, g_intDispMode, g_dstCopy)
                 frmEdit.ShowDialog()
                 frmEdit.Dispose()
                 setDataGridView()
-                clsCommon.subProgress(Me, 2)
+                clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             End If
 
         Catch ex As Exception

@@ -70,7 +70,7 @@ Public Class frmSCMD020001
     Private Sub btnDisp_Click(sender As Object, e As EventArgs) Handles btnDisp.Click
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnDisp_Click：開始", Nothing)
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '「表示しますか？」
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_001", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = DialogResult.OK Then
@@ -80,7 +80,7 @@ Public Class frmSCMD020001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnDisp_Click：終了", Nothing)
         End Try
     End Sub
@@ -94,7 +94,7 @@ Public Class frmSCMD020001
 
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnDecide_Click：開始", Nothing)
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '「確定しますか？」
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_003", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) <> DialogResult.OK Then
@@ -125,7 +125,7 @@ Public Class frmSCMD020001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnDecide_Click：終了", Nothing)
         End Try
     End Sub
@@ -162,24 +162,24 @@ Public Class frmSCMD020001
                 End If
 
                 If e.ColumnIndex = 0 Then
-                    clsCommon.subProgress(Me, 1)
+                    clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
                     Dim frmEdit As New frmSCMD020002(g_dstData, e.RowIndex, g_intDispMode, g_dstCopy)
                     frmEdit.ShowDialog()
                     frmEdit.Dispose()
                     setDataGridView()
-                    clsCommon.subProgress(Me, 2)
+                    clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                 Else
                     '単位情報は限度額見直しの行だけ（単位情報の画面も限度額見直しの行の間を移動する）
                     If drShinsei("APPLY_KUBUN").ToString <> clsDefine.clsApplyKubun.JUGYORYO_HENKOU Then
                         clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_009", "", "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                         Exit Sub
                     End If
-                    clsCommon.subProgress(Me, 1)
+                    clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
                     Dim frmUnit As New frmSCMD020003(g_dstData, e.RowIndex, g_intDispMode, g_dstCopy)
                     frmUnit.ShowDialog()
                     frmUnit.Dispose()
                     setDataGridView()
-                    clsCommon.subProgress(Me, 2)
+                    clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                 End If
             End If
 

@@ -120,7 +120,7 @@ Partial Public Class frmSCPR010001
 
             ' The progress display starts here and is always ended in Finally, even when the print
             ' screen throws.
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
 
             '印刷の場合
@@ -137,7 +137,7 @@ Partial Public Class frmSCPR010001
         Finally
             'カーソル戻し
             Cursor.Current = Cursors.Default
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             If frm IsNot Nothing Then frm.Dispose()
 
             WriteLog(enmLogType.LOG_TRACE, "[frmSCPR010001][実績報告 ]btnFileOut_Click：終了", Nothing)
@@ -167,7 +167,7 @@ Partial Public Class frmSCPR010001
             WriteLog(enmLogType.LOG_TRACE, "[frmSCPR010001][実績報告 ]btnStore_Click：開始", Nothing)
 
             'プログレスバー表示開始
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             sMsgid = FRM_ID
             sBuff = GetMessage(sMsgid, "MSG_002", "", "", "")
@@ -206,7 +206,7 @@ Partial Public Class frmSCPR010001
 
         Finally
             'プログレスバー表示終了
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, "[frmSCPR010001][実績報告 ]btnStore_Click：終了", Nothing)
 
         End Try
@@ -228,7 +228,7 @@ Partial Public Class frmSCPR010001
             'フォーム設定
             frm = Me
             'プログレスバー表示開始
-            subProgress(frm, 1)
+            subProgress(frm, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             sMsgid = FRM_ID
             sBuff = GetMessage(sMsgid, "MSG_004", "", "", "")
@@ -281,7 +281,7 @@ Partial Public Class frmSCPR010001
 
         Finally
             'プログレスバー表示終了
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, "[frmSCPR010001][実績報告 ]btnRestore_Click：終了", Nothing)
 
         End Try
@@ -300,7 +300,7 @@ Partial Public Class frmSCPR010001
             WriteLog(enmLogType.LOG_TRACE, "[frmSCPR010001][実績報告 ]btnSum_Click：開始", Nothing)
 
             'プログレスバー表示開始
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             sMsgid = FRM_ID
             sBuff = GetMessage(sMsgid, "MSG_012", "", "", "")
@@ -350,7 +350,7 @@ Partial Public Class frmSCPR010001
 
         Finally
             'プログレスバー表示終了
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, "[frmSCPR010001][実績報告 ]btnSum_Click：終了", Nothing)
 
         End Try

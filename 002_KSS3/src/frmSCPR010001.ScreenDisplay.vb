@@ -38,7 +38,7 @@ Partial Public Class frmSCPR010001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[実績報告 ]" & "btnDisp_Click：開始", Nothing)
 
             ' カーソルをビジー状態にする
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' 処理を行う
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = DialogResult.OK Then
@@ -77,7 +77,7 @@ Partial Public Class frmSCPR010001
         Finally
 
             ' カーソルを通常に戻す
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[実績報告 ]" & "btnDisp_Click：終了", Nothing)
 
@@ -105,7 +105,7 @@ Partial Public Class frmSCPR010001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[実績報告 ]" & "btnDecide_Click：開始", Nothing)
 
             ' カーソルをビジー状態にする
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' 処理を行う
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_008", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = DialogResult.OK Then
@@ -162,7 +162,7 @@ Partial Public Class frmSCPR010001
         Finally
 
             ' カーソルを通常に戻す
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[実績報告 ]" & "btnDecide_Click：終了", Nothing)
 
@@ -182,7 +182,7 @@ Partial Public Class frmSCPR010001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[実績報告 ]" & "btnCancel_Click：開始", Nothing)
 
             ' カーソルをビジー状態にする
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' 処理を行う
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_026", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = DialogResult.OK Then
@@ -220,7 +220,7 @@ Partial Public Class frmSCPR010001
         Finally
 
             ' カーソルを通常に戻す
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "]" & "[実績報告 ]" & "btnCancel_Click：終了", Nothing)
 
@@ -288,7 +288,7 @@ Partial Public Class frmSCPR010001
             End If
 
             ' カーソルをビジー状態にする
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' The detail dialog receives the same DataSet objects as this form. After it closes,
             ' setDispData with False redraws only the grid from them.
@@ -303,7 +303,7 @@ Partial Public Class frmSCPR010001
             setDispData(g_iDispMode, False)
 
             ' カーソルを通常に戻す
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
         Catch ex As Exception
 

@@ -167,7 +167,7 @@ Public Class frmSCPR020001
             Dim strErrorMsg As String = String.Empty
 
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnCsvIn_Click：開始")
-            ' subProgress(Me) is paired with subProgress(Me, 2) in Finally. Exit Sub and Exit Try
+            ' subProgress(Me) is paired with subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE) in Finally. Exit Sub and Exit Try
             ' inside Try still run Finally, so the pair holds on every early return.
             clsCommon.subProgress(Me)
 
@@ -364,7 +364,7 @@ Public Class frmSCPR020001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnCsvIn_Click：終了")
         End Try
     End Sub
@@ -406,7 +406,7 @@ Public Class frmSCPR020001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnDisp_Click：終了")
         End Try
     End Sub
@@ -465,7 +465,7 @@ Public Class frmSCPR020001
             clsCommon.subException(Me, ex)
 
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][" & FRM_NAME & "]btnDecide_Click：終了")
         End Try
     End Sub

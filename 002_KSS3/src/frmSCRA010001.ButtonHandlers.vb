@@ -32,7 +32,7 @@ Partial Public Class frmSCRA010001
             WriteLog(enmLogType.LOG_TRACE, "[frmSCRA010001][受給資格申請]btnDisp_Click：開始", Nothing)
 
             'ステータスバー表示
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' OK/Cancel with the second button as default, so pressing Enter cancels.
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_010", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
@@ -80,7 +80,7 @@ Partial Public Class frmSCRA010001
             subException(Me, ex)
         Finally
             'ステータスバー消去
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, "[frmSCRA010001][受給資格申請]btnDisp_Click：終了", Nothing)
         End Try
     End Sub
@@ -95,7 +95,7 @@ Partial Public Class frmSCRA010001
             WriteLog(enmLogType.LOG_TRACE, "[frmSCRA010001][受給資格申請]btnDecide_Click：開始", Nothing)
 
             'ステータスバー表示
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' The folder, the other-application check and chkParam all run before anything is
             ' written. Each Exit Sub still passes through Finally, so the progress bar is cleared.
@@ -117,7 +117,7 @@ Partial Public Class frmSCRA010001
                     'データグリッドビュー表示
                     setDataGridView()
                     'ステータスバー消去
-                    subProgress(Me, 2)
+                    subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                     Exit Sub
                 End If
 
@@ -157,7 +157,7 @@ Partial Public Class frmSCRA010001
                     ' corrected and confirmed again.
                     Call funcShowMsgErr(GetMessage(FRM_ID, "MSG_014", "", "", ""), MessageBoxIcon.Hand, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     'ステータスバー消去
-                    subProgress(Me, 2)
+                    subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                     Exit Sub
                 End If
 
@@ -192,7 +192,7 @@ Partial Public Class frmSCRA010001
             subException(Me, ex)
         Finally
             'ステータスバー消去
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, "[frmSCRA010001][受給資格申請]btnDecide_Click：終了", Nothing)
         End Try
 
@@ -206,7 +206,7 @@ Partial Public Class frmSCRA010001
         Try
             WriteLog(enmLogType.LOG_TRACE, "[frmSCRA010001][受給資格申請]btnIns_Click：開始", Nothing)
             'ステータスバー表示
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             Dim dtrData1 As DataRow
             Dim dtrData2 As DataRow
@@ -252,7 +252,7 @@ Partial Public Class frmSCRA010001
             subException(Me, ex)
         Finally
             'ステータスバー消去
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, "[frmSCRA010001][受給資格申請]btnIns_Click：終了", Nothing)
         End Try
     End Sub
@@ -266,7 +266,7 @@ Partial Public Class frmSCRA010001
         Try
             WriteLog(enmLogType.LOG_TRACE, "[frmSCRA010001][受給資格申請]btnCopy_Click：開始", Nothing)
             'ステータスバー表示
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             Dim i As Integer
             Dim j As Integer
@@ -369,7 +369,7 @@ Partial Public Class frmSCRA010001
             subException(Me, ex)
         Finally
             'ステータスバー消去
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, "[frmSCRA010001][受給資格申請]btnCopy_Click：終了", Nothing)
         End Try
     End Sub
@@ -382,7 +382,7 @@ Partial Public Class frmSCRA010001
         Try
             WriteLog(enmLogType.LOG_TRACE, "[frmSCRA010001][受給資格申請]btnDelete_Click：開始", Nothing)
             'ステータスバー表示
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             Dim i As Integer
             Dim j As Integer
@@ -493,7 +493,7 @@ Partial Public Class frmSCRA010001
             subException(Me, ex)
         Finally
             'ステータスバー消去
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, "[frmSCRA010001][受給資格申請]btnDelete_Click：終了", Nothing)
         End Try
     End Sub
@@ -506,7 +506,7 @@ Partial Public Class frmSCRA010001
         Try
             WriteLog(enmLogType.LOG_TRACE, "[frmSCRA010001][受給資格申請]chkAll_CheckedChanged：開始", Nothing)
             'ステータスバー表示
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             Dim idx As Long
 
@@ -528,7 +528,7 @@ Partial Public Class frmSCRA010001
         Finally
             WriteLog(enmLogType.LOG_TRACE, "[frmSCRA010001][受給資格申請]chkAll_CheckedChanged：終了", Nothing)
             'ステータスバー消去
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
         End Try
     End Sub
 

@@ -77,7 +77,7 @@ Partial Public Class frmSCRA010001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請]btnCsvIn_Click：開始", Nothing)
 
             '進捗状況をONする。
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' Button2 is Cancel, so pressing Enter does not wipe the current list.
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_002", "", "", ""), Windows.Forms.MessageBoxIcon.Question, Windows.Forms.MessageBoxButtons.OKCancel, Windows.Forms.MessageBoxDefaultButton.Button2) = DialogResult.OK Then
@@ -397,7 +397,7 @@ Partial Public Class frmSCRA010001
             clsCommon.subException(Me, ex)
         Finally
             '進捗状況をOFFする。
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請]btnCsvIn_Click：終了", Nothing)
         End Try
 
@@ -418,7 +418,7 @@ Partial Public Class frmSCRA010001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請]btnPrint_Click：開始", Nothing)
 
             '進捗状況をONする。
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             frmPrint = New frmCMFP010001(arReportID, arReportsParam, bDispFlg)
             frmPrint.ShowDialog()
@@ -430,7 +430,7 @@ Partial Public Class frmSCRA010001
             'マウスカーソルを通常に戻す
             Cursor.Current = Cursors.Default      'Arrow
             '進捗状況をOFFする。
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請]btnPrint_Click：終了", Nothing)
         End Try
 
@@ -464,7 +464,7 @@ Partial Public Class frmSCRA010001
             '受付列をクリックする場合、明細画面を表示
             If e.ColumnIndex = 1 AndAlso e.RowIndex >= 0 Then
                 '進捗状況をONする。
-                clsCommon.subProgress(Me, 1)
+                clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
                 '選択した行の明細を表示する
 
                 frmResult = New frmSCRA010002(dstData, e.RowIndex, bDispFlg, intDicideFlg)
@@ -476,7 +476,7 @@ Partial Public Class frmSCRA010001
                 setDataGridView()
 
                 '進捗状況をOFFする。
-                clsCommon.subProgress(Me, 2)
+                clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             End If
 
 
@@ -505,7 +505,7 @@ Partial Public Class frmSCRA010001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請]btnStore_Click：開始", Nothing)
 
             '進捗状況をONする。
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_021", "", "", ""), Windows.Forms.MessageBoxIcon.Question, Windows.Forms.MessageBoxButtons.OKCancel, Windows.Forms.MessageBoxDefaultButton.Button2) = DialogResult.OK Then
 
@@ -524,7 +524,7 @@ Partial Public Class frmSCRA010001
             clsCommon.subException(Me, ex)
         Finally
             '進捗状況をOFFする。
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請]btnStore_Click：終了", Nothing)
         End Try
 
@@ -542,7 +542,7 @@ Partial Public Class frmSCRA010001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請]btnRestore_Click：開始", Nothing)
 
             '進捗状況をONする。
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_007", "", "", ""), Windows.Forms.MessageBoxIcon.Question, Windows.Forms.MessageBoxButtons.OKCancel, Windows.Forms.MessageBoxDefaultButton.Button2) = DialogResult.OK Then
                 ' The grid is emptied before the saved work is loaded into dstData, so an empty
@@ -591,7 +591,7 @@ Partial Public Class frmSCRA010001
             clsCommon.subException(Me, ex)
         Finally
             '進捗状況をOFFする。
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請]btnRestore_Click：終了", Nothing)
         End Try
 
@@ -609,7 +609,7 @@ Partial Public Class frmSCRA010001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請]btnClear_Click：開始", Nothing)
 
             '進捗状況をONする。
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_009", "", "", ""), Windows.Forms.MessageBoxIcon.Question, Windows.Forms.MessageBoxButtons.OKCancel, Windows.Forms.MessageBoxDefaultButton.Button2) = DialogResult.OK Then
                 ' All five tables are cleared together so that no child rows remain without their
@@ -642,7 +642,7 @@ Partial Public Class frmSCRA010001
             clsCommon.subException(Me, ex)
         Finally
             '進捗状況をOFFする。
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請]btnClear_Click：終了", Nothing)
         End Try
 

@@ -318,7 +318,7 @@ Partial Public Class frmSCRA010001
                 If DuplicateDataSearch(registerId) = False Then
                     strMessage = clsMsgCommon.GetMessage(FRM_ID, "MSG_018", registerId, "", "")
                     clsMsgCommon.funcShowMsgWarning(strMessage, MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                    clsCommon.subProgress(Me, 2)
+                    clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                     Return False
                 End If
 

@@ -71,7 +71,7 @@ Partial Public Class frmSCRA020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA020001][資格認定通知確認画面]btnCsvIn_Click：開始", Nothing)
 
             'プログレスバー表示開始
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '「実行してもよろしいですか？」メッセージ呼び出し
             If (clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_002", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) <> Windows.Forms.DialogResult.OK) Then
@@ -412,7 +412,7 @@ Partial Public Class frmSCRA020001
 
         Finally
             'プログレスバー表示終了
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA020001][資格認定通知確認画面]btnCsvIn_Click：終了", Nothing)
         End Try
         ''try end↑---------------------------------------------------------------------------------
@@ -430,7 +430,7 @@ Partial Public Class frmSCRA020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA020001][資格認定通知確認画面]btnDisp_Click：開始", Nothing)
 
             'プログレスバー表示開始
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '「表示してもよろしいですか？」メッセージ呼び出し
             If (clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_012", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) <> Windows.Forms.DialogResult.OK) Then
@@ -483,7 +483,7 @@ Partial Public Class frmSCRA020001
             Call clsCommon.subException(Me, ex)
         Finally
             'プログレスバー表示終了
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA020001][資格認定通知確認画面]btnDisp_Click：終了", Nothing)
         End Try
         ''try end↑---------------------------------------------------------------------------------
@@ -505,7 +505,7 @@ Partial Public Class frmSCRA020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA020001][資格認定通知確認画面]btnDecide_Click：開始", Nothing)
 
             'プログレスバー表示開始
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '「確定してもよろしいですか？」メッセージ呼び出し
             If (clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_007", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) <> Windows.Forms.DialogResult.OK) Then
@@ -548,7 +548,7 @@ Partial Public Class frmSCRA020001
             If DuplicateStateManegeSearch() = True Then
                 clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_010", "", "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 'プログレスバー表示終了
-                Call clsCommon.subProgress(Me, 2)
+                Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                 Exit Sub
             End If
 
@@ -557,14 +557,14 @@ Partial Public Class frmSCRA020001
                 ''' 「確定した時点で学籍が作成されますがよろしいですか？」メッセージ呼び出し
                 If (clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_011", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) <> Windows.Forms.DialogResult.OK) Then
                     'プログレスバー表示終了
-                    Call clsCommon.subProgress(Me, 2)
+                    Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                     Exit Sub
                 End If
 
                 ''' 学籍作成用チェック処理
                 If StudentShinseiCheck() = False Then  '認定チェックエラーあり
                     'プログレスバー表示終了
-                    Call clsCommon.subProgress(Me, 2)
+                    Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                     Exit Sub
                 End If
 
@@ -619,7 +619,7 @@ Partial Public Class frmSCRA020001
             Throw ex
         Finally
             'プログレスバー表示終了
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA020001][資格認定通知確認画面]btnDecide_Click：終了", Nothing)
         End Try
     End Sub

@@ -115,7 +115,7 @@ Partial Public Class frmSCRA020001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA020001][資格認定通知確認画面]btnPrint_Click：開始", Nothing)
             'プログレスON
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '通知書処理をした場合
 
@@ -193,7 +193,7 @@ Partial Public Class frmSCRA020001
             clsCommon.subException(Me, ex)
         Finally
             'プログレスOFF
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA020001][資格認定通知確認画面]btnPrint_Click：終了", Nothing)
         End Try
 

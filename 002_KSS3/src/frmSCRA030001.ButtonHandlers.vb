@@ -37,7 +37,7 @@ Partial Public Class frmSCRA030001
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnPrint_Click：開始", Nothing)
 
             'プログレスバー
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' The preview gets bDispFlg and arReportsParam, whose index 4 btnDecide sets after a
             ' successful insert.
@@ -53,7 +53,7 @@ Partial Public Class frmSCRA030001
             '待機カーソル
             Cursor.Current = System.Windows.Forms.Cursors.Default
             'プログレスバー
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnPrint_Click：終了", Nothing)
         End Try
 
@@ -78,7 +78,7 @@ Partial Public Class frmSCRA030001
             End If
 
             If e.ColumnIndex = 1 AndAlso e.RowIndex >= 0 Then
-                subProgress(Me, 1)
+                subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
                 ' e.RowIndex is passed as the row index into dstData, so grid order must match
                 ' T_JKSDAITYO_BASE. The grid is rebuilt after the dialog closes to show changes
                 ' made there. intDicideFlg is 1 once confirmation has run.
@@ -86,19 +86,19 @@ Partial Public Class frmSCRA030001
                 frm.ShowDialog()
                 frm.Dispose()
                 setDataGridView()
-                subProgress(Me, 2)
+                subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             End If
 
             If e.ColumnIndex = 2 AndAlso e.RowIndex >= 0 Then
                 ' Only STATUS 1 or 3 opens frmSCRA030003. Any other status, including 2 for new
                 ' and copied rows, gets MSG_021.
                 If dstData.Tables(T_JKSDAITYO_BASE).Rows(e.RowIndex)("STATUS") = 1 Or dstData.Tables(T_JKSDAITYO_BASE).Rows(e.RowIndex)("STATUS") = 3 Then
-                    subProgress(Me, 1)
+                    subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
                     Dim frm As New frmSCRA030003(dstData, e.RowIndex, bDispFlg)
                     frm.ShowDialog()
                     frm.Dispose()
                     setDataGridView()
-                    subProgress(Me, 2)
+                    subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                 Else
                     funcShowMsgWarning(GetMessage(FRM_ID, "MSG_021"), MessageBoxIcon.Exclamation)
                 End If
@@ -124,7 +124,7 @@ Partial Public Class frmSCRA030001
 
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnStore_Click：開始", Nothing)
 
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_022"), MessageBoxIcon.Question, MessageBoxButtons.OKCancel) = DialogResult.OK Then
                 ' The recover CSV button is hidden as soon as OK is chosen, even if chkWorkData
@@ -140,7 +140,7 @@ Partial Public Class frmSCRA030001
             '例外が発生した時の処理
             subException(Me, ex)
         Finally
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnStore_Click：終了", Nothing)
         End Try
@@ -155,7 +155,7 @@ Partial Public Class frmSCRA030001
         Try
 
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnRestore_Click：開始", Nothing)
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
             'メッセージ
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_007"), MessageBoxIcon.Question, MessageBoxButtons.OKCancel) = DialogResult.OK Then
                 ' With zero restored rows, Decide and Print are hidden and the other buttons are
@@ -167,7 +167,7 @@ Partial Public Class frmSCRA030001
                     funcShowMsgWarning(GetMessage(FRM_ID, "MSG_008"), MessageBoxIcon.Exclamation)
                     btnDecide.Hide()
                     btnPrint.Hide()
-                    subProgress(Me, 2)
+                    subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                     Exit Sub
                 End If
                 'データグリッドに値を設定
@@ -192,7 +192,7 @@ Partial Public Class frmSCRA030001
             '例外が発生した時の処理
             subException(Me, ex)
         Finally
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnRestore_Click：終了", Nothing)
         End Try
@@ -207,7 +207,7 @@ Partial Public Class frmSCRA030001
         Try
 
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnClear_Click：開始", Nothing)
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
             'メッセージ
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_009"), MessageBoxIcon.Question, MessageBoxButtons.OKCancel) = DialogResult.OK Then
                 ' All seven tables are emptied and AcceptChanges drops any pending row state.
@@ -235,7 +235,7 @@ Partial Public Class frmSCRA030001
             '例外が発生した時の処理
             subException(Me, ex)
         Finally
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnClear_Click：終了", Nothing)
         End Try
@@ -250,7 +250,7 @@ Partial Public Class frmSCRA030001
         Try
 
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnDisp_Click：開始", Nothing)
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
             'メッセージ
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_010"), MessageBoxIcon.Question, MessageBoxButtons.OKCancel) = DialogResult.OK Then
                 ' The tables are cleared in the same way as btnClear before DataSearch refills
@@ -290,7 +290,7 @@ Partial Public Class frmSCRA030001
             '例外が発生した時の処理
             subException(Me, ex)
         Finally
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnDisp_Click：終了", Nothing)
         End Try
@@ -306,7 +306,7 @@ Partial Public Class frmSCRA030001
         Try
 
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnDecide_Click：開始", Nothing)
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
             'メッセージ
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_012"), MessageBoxIcon.Question, MessageBoxButtons.OKCancel) = DialogResult.OK Then
                 ' Folder, duplicate application and parameter checks run in this order, and any
@@ -325,7 +325,7 @@ Partial Public Class frmSCRA030001
                 'パラメータデータのチェック
                 If Not chkParam() Then
                     setDataGridView()
-                    subProgress(Me, 2)
+                    subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                     Exit Sub
                 End If
 
@@ -360,7 +360,7 @@ Partial Public Class frmSCRA030001
                     setDataGridView()
                 Else
                     funcShowMsgErr(GetMessage(FRM_ID, "MSG_014"), MessageBoxIcon.Error)
-                    subProgress(Me, 2)
+                    subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                     Exit Sub
                 End If
 
@@ -394,7 +394,7 @@ Partial Public Class frmSCRA030001
             '例外が発生した時の処理
             subException(Me, ex)
         Finally
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnDecide_Click：終了", Nothing)
         End Try
 
@@ -446,7 +446,7 @@ Partial Public Class frmSCRA030001
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnIns_Click：開始", Nothing)
 
             'プログレスバー
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             Dim dRow1 As DataRow = dstData.Tables(T_JKSDAITYO_BASE).NewRow
             Dim dRow2 As DataRow = dstData.Tables(T_JKSDAITYO_SYUNYU).NewRow
@@ -484,7 +484,7 @@ Partial Public Class frmSCRA030001
             subException(Me, ex)
         Finally
             'プログレスバー
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             '終了処理
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnIns_Click：終了", Nothing)
@@ -500,7 +500,7 @@ Partial Public Class frmSCRA030001
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnCopy_Click：開始", Nothing)
 
             'プログレスバー
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             Dim intCnt As Integer
             Dim intRowId As Integer
@@ -583,7 +583,7 @@ Partial Public Class frmSCRA030001
             subException(Me, ex)
         Finally
             'プログレスバー
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             '終了処理
             WriteLog(enmLogType.LOG_TRACE, "[" & FRM_ID & "][受給資格申請(単位制)]btnCopy_Click：終了", Nothing)

@@ -558,7 +558,7 @@ Partial Public Class frmSCRA030001
                 ' base data again on each call.
                 If Not DuplicateDataSearch(registerId) Then
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_018", registerId, "", ""), MessageBoxIcon.Warning, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                    clsCommon.subProgress(Me, 2)
+                    clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                     Return False
                 End If
 

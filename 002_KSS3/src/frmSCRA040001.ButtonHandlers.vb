@@ -14,7 +14,7 @@ Partial Public Class frmSCRA040001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA040001][資格認定通知確認(単位制)]btnDisp_Click：開始")
 
             '処理中
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'メッセージの表示 MSG12
             If funcShowMsgQuestion(GetMessage(FRM_ID, C_MSG_NO_MSG012), MessageBoxIcon.Question) = Windows.Forms.DialogResult.OK Then
@@ -75,7 +75,7 @@ Partial Public Class frmSCRA040001
 
         Finally
             '完了
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             ' ログ出力終了
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA040001][資格認定通知確認(単位制)]btnDisp_Click：終了")
         End Try
@@ -96,7 +96,7 @@ Partial Public Class frmSCRA040001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA040001][資格認定通知確認(単位制)]btnDecide_Click：開始")
 
             '処理中
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'メッセージの表示
             If funcShowMsgQuestion(GetMessage(FRM_ID, C_MSG_NO_MSG007), MessageBoxIcon.Question) = Windows.Forms.DialogResult.OK Then
@@ -135,7 +135,7 @@ Partial Public Class frmSCRA040001
                     '見込み以外のデータはすでに確定されております。
                     funcShowMsgWarning(GetMessage(FRM_ID, C_MSG_NO_MSG010), MessageBoxIcon.Exclamation)
                     '完了
-                    subProgress(Me, 2)
+                    subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                     Exit Sub
                 End If
 
@@ -145,14 +145,14 @@ Partial Public Class frmSCRA040001
                     strMMsg01 = GetMessage(FRM_ID, C_MSG_NO_MSG011)
                     If funcShowMsgQuestion(strMMsg01, MessageBoxIcon.Question) <> Windows.Forms.DialogResult.OK Then
                         ' 完了
-                        subProgress(Me, 2)
+                        subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                         Exit Sub
                     End If
 
                     ' 再チェック
                     If StudentShinseiCheck() = False Then
                         ' 完了
-                        subProgress(Me, 2)
+                        subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                         Exit Sub
                     End If
                 End If
@@ -223,7 +223,7 @@ Partial Public Class frmSCRA040001
 
         Finally
             '完了
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             ' ログ出力終了
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA040001][資格認定通知確認(単位制)]btnDecide_Click：終了")
         End Try

@@ -105,7 +105,7 @@ Partial Public Class frmSCRA040001
 
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA040001]" & "[資格認定通知確認(単位制)]" & "btnCsvIn_Click：開始", Nothing)
             '処理中です。しばらくお待ち下さい・・・・
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'CSV入力を行います。よろしいですか？
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_002", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) <> Windows.Forms.DialogResult.OK Then
@@ -470,7 +470,7 @@ Partial Public Class frmSCRA040001
             '例外が発生した時の処理
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA040001]" & "[資格認定通知確認(単位制)]" & "btnCsvIn_Click：終了", Nothing)
         End Try
     End Sub

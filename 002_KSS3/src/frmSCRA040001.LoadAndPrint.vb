@@ -189,7 +189,7 @@ Partial Public Class frmSCRA040001
                                   "[frmSCRA040001][資格認定通知確認(単位制)]btnPrint_Click：開始", Nothing)
 
             'プログレスを表示する
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '-----------------------------------------------------------------------------------
             '１．入力チェック
@@ -304,7 +304,7 @@ Partial Public Class frmSCRA040001
         Finally
 
             'プログレスを終了する
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             ' Runs on every path, including the early exits after validation warnings and when an
             ' exception is rethrown.

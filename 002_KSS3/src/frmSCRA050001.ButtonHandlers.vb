@@ -35,7 +35,7 @@ Partial Public Class frmSCRA050001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][収入状況届出]btnDisp_Click：開始", Nothing)
 
             ' 進捗開始
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             Dim intAnswer As Integer
 
@@ -87,7 +87,7 @@ Partial Public Class frmSCRA050001
             clsCommon.subException(Me, ex)
         Finally
             ' 進捗終了
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             'メソッド終了処理
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][収入状況届出]btnDisp_Click：終了", Nothing)
         End Try
@@ -104,7 +104,7 @@ Partial Public Class frmSCRA050001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][収入状況届出]btnDecide_Click：開始", Nothing)
 
             ' 進捗開始
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             Dim lntAnswer As Integer = clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_009", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2)
             If lntAnswer <> DialogResult.OK Then
@@ -139,7 +139,7 @@ Partial Public Class frmSCRA050001
             Else
                 clsMsgCommon.funcShowMsgErr(clsMsgCommon.GetMessage(FRM_ID, "MSG_011", "", "", ""), MessageBoxIcon.Error, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 ' 進捗終了
-                clsCommon.subProgress(Me, 2)
+                clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                 ' After a failed insert the display goes back to mode 0, no processing.
                 g_intDispMode = 0
                 Exit Sub
@@ -157,7 +157,7 @@ Partial Public Class frmSCRA050001
             clsCommon.subException(Me, ex)
         Finally
             ' 進捗終了
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             'メソッド終了処理
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][収入状況届出]btnDecide_Click：終了", Nothing)
         End Try
@@ -173,7 +173,7 @@ Partial Public Class frmSCRA050001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][収入状況届出]btnSearch_Click：開始", Nothing)
 
             ' 進捗開始
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
 
             Dim intAnswer As Integer
@@ -256,7 +256,7 @@ Partial Public Class frmSCRA050001
             clsCommon.subException(Me, ex)
         Finally
             ' 進捗終了
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             'メソッド終了処理
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][収入状況届出]btnSearch_Click：終了", Nothing)
         End Try
@@ -273,7 +273,7 @@ Partial Public Class frmSCRA050001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][収入状況届出]btnDelete_Click：開始", Nothing)
 
             ' 進捗開始
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' With an empty grid nothing is asked or deleted.
             If dgvRegister.Rows.Count > 0 Then
@@ -335,7 +335,7 @@ Partial Public Class frmSCRA050001
             clsCommon.subException(Me, ex)
         Finally
             ' 進捗終了
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             'メソッド終了処理
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][収入状況届出]btnDelete_Click：終了", Nothing)
         End Try
@@ -374,7 +374,7 @@ Partial Public Class frmSCRA050001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][収入状況届出]btnCsvIn_Click：開始", Nothing)
             ' 進捗開始
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             Dim intAnswer As Integer
 
@@ -450,7 +450,7 @@ Partial Public Class frmSCRA050001
             clsCommon.subException(Me, ex)
         Finally
             ' 進捗終了
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             'メソッド終了処理
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][収入状況届出]btnCsvIn_Click：終了", Nothing)
         End Try
@@ -465,7 +465,7 @@ Partial Public Class frmSCRA050001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][収入状況届出]btnCsvOut_Click：開始", Nothing)
             ' 進捗開始
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
             '　CSV出力しても良いですか？
             Dim intAnswer As Integer
             intAnswer = clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_021", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2)
@@ -483,7 +483,7 @@ Partial Public Class frmSCRA050001
             clsCommon.subException(Me, ex)
         Finally
             ' 進捗終了
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             'メソッド終了処理
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[" & FRM_ID & "][収入状況届出]btnCsvOut_Click：終了", Nothing)
         End Try
@@ -518,7 +518,7 @@ Partial Public Class frmSCRA050001
                 If e.RowIndex >= 0 Then
                     '--------------------------------------------------------------------------------------------
                     ' 進捗開始
-                    clsCommon.subProgress(Me, 1)
+                    clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
                     ' The edit form gets both the working data set and g_dstCopy. The grid is
                     ' rebuilt after the dialog closes so that any edits made there are shown.
@@ -531,7 +531,7 @@ Partial Public Class frmSCRA050001
                     ' データグリッドをセット
                     setDataGridView()
                     ' 進捗終了
-                    clsCommon.subProgress(Me, 2)
+                    clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                 End If
             End If
         Catch ex As Exception

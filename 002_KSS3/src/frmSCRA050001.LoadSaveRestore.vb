@@ -85,7 +85,7 @@ Partial Public Class frmSCRA050001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA050001][収入状況届出]btnPrint_Click：開始", Nothing)
 
             '待機カーソル表示(砂時計)
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '帳票出力可能フラグを取得
             If g_intDispMode = 3 Then
@@ -107,7 +107,7 @@ Partial Public Class frmSCRA050001
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             ' This runs in Finally, so the progress state is ended even when the print dialog
             ' throws.
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             ''終了ログ
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA050001][収入状況届出]btnPrint_Click：終了", Nothing)
@@ -119,7 +119,7 @@ Partial Public Class frmSCRA050001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA050001][収入状況届出]btnStore_Click：開始", Nothing)
 
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_014", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
                 ' Exit Sub inside Try still runs Finally, so the progress state ends and the end
@@ -140,7 +140,7 @@ Partial Public Class frmSCRA050001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             '終了ログ
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA050001][収入状況届出]btnStore_Click：終了", Nothing)
@@ -151,7 +151,7 @@ Partial Public Class frmSCRA050001
         '開始ログ
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA050001][収入状況届出]btnRestore_Click：開始", Nothing)
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '復元確認
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_004", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
@@ -190,7 +190,7 @@ Partial Public Class frmSCRA050001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             '終了ログ
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA050001][収入状況届出]btnRestore_Click：終了", Nothing)
         End Try
@@ -200,7 +200,7 @@ Partial Public Class frmSCRA050001
         '開始ログ
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA050001][収入状況届出]btnClear_Click：開始", Nothing)
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
             '確認メッセージの表示
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
 
@@ -236,7 +236,7 @@ Partial Public Class frmSCRA050001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             '終了ログ
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA050001][収入状況届出]btnClear_Click：終了", Nothing)
         End Try

@@ -8,7 +8,7 @@ Partial Public Class frmSCRA060001
     Private Sub btnDisp_Click(sender As System.Object, e As System.EventArgs) Handles btnDisp.Click
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA060001][収入状況通知確認画面]btnDisp_Click" & "：開始", Nothing)
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion( _
                             clsMsgCommon.GetMessage(FRM_ID, "MSG_012", "", "", ""), _
@@ -37,7 +37,7 @@ Partial Public Class frmSCRA060001
         Catch ex As Exception
             Call clsCommon.subException(Me, ex)
         Finally
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA060001][収入状況通知確認画面]btnDisp_Click" & "：終了", Nothing)
         End Try
     End Sub
@@ -47,7 +47,7 @@ Partial Public Class frmSCRA060001
 
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA060001][収入状況通知確認画面]btnDecide_Click" & "：開始", Nothing)
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             If clsMsgCommon.funcShowMsgQuestion( _
                             clsMsgCommon.GetMessage(FRM_ID, "MSG_007", "", "", ""), _
@@ -88,7 +88,7 @@ Partial Public Class frmSCRA060001
                 ' without saving.
                 If DisideStateManegeSearch() = True Then
                     If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_011", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) <> DialogResult.OK Then
-                        Call clsCommon.subProgress(Me, 2)
+                        Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                         Exit Sub
                     End If
                 End If
@@ -120,7 +120,7 @@ Partial Public Class frmSCRA060001
         Catch ex As Exception
             Call clsCommon.subException(Me, ex)
         Finally
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCRA060001][収入状況通知確認画面]btnDecide_Click" & "：終了", Nothing)
         End Try
     End Sub

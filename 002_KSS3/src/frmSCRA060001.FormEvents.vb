@@ -188,7 +188,7 @@ Partial Public Class frmSCRA060001
                        "[frmSCRA060001][収入状況通知確認画面]btnPrint_Click：開始", Nothing)
 
             'プログレスバー描画
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' Only mode 3 sends False to the selection screen and asks for the document-number
             ' checks and update. Every other mode opens the selection screen directly with True.
@@ -272,7 +272,7 @@ Partial Public Class frmSCRA060001
             subException(Me, ex)
         Finally
             'プログレスバー消去
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
 
             WriteLog(clsDefine.enmLogType.LOG_TRACE, _
                     "[frmSCRA060001][収入状況通知確認画面]btnPrint_Click：終了", Nothing)
@@ -324,7 +324,7 @@ Partial Public Class frmSCRA060001
                    "[frmSCRA060001][収入状況通知確認画面]btnCsvIn_Click：開始", Nothing)
 
             'プログレスバー描画
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' The default button is Cancel, so pressing Enter keeps the current grid and data.
             ' Both are cleared only after OK, and before the folder checks, so a missing folder
@@ -435,7 +435,7 @@ Partial Public Class frmSCRA060001
             subException(Me, ex)
         Finally
             'プログレスバー消去
-            subProgress(Me, 2)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             WriteLog(clsDefine.enmLogType.LOG_TRACE,
                    "[frmSCRA060001][収入状況通知確認画面]btnCsvIn_Click：終了", Nothing)
         End Try

@@ -95,7 +95,7 @@ Public Class frmSCSS010001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCSS010001][受給者台帳検索]btnSearch_Click：開始")
 
-            ' Always paired with subProgress(Me, 2) in Finally, including when the user cancels or
+            ' Always paired with subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE) in Finally, including when the user cancels or
             ' an error occurs.
             clsCommon.subProgress(Me)
 
@@ -125,7 +125,7 @@ Public Class frmSCSS010001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCSS010001][受給者台帳検索]btnSearch_Click：終了")
         End Try
     End Sub
@@ -154,7 +154,7 @@ Public Class frmSCSS010001
         Catch ex As Exception
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCSS010001][受給者台帳検索]btnClear_Click：終了")
         End Try
     End Sub
@@ -207,7 +207,7 @@ Public Class frmSCSS010001
             '' エラー内容
             clsCommon.subException(Me, ex)
         Finally
-            clsCommon.subProgress(Me, 2)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCSS010001][受給者台帳検索]btnCsvOut_Click：終了")
         End Try
     End Sub

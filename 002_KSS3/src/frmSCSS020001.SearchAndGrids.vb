@@ -60,7 +60,7 @@ Partial Public Class frmSCSS020001
             WriteLog(enmLogType.LOG_TRACE, "[frmSCSS020001][受給実績照会]btnClear_Click：開始")
 
             ' プログレスバー表示 
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' 表示のクリア処理
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_001"), _
@@ -102,7 +102,7 @@ Partial Public Class frmSCSS020001
 
         Finally
             ' プログレスバー非表示
-            Call subProgress(Me, 2)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             '終了ログ出力処理
             WriteLog(enmLogType.LOG_TRACE, "[frmSCSS020001][受給実績照会]btnClear_Click：終了")
 
@@ -129,7 +129,7 @@ Partial Public Class frmSCSS020001
             WriteLog(enmLogType.LOG_TRACE, "[frmSCSS020001][受給実績照会]btnCsvOut_Click：開始")
 
             ' プログレスバー表示 
-            subProgress(Me, 1)
+            subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' 照会結果が在る場合のみ、CSV出力可能とする。
             If dgvList1.Rows.Count > 0 Then
@@ -187,7 +187,7 @@ Partial Public Class frmSCSS020001
 
         Finally
             ' プログレスバー非表示
-            Call subProgress(Me, 2)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             '終了ログ出力処理
             WriteLog(enmLogType.LOG_TRACE, "[frmSCSS020001][受給実績照会]btnCsvOut_Click：終了")
 
@@ -211,7 +211,7 @@ Partial Public Class frmSCSS020001
             ' ログ出力
             WriteLog(enmLogType.LOG_TRACE, "[frmSCSS020001][受給実績照会]cmbNendo_SelectedIndexChanged：開始")
             ' プログレスバー表示
-            Call subProgress(Me, 1)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' Only a displayed result is redrawn for the new year. Row 0, column 0 is the
             ' certification ID, and a Nothing value there throws and goes to subException.
@@ -230,7 +230,7 @@ Partial Public Class frmSCSS020001
 
         Finally
             ' プログレスバー非表示
-            Call subProgress(Me, 2)
+            Call subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             '終了ログ出力処理
             WriteLog(enmLogType.LOG_TRACE, "[frmSCSS020001][受給実績照会]cmbNendo_SelectedIndexChanged：終了")
         End Try

@@ -154,7 +154,7 @@ Partial Public Class frmSCSS020001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCSS020001][受給実績照会]btnSearch_Click：開始")
             ''プログレスバー
-            Call clsCommon.subProgress(Me, 1)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' Cancel is the default button, so pressing Enter does nothing. Cancelling also skips
             ' the clear and keeps the current grids and data.
@@ -212,7 +212,7 @@ Partial Public Class frmSCSS020001
         Finally
             ' This runs on every path (found, empty, cancelled or failed), so the progress display
             ' opened at the start is always closed.
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmSCSS020001][受給実績照会]btnSearch_Click：終了")
         End Try
 

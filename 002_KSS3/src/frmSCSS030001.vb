@@ -62,7 +62,7 @@ Public Class frmSCSS030001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]btnSearch_Click：開始", FRM_ID, FRM_NAME), Nothing)
 
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '■■■検索確認メッセージを表示する■■■
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_002", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
@@ -94,9 +94,9 @@ Public Class frmSCSS030001
             clsCommon.subException(Me, ex)
             '▲▲▲例外エラー処理▲▲▲
         Finally
-            ' This pairs with subProgress(Me, 1) at the start, so the progress state is reset on
+            ' This pairs with subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW) at the start, so the progress state is reset on
             ' cancel and on exceptions too.
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]btnSearch_Click：終了", FRM_ID, FRM_NAME), Nothing)
         End Try
     End Sub
@@ -106,7 +106,7 @@ Public Class frmSCSS030001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]btnClear_Click：開始", FRM_ID, FRM_NAME), Nothing)
 
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '■■■クリア確認メッセージを表示する■■■
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_001", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
@@ -128,9 +128,9 @@ Public Class frmSCSS030001
             clsCommon.subException(Me, ex)
             '▲▲▲例外エラー処理▲▲▲
         Finally
-            ' This pairs with subProgress(Me, 1) above and runs whether or not the clear was
+            ' This pairs with subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW) above and runs whether or not the clear was
             ' confirmed.
-            Call clsCommon.subProgress(Me, 2)
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]btnClear_Click：終了", FRM_ID, FRM_NAME), Nothing)
         End Try
     End Sub
@@ -144,7 +144,7 @@ Public Class frmSCSS030001
         Try
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]btnCsvOut_Click：開始", FRM_ID, FRM_NAME), Nothing)
 
-            clsCommon.subProgress(Me, 1)
+            clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             ' Export is driven by the rows in the grid, not by g_dstData, so it writes what the
             ' user currently sees.
@@ -186,8 +186,8 @@ Public Class frmSCSS030001
             clsCommon.subException(Me, ex)
             '▲▲▲例外エラー処理▲▲▲
         Finally
-            ' This pairs with subProgress(Me, 1) above and runs after export, cancel or failure.
-            Call clsCommon.subProgress(Me, 2)
+            ' This pairs with subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW) above and runs after export, cancel or failure.
+            Call clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, String.Format("[{0}][{1}]btnCsvOut_Click：終了", FRM_ID, FRM_NAME), Nothing)
         End Try
     End Sub
