@@ -39,12 +39,12 @@ Partial Public Class frmPRGD010001
             'データセットを再検索を行なう
             '------------------------------------------------------------------------------------------------------
             'データを再取得する
-            dataSearch(g_dstData, 1)
+            dataSearch(g_dstData, C_ENTRY_MODE)
             '現在の内容を更新する
             If g_dstData.Tables("T_JKSDAITYO_BASE").Rows.Count = 0 Then
                 '学校が削除されていた場合
                 clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_014", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                g_iDispMode = 0
+                g_iDispMode = C_INPUT_MODE
                 dispParts(g_iDispMode)
                 Return bolRtn
             End If
@@ -91,7 +91,7 @@ Partial Public Class frmPRGD010001
                     ' Only the revision check below deletes the file on rejection.
                     bSerialNoFlag = clsCsvCommon.CheckSerialNoForPR(g_strSchoolFile, g_iCsvSchoolSerialNo, hashOldFile, False, True)
                     If bSerialNoFlag = False Then
-                        g_iDispMode = 0
+                        g_iDispMode = C_INPUT_MODE
                         dispParts(g_iDispMode)
                         Return bolRtn
                     End If
@@ -99,7 +99,7 @@ Partial Public Class frmPRGD010001
                     If bStsFlag = False Then
                         '申請履歴に同一の申請回数と修正回数が存在する場合の処理
                         clsCsvCommon.funcRemoveFolderCSV(p_strFileName)
-                        g_iDispMode = 0
+                        g_iDispMode = C_INPUT_MODE
                         dispParts(g_iDispMode)
                         Return bolRtn
                     End If
@@ -248,7 +248,7 @@ Partial Public Class frmPRGD010001
                 '------------------------------------------------------------------------------------------------------
                 'データグリッドに最新の情報を設定する
                 '------------------------------------------------------------------------------------------------------
-                g_iDispMode = 1
+                g_iDispMode = C_ENTRY_MODE
                 'データグリッド設定
                 setDispData(g_iDispMode)
                 ' setDispData fills the grid first. Then mode 1 switches the controls to the
@@ -262,7 +262,7 @@ Partial Public Class frmPRGD010001
 
             Else
                 clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_005", iIncnt.ToString, strErrInf, ""), MessageBoxIcon.Warning, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                g_iDispMode = 0
+                g_iDispMode = C_INPUT_MODE
                 dispParts(g_iDispMode)
                 Return bolRtn
             End If

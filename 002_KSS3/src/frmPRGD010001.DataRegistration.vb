@@ -215,7 +215,7 @@ Partial Public Class frmPRGD010001
             ' Confirm mode keeps the application count at 1 and only reports an existing
             ' registration. Other modes read the count from the confirmed record, which must have
             ' a row.
-            If (iDispMode = 1) Then             ' 確定処理
+            If (iDispMode = C_ENTRY_MODE) Then             ' 確定処理
 
                 ' 通常運用時（アップロード時）
                 If (g_iSchoolSerialNo > 0) Then
@@ -240,7 +240,7 @@ Partial Public Class frmPRGD010001
             ' Rows(0) from them throw.
             If (dstData.Tables("T_JKSDAITYO_BASE").Rows.Count > 0) Then
 
-                If (iDispMode = 2 Or iDispMode = 3) Then
+                If (iDispMode = C_REPORT_MODE Or iDispMode = C_DISP_MODE) Then
                     ' 状態管理マスタ
                     pDbAcr.Fill(createSQL_SelectStateManageBySchoolSerialNo(g_iSchoolSerialNo), dstData.Tables("T_STATE_MANAGE"))
 
@@ -541,7 +541,7 @@ Partial Public Class frmPRGD010001
                     ' In confirm mode, a database modify count higher than the one read with the
                     ' loaded data stops the save with code 7; for example, loaded 2 and database
                     ' 3.
-                    If iDispMode = 1 AndAlso _
+                    If iDispMode = C_ENTRY_MODE AndAlso _
                              g_iCsvModifyNo < g_iModifyNo Then
 
                         ' ロールバック
@@ -718,7 +718,7 @@ Partial Public Class frmPRGD010001
                                            MessageBoxDefaultButton.Button1)
 
                     ' 確定処理の場合、表示を新規（学校単位のため反映が必要)
-                    g_iDispMode = 2
+                    g_iDispMode = C_REPORT_MODE
                     ' Everything below runs inside the open transaction. The screen is cleared,
                     ' and the data is reloaded through this same connection, so the reload reads
                     ' the rows just written. The data is then redisplayed and exported to CSV. The

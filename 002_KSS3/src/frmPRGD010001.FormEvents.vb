@@ -202,7 +202,7 @@ Partial Public Class frmPRGD010001
             Call clearDispData()
 
             '件数のカウント(0の場合はエラー 1件以上はOK)
-            Call dataSearch(g_dstData, 3)
+            Call dataSearch(g_dstData, C_DISP_MODE)
             ' These tables, including those read for display, must have at least one row before the screen is filled.
             If (g_dstData.Tables("T_JKSDAITYO_BASE").Rows.Count > 0) AndAlso _
                                                         (g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Count > 0) AndAlso _

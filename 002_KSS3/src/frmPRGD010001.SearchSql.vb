@@ -204,7 +204,7 @@ Partial Public Class frmPRGD010001
                     Next
 
                     '      画面を初期化（照会モードへ）
-                    g_iDispMode = 0
+                    g_iDispMode = C_INPUT_MODE
                     ' The screen is reset to mode 0 before Commit. If Commit throws, the Catch
                     ' below still rolls back, but the screen has already been cleared.
                     clearDispData()
@@ -263,7 +263,7 @@ Partial Public Class frmPRGD010001
 
             ' Only modes 1 to 3 build a query. For any other mode, such as 0, an empty string is
             ' returned.
-            If iDispMode = 1 Then
+            If iDispMode = C_ENTRY_MODE Then
                 stbSQL.AppendLine("SELECT ")
                 stbSQL.AppendLine("  T_JKSDAITYO_BASE.* ")
                 ' ROWID is SQLite's implicit row key of T_JKSDAITYO_BASE, exposed here as ROW_ID.
@@ -350,7 +350,7 @@ Partial Public Class frmPRGD010001
                 stbSQL.AppendLine("ORDER BY ")
                 stbSQL.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID")
 
-            ElseIf iDispMode = 2 OrElse iDispMode = 3 Then
+            ElseIf iDispMode = C_REPORT_MODE OrElse iDispMode = C_DISP_MODE Then
 
                 stbSQL.AppendLine("SELECT ")
                 stbSQL.AppendLine("  T_JKSDAITYO_BASE.* ")
@@ -411,7 +411,7 @@ Partial Public Class frmPRGD010001
         Try
             Dim stbSQL As New System.Text.StringBuilder
 
-            If iDispMode = 1 Then
+            If iDispMode = C_ENTRY_MODE Then
                 stbSQL.AppendLine("SELECT ")
                 stbSQL.AppendLine("  T_JKSDAITYO_DETAIL.* ")
                 stbSQL.AppendLine("  ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
@@ -500,7 +500,7 @@ Partial Public Class frmPRGD010001
                 stbSQL.AppendLine("ORDER BY ")
                 stbSQL.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID ")
 
-            ElseIf iDispMode = 2 OrElse iDispMode = 3 Then
+            ElseIf iDispMode = C_REPORT_MODE OrElse iDispMode = C_DISP_MODE Then
 
                 ' Unlike the base query, the mode 2 and 3 detail query has no SCHOOL_SERIAL_NUMBER
                 ' condition. It therefore covers every application with APPLY_KUBUN '08' for this

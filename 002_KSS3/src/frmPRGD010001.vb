@@ -87,7 +87,7 @@ Partial Public Class frmPRGD010001
     ''' </summary>
     Private g_dstData As System.Data.DataSet
     ''表示モード
-    Private g_iDispMode As Integer = 0
+    Private g_iDispMode As Integer = C_INPUT_MODE
     Private g_arReportID As New ArrayList()
     ''帳票クラスへ渡すパラメタークラス
     Private g_arReportsParam As New ArrayList()
