@@ -24,7 +24,7 @@ Partial Public Class frmPRGD020001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRGD020001][変更交付申請確認 ]CsvFileInput：開始", Nothing)
 
             '確認処理
-            Call dataSearch(g_dstData, 1)
+            Call dataSearch(g_dstData, enDispMode.eCsvIn)
 
             ' With no base rows the function returns False before the CSV is read, and the file is
             ' kept.
@@ -33,7 +33,7 @@ Partial Public Class frmPRGD020001
                                     MessageBoxIcon.Asterisk, _
                                     MessageBoxButtons.OK, _
                                     MessageBoxDefaultButton.Button1)
-                g_iDispMode = 0
+                g_iDispMode = enDispMode.eDefault
                 Call dispParts(g_iDispMode)
                 Return CsvFileInput
             End If
@@ -80,7 +80,7 @@ Partial Public Class frmPRGD020001
                     bRetChkFlg = clsCsvCommon.CheckSerialNoForPR(g_strSchoolFile, g_iCsvSchoolSerialNo, searchList, False, True)
 
                     If Not bRetChkFlg Then
-                        g_iDispMode = 0
+                        g_iDispMode = enDispMode.eDefault
                         Call dispParts(g_iDispMode)
                         Return CsvFileInput
                     End If
@@ -94,7 +94,7 @@ Partial Public Class frmPRGD020001
                         'CSV削除
                         clsCsvCommon.funcRemoveFolderCSV(p_strFileName)
 
-                        g_iDispMode = 0
+                        g_iDispMode = enDispMode.eDefault
                         Call dispParts(g_iDispMode)
                         Return CsvFileInput
                     End If
@@ -245,7 +245,7 @@ Partial Public Class frmPRGD020001
                 Call createKojinGokeiInfoTable()
 
                 '画面反映
-                g_iDispMode = 1
+                g_iDispMode = enDispMode.eCsvIn
                 Call setDispData(g_iDispMode)
                 Call dispParts(g_iDispMode)
 
@@ -261,7 +261,7 @@ Partial Public Class frmPRGD020001
                                             MessageBoxIcon.Exclamation, _
                                             MessageBoxButtons.OK, _
                                             MessageBoxDefaultButton.Button1)
-                g_iDispMode = 0
+                g_iDispMode = enDispMode.eDefault
                 Call dispParts(g_iDispMode)
                 Return CsvFileInput
             End If

@@ -128,7 +128,7 @@ Partial Public Class frmPRGD020001
 
                     'CSVファイルの更新番号は学校用ＤＢにおける更新番号を比べて、CSVファイルの更新番号が小さい場合、取込を拒絶する  
                     'かつ関連データをロールバックする
-                    If iDispMode = 1 AndAlso g_iCsvModifyNo < g_iModifyNo Then
+                    If iDispMode = enDispMode.eCsvIn AndAlso g_iCsvModifyNo < g_iModifyNo Then
                         ' Rolling back before returning leaves the database unchanged. The Finally
                         ' block still closes the connection.
                         dbKss3.Rollback()
@@ -313,7 +313,7 @@ Partial Public Class frmPRGD020001
 
                     ' After a successful import the form switches to mode 2. The modify-number
                     ' check only applies in mode 1, so it is skipped from then on.
-                    g_iDispMode = 2 '以降の動作を「確認モード」とする
+                    g_iDispMode = enDispMode.eDecide '以降の動作を「確認モード」とする
                     ' Slot 4 of the report parameters receives the school serial of the import
                     ' just made.
                     g_arReportsParam(4) = g_iSchoolSerialNo

@@ -16,7 +16,7 @@ Partial Public Class frmPRGD020001
             Call subInit()
 
             '描画モード(初期モード)
-            g_iDispMode = 0
+            g_iDispMode = enDispMode.eDefault
 
             ' 共通の初期処理
             Call clsCommon.sysInitialize(Me)
@@ -67,18 +67,18 @@ Partial Public Class frmPRGD020001
             Call clearDispData()
 
             ' データ取得
-            Call dataSearch(g_dstData, 3)
+            Call dataSearch(g_dstData, enDispMode.eDisp)
 
             ' テーブルに１行以上データあるなら
             If g_dstData.Tables("T_JKSDAITYO_BASE").Rows.Count > 0 AndAlso g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Count > 0 _
                 AndAlso g_dstData.Tables("T_KOUFUINFO").Rows.Count > 0 AndAlso g_dstData.Tables("T_KANENDO_SIKYU_INFO").Rows.Count > 0 Then
                 ' Mode 3 is also passed to dataInsert when the decision is registered.
-                g_iDispMode = 3
+                g_iDispMode = enDispMode.eDisp
                 Call setDispData(g_iDispMode)
             Else
                 '対象データがない旨のメッセージを表示
                 clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_007", "", "", ""), System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxDefaultButton.Button1)
-                g_iDispMode = 0
+                g_iDispMode = enDispMode.eDefault
             End If
 
             Call dispParts(g_iDispMode)
@@ -237,12 +237,12 @@ Partial Public Class frmPRGD020001
             ' file is searched. If either is missing, the screen returns to mode 0.
             CsvInPath = System.IO.Path.Combine(clsDefine._strConfCsvInFolder, "14_変更交付_学校_県")
             If clsCommon.funcCheckFolder(CsvInPath) = False Then
-                g_iDispMode = 0
+                g_iDispMode = enDispMode.eDefault
                 Call dispParts(g_iDispMode)
                 Exit Try
             End If
             If clsCommon.funcCheckFolder(System.IO.Path.Combine(CsvInPath, "99_取込済みCSV")) = False Then
-                g_iDispMode = 0
+                g_iDispMode = enDispMode.eDefault
                 Call dispParts(g_iDispMode)
                 Exit Try
             End If
@@ -277,7 +277,7 @@ Partial Public Class frmPRGD020001
                 ' Neither the request file nor the cancellation file was found, so nothing is
                 ' imported and the screen returns to its initial mode.
                 clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_003", "", "", ""), System.Windows.Forms.MessageBoxIcon.Exclamation, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxDefaultButton.Button1)
-                g_iDispMode = 0
+                g_iDispMode = enDispMode.eDefault
                 Call dispParts(g_iDispMode)
                 Exit Try
             End If

@@ -19,13 +19,13 @@ Partial Public Class frmPRGD020001
     ''' </summary>
     ''' <param name="iDispMode">画面モード</param>
     ''' <remarks></remarks>
-    Private Sub dispParts(Optional ByVal iDispMode As Integer = 0)
+    Private Sub dispParts(Optional ByVal iDispMode As Integer = enDispMode.eDefault)
         Try
             ' Mode 0 locks everything; 1 allows entry and shows Decide; 2 is read-only with file
             ' output; 3 shows file output and keeps the document number and dates editable while
             ' the prior-year panel stays locked.
             Select Case iDispMode
-                Case 0
+                Case enDispMode.eDefault
                     btnDecide.Hide()
                     btnFileOut.Hide()
                     txtDBunsyoNo.Enabled = False
@@ -33,7 +33,7 @@ Partial Public Class frmPRGD020001
                     dtpNotifyDay.Enabled = False
                     pnlKanendo.Enabled = False
 
-                Case 1
+                Case enDispMode.eCsvIn
                     btnDecide.Show()
                     btnFileOut.Hide()
                     txtDBunsyoNo.Enabled = True
@@ -41,7 +41,7 @@ Partial Public Class frmPRGD020001
                     dtpNotifyDay.Enabled = True
                     pnlKanendo.Enabled = True
 
-                Case 2
+                Case enDispMode.eDecide
                     btnDecide.Hide()
                     btnFileOut.Show()
                     txtDBunsyoNo.Enabled = False
@@ -49,7 +49,7 @@ Partial Public Class frmPRGD020001
                     dtpNotifyDay.Enabled = False
                     pnlKanendo.Enabled = False
 
-                Case 3
+                Case enDispMode.eDisp
                     btnDecide.Hide()
                     btnFileOut.Show()
                     txtDBunsyoNo.Enabled = True
@@ -188,7 +188,7 @@ Partial Public Class frmPRGD020001
 
             ' Mode 1 is decision entry and shows the applied prior-year amount; every other mode
             ' shows the decided one.
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eCsvIn Then
                 '過年度の申請金額をセット
                 If clsCommon.CheckSetValue(drKanendoSikyuInfo.Item("APPLY_KINGAKU")) AndAlso Long.TryParse(drKanendoSikyuInfo.Item("APPLY_KINGAKU"), lTmpKingaku) Then
                     lKanendoKingaku = lTmpKingaku
@@ -213,7 +213,7 @@ Partial Public Class frmPRGD020001
                 g_lChgApplyAmount + lKanendoKingaku - g_lPreDecideAmount)
 
 
-            If iDispMode = 2 OrElse iDispMode = 3 Then
+            If iDispMode = enDispMode.eDecide OrElse iDispMode = enDispMode.eDisp Then
 
 
                 If clsCommon.CheckSetValue(drKoufuInfo.Item("DECIDE_BUNSYO_NO")) Then
@@ -424,8 +424,8 @@ Partial Public Class frmPRGD020001
             If dstData.Tables("T_JKSDAITYO_BASE").Rows.Count > 0 Then
 
                 'CSVの変更回数を取得
-                If iDispMode = 3 _
-                OrElse iDispMode = 2 Then
+                If iDispMode = enDispMode.eDisp _
+                OrElse iDispMode = enDispMode.eDecide Then
                     ' CSV modify count is only read in modes 2 and 3, so g_iCsvModifyNo is
                     ' otherwise unchanged. All reads from here on run only when base ledger rows
                     ' were found, leaving the other tables empty if not.
@@ -449,7 +449,7 @@ Partial Public Class frmPRGD020001
                 pDbAcr.Fill(createSQL_SelectKanendoSikyuInfo(iTargetApplyTimes), dstData.Tables("T_KANENDO_SIKYU_INFO"))
 
                 '直前の確定済み申請回数を取得する
-                If iDispMode <> 1 Then
+                If iDispMode <> enDispMode.eCsvIn Then
 
                     ' dtWork still holds the apply-times row read earlier; it is cleared so
                     ' Rows(0) is the result of this query.

@@ -215,7 +215,7 @@ Partial Public Class frmPRGD020001
 
                     ' The screen reset runs before Commit and inside this Try, so an exception
                     ' from clearDispData or dispParts rolls back every deletion.
-                    g_iDispMode = 0
+                    g_iDispMode = enDispMode.eDefault
                     clearDispData()
                     '初期表示の時はタブを開かない
                     dispParts(Me.g_iDispMode)
@@ -268,7 +268,7 @@ Partial Public Class frmPRGD020001
         Try
             Dim strSQL As New StringBuilder
 
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eCsvIn Then
 
                 strSQL.AppendLine("SELECT ")
                 strSQL.AppendLine("  T_JKSDAITYO_BASE.* ")
@@ -360,7 +360,7 @@ Partial Public Class frmPRGD020001
                 ' same student order.
                 strSQL.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID")
 
-            ElseIf iDispMode = 2 OrElse iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide OrElse iDispMode = enDispMode.eDisp Then
 
                 strSQL.AppendLine("SELECT ")
                 strSQL.AppendLine("  T_JKSDAITYO_BASE.* ")
@@ -424,7 +424,7 @@ Partial Public Class frmPRGD020001
         Try
             Dim strSQL As New StringBuilder
 
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eCsvIn Then
 
                 strSQL.AppendLine("SELECT ")
                 strSQL.AppendLine("  T_JKSDAITYO_DETAIL.* ")
@@ -517,7 +517,7 @@ Partial Public Class frmPRGD020001
                 strSQL.AppendLine("ORDER BY ")
                 strSQL.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID ")
 
-            ElseIf iDispMode = 2 OrElse iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide OrElse iDispMode = enDispMode.eDisp Then
 
                 strSQL.AppendLine("SELECT ")
                 strSQL.AppendLine("  T_JKSDAITYO_DETAIL.* ")

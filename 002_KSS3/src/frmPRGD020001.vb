@@ -84,7 +84,7 @@ Partial Public Class frmPRGD020001
     Private g_dstData As DataSet
     ''' <summary>処理モード（厚労省からの送付ファイル判別用）</summary>
     ''' <remarks>0:定期 1:決定額一覧 </remarks>
-    Private g_iDispMode As Integer = 0
+    Private g_iDispMode As Integer = enDispMode.eDefault
 
     '帳票ID保存変数
     Private g_arReportID As ArrayList = New ArrayList
