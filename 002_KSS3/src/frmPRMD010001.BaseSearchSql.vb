@@ -228,8 +228,8 @@ Partial Public Class frmPRMD010001
 			sb.AppendLine("FROM ")
 			sb.AppendLine("     T_JKSDAITYO_BASE ")
 
-			If p_intDispMode = 2 OrElse _
-				p_intDispMode = 3 Then
+			If p_intDispMode = enDispMode.eDecide OrElse _
+				p_intDispMode = enDispMode.eDisp Then
 
 				sb.AppendLine(" ")
 				sb.AppendLine("INNER JOIN ")
@@ -245,12 +245,12 @@ Partial Public Class frmPRMD010001
 
 			End If
 
-			If p_intDispMode = 1 Then
+			If p_intDispMode = enDispMode.eCsvIn Then
 				sb.AppendLine(" ")
 				sb.AppendLine("WHERE ")
 				sb.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
 
-			ElseIf p_intDispMode = 2 Then
+			ElseIf p_intDispMode = enDispMode.eDecide Then
 
 				sb.AppendLine(" ")
 				sb.AppendLine("WHERE ")
@@ -263,7 +263,7 @@ Partial Public Class frmPRMD010001
 				sb.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '06'")
 				sb.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")
 
-			ElseIf p_intDispMode = 3 Then
+			ElseIf p_intDispMode = enDispMode.eDisp Then
 				sb.AppendLine(" ")
 				sb.AppendLine("WHERE ")
 				sb.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & clsDBCommon.RpKg(clsDefine._strTDFKCode) & "'")
@@ -302,8 +302,8 @@ Partial Public Class frmPRMD010001
 			sb.AppendLine("FROM ")
 			sb.AppendLine("     T_JKSDAITYO_BASE ")
 
-			If p_intDispMode = 2 OrElse _
-				p_intDispMode = 3 Then
+			If p_intDispMode = enDispMode.eDecide OrElse _
+				p_intDispMode = enDispMode.eDisp Then
 
 				sb.AppendLine(" ")
 				sb.AppendLine("INNER JOIN ")
@@ -325,12 +325,12 @@ Partial Public Class frmPRMD010001
 			sb.AppendLine(" ON ")
 			sb.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID = T_JKSDAITYO_STATE.CERTIFICATION_ID ")
 
-			If p_intDispMode = 1 Then
+			If p_intDispMode = enDispMode.eCsvIn Then
 				sb.AppendLine(" ")
 				sb.AppendLine("WHERE ")
 				sb.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
 
-			ElseIf p_intDispMode = 2 Then
+			ElseIf p_intDispMode = enDispMode.eDecide Then
 
 				sb.AppendLine(" ")
 				sb.AppendLine("WHERE ")
@@ -343,7 +343,7 @@ Partial Public Class frmPRMD010001
 				sb.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '06'")
 				sb.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")
 
-			ElseIf p_intDispMode = 3 Then
+			ElseIf p_intDispMode = enDispMode.eDisp Then
 				sb.AppendLine(" ")
 				sb.AppendLine("WHERE ")
 				sb.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & clsDBCommon.RpKg(clsDefine._strTDFKCode) & "'")

@@ -42,17 +42,17 @@ Partial Public Class frmPRMD010001
                 ' In display mode 1 (CSV import) group and unit rows are never loaded.
                 ' T_GROUP_INFO then holds only rows added from the CSV, and UpdateDB replaces the
                 ' stored groups with exactly those.
-                If p_strCreditFlag = "1" AndAlso p_intDispMode <> 1 Then
+                If p_strCreditFlag = "1" AndAlso p_intDispMode <> enDispMode.eCsvIn Then
                     dbAcr.Fill(CreateSQL_SelectGroupInfo(p_intDispMode, p_strCertificationIdList), p_dstData.Tables("T_GROUP_INFO"))
                     dbAcr.Fill(CreateSQL_SelectJksDaityo_Tanni(p_intDispMode, p_strCertificationIdList), p_dstData.Tables("T_JKSDAITYO_UNITS"))
                 End If
 
-                If p_intDispMode = 2 Then
+                If p_intDispMode = enDispMode.eDecide Then
                     ' Stored before-amount rows are loaded only in display mode 2.
                     dbAcr.Fill(CreateSQL_SelectShinseiInfo_BefKingaku(p_intDispMode, p_strCertificationIdList), p_dstData.Tables("T_SHINSEIINFO_BEF_KINGAKU"))
                 End If
 
-                If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+                If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                     For Each dr As DataRow In p_dstData.Tables("T_SHINSEIINFO").Rows
                         ' Both sides go through the same ToString, so the comparison follows the
                         ' current culture consistently. Matching rows get no start month.
@@ -190,7 +190,7 @@ Partial Public Class frmPRMD010001
                     Return False
                 End If
 
-                g_intDispMode = 1
+                g_intDispMode = enDispMode.eCsvIn
                 g_dstData.Clear()
 
                 csv1 = lstLines(0)
@@ -247,7 +247,7 @@ Partial Public Class frmPRMD010001
                 ' checked in the loop below.
                 If g_dstData.Tables("T_JKSDAITYO_BASE").Rows.Count = 0 Then
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_014", lstRows.Item(0), "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     setDisplayMode(g_intDispMode)
                     Return False
                 End If
@@ -315,7 +315,7 @@ Partial Public Class frmPRMD010001
                         ' One unknown ID discards everything loaded and edited so far, and the
                         ' import returns False.
                         clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_014", strCertificationId, "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                        g_intDispMode = 0
+                        g_intDispMode = enDispMode.eDefault
                         g_dstData.Clear()
                         g_dstCopy.Clear()
                         flagbreak = True
@@ -458,7 +458,7 @@ Partial Public Class frmPRMD010001
                 g_dstData.Clear()
                 g_dstCopy.Clear()
 
-                g_intDispMode = 2
+                g_intDispMode = enDispMode.eDecide
                 ' This reload runs on the same open connection inside the uncommitted transaction,
                 ' so it reads the rows just written. It passes credit flag "0", so group and unit
                 ' tables are not reloaded.

@@ -35,7 +35,7 @@ Partial Public Class frmPRMD010001
 
             '__________
             ' 表示モード設定
-            g_intDispMode = 0
+            g_intDispMode = enDispMode.eDefault
             Call setDisplayMode(g_intDispMode)
 
             '________
@@ -115,7 +115,7 @@ Partial Public Class frmPRMD010001
                 If clsCommon.funcCheckFolder(g_strCsvInputPath) = False Then
                     ' Mode 0 hides both the confirm and print buttons, so after a failed check the
                     ' cleared grid cannot be confirmed or printed.
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     Call setDisplayMode(g_intDispMode)
                     Exit Sub
                 End If
@@ -123,7 +123,7 @@ Partial Public Class frmPRMD010001
                 ' Import also requires the "99_取込済みCSV" folder under the input path, and nothing
                 ' is imported without it.
                 If clsCommon.funcCheckFolder(Path.Combine(g_strCsvInputPath, "99_取込済みCSV")) = False Then
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     Call setDisplayMode(g_intDispMode)
                     Exit Sub
                 End If
@@ -141,7 +141,7 @@ Partial Public Class frmPRMD010001
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_002", "", "", ""), _
                                                     MessageBoxIcon.Warning, _
                                                     MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     Call setDisplayMode(g_intDispMode)
                     Exit Sub
                 End If
@@ -151,7 +151,7 @@ Partial Public Class frmPRMD010001
                 If CsvFileInput(strCsvName) = True Then
                     ' Mode 1 shows only the confirm button, so printing becomes available only
                     ' after a list display or a confirmation.
-                    g_intDispMode = 1
+                    g_intDispMode = enDispMode.eCsvIn
                     Call setDisplayMode(g_intDispMode)
                     clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_003", "", "", ""), _
                                     MessageBoxIcon.Information, _
@@ -159,7 +159,7 @@ Partial Public Class frmPRMD010001
                 Else    ' 取り込み済みCSVファイルが存在しない場合など
                     ' When CsvFileInput returns False, the screen resets to mode 0 and the rows
                     ' cleared above stay cleared.
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     Call setDisplayMode(g_intDispMode)
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_017", "", "", ""), _
                                                     MessageBoxIcon.Exclamation, _
@@ -210,7 +210,7 @@ Partial Public Class frmPRMD010001
                 '****************************************
                 ' 一覧表示用データ取得
                 '****************************************
-                g_intDispMode = 3
+                g_intDispMode = enDispMode.eDisp
 
                 ' Mode 3 is set before the search and passed to DataSearch along with the credit
                 ' flag.
@@ -222,7 +222,7 @@ Partial Public Class frmPRMD010001
                     clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_005", "", "", ""), _
                                                         MessageBoxIcon.Information, _
                                                         MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                 End If
 
                 '__________
@@ -396,7 +396,7 @@ Partial Public Class frmPRMD010001
             '****************************************
 
             '1816_20150707_資格消滅登録処理_KSS_機能要件修正 ほか no.2
-            If g_intDispMode = 3 Then
+            If g_intDispMode = enDispMode.eDisp Then
                 ' Answering No skips the checks and the update, but the report viewer below still
                 ' opens.
                 If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_011", "", "", ""), _
@@ -447,9 +447,9 @@ Partial Public Class frmPRMD010001
 
 
             ' Only mode 3 passes False; every other mode, including 2, keeps the default True.
-            If g_intDispMode = 2 Then
+            If g_intDispMode = enDispMode.eDecide Then
                 blnDispSakuseiHidden = True
-            ElseIf g_intDispMode = 3 Then
+            ElseIf g_intDispMode = enDispMode.eDisp Then
                 blnDispSakuseiHidden = False
             End If
 
@@ -537,7 +537,7 @@ Partial Public Class frmPRMD010001
             Select Case p_intDispMode
 
                 ' 初期状態
-                Case 0
+                Case enDispMode.eDefault
                     btnDecide.Hide()
                     btnFileOut.Hide()
                     ' Freezing column 3 also freezes every column to its left, so the ID,
@@ -545,17 +545,17 @@ Partial Public Class frmPRMD010001
                     ' Every mode does the same.
                     dgvList.Columns(3).Frozen = True
                     ' データ入力
-                Case 1
+                Case enDispMode.eCsvIn
                     btnDecide.Show()
                     btnFileOut.Hide()
                     dgvList.Columns(3).Frozen = True
                     ' 帳票印刷
-                Case 2
+                Case enDispMode.eDecide
                     btnDecide.Hide()
                     btnFileOut.Show()
                     dgvList.Columns(3).Frozen = True
                     ' 一覧表示モード
-                Case 3
+                Case enDispMode.eDisp
                     btnDecide.Hide()
                     btnFileOut.Show()
                     dgvList.Columns(3).Frozen = True

@@ -25,7 +25,7 @@ Partial Public Class frmPRMD010001
             sbSelectCmd.AppendLine("    ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
             sbSelectCmd.AppendLine("FROM ")
             sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE ")
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("INNER JOIN ")
                 sbSelectCmd.AppendLine("     T_SHINSEIINFO ")
@@ -43,12 +43,12 @@ Partial Public Class frmPRMD010001
             sbSelectCmd.AppendLine(" ON ")
             sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID = T_JKSDAITYO_DETAIL.CERTIFICATION_ID ")
 
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
 
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & clsDefine._strTDFKCode & "'")
@@ -59,7 +59,7 @@ Partial Public Class frmPRMD010001
                 sbSelectCmd.AppendLine(" AND T_STATE_MANAGE.SERIAL_NUMBER    = '" & g_intStateSerialNo & "'")
                 sbSelectCmd.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '06'")    '申請区分：06（就学先連絡）
                 sbSelectCmd.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")     '申請状態：2（申請データ作成済）
-            ElseIf p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDisp Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & clsDefine._strTDFKCode & "'")
@@ -98,7 +98,7 @@ Partial Public Class frmPRMD010001
             sbSelectCmd.AppendLine("    ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
             sbSelectCmd.AppendLine("FROM ")
             sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE ")
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("INNER JOIN ")
                 sbSelectCmd.AppendLine("     T_SHINSEIINFO ")
@@ -115,12 +115,12 @@ Partial Public Class frmPRMD010001
             sbSelectCmd.AppendLine(" ON ")
             sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID = T_JKSDAITYO_TEISHI.CERTIFICATION_ID ")
 
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
 
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & clsDefine._strTDFKCode & "'")
@@ -131,7 +131,7 @@ Partial Public Class frmPRMD010001
                 sbSelectCmd.AppendLine(" AND T_STATE_MANAGE.SERIAL_NUMBER    = '" & g_intStateSerialNo & "'")
                 sbSelectCmd.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '06'")    '申請区分：06（就学先連絡）
                 sbSelectCmd.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")     '申請状態：2（申請データ作成済）
-            ElseIf p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDisp Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & clsDefine._strTDFKCode & "'")
@@ -170,7 +170,7 @@ Partial Public Class frmPRMD010001
             sbSelectCmd.AppendLine("    ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
             sbSelectCmd.AppendLine("FROM ")
             sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE ")
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("INNER JOIN ")
                 sbSelectCmd.AppendLine("     T_SHINSEIINFO ")
@@ -188,12 +188,12 @@ Partial Public Class frmPRMD010001
             sbSelectCmd.AppendLine(" ON ")
             sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID = T_JKSDAITYO_KASAN.CERTIFICATION_ID ")
 
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
 
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & clsDefine._strTDFKCode & "'")
@@ -204,7 +204,7 @@ Partial Public Class frmPRMD010001
                 sbSelectCmd.AppendLine(" AND T_STATE_MANAGE.SERIAL_NUMBER    = '" & g_intStateSerialNo & "'")
                 sbSelectCmd.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '06'")    '申請区分：06（就学先連絡）
                 sbSelectCmd.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")     '申請状態：2（申請データ作成済）
-            ElseIf p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDisp Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & clsDefine._strTDFKCode & "'")
@@ -238,13 +238,13 @@ Partial Public Class frmPRMD010001
         Try
             Dim sbSelectCmd As New StringBuilder
 
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 sbSelectCmd.AppendLine("SELECT ")
                 sbSelectCmd.AppendLine("  T_JKSDAITYO_BASE.CERTIFICATION_ID ")
                 sbSelectCmd.AppendLine("     ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
                 sbSelectCmd.AppendLine("FROM ")
                 sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE ")
-            ElseIf p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
 
                 sbSelectCmd.AppendLine("SELECT ")
                 sbSelectCmd.AppendLine("     T_SHINSEIINFO.* ")
@@ -263,12 +263,12 @@ Partial Public Class frmPRMD010001
                 sbSelectCmd.AppendLine("     T_SHINSEIINFO.SCHOOL_SERIAL_NUMBER = T_STATE_MANAGE.SERIAL_NUMBER")
             End If
 
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
 
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & clsDefine._strTDFKCode & "'")
@@ -279,7 +279,7 @@ Partial Public Class frmPRMD010001
                 sbSelectCmd.AppendLine(" AND T_STATE_MANAGE.SERIAL_NUMBER    = '" & g_intStateSerialNo & "'")
                 sbSelectCmd.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '06'")    '申請区分：06（就学先連絡）
                 sbSelectCmd.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")     '申請状態：2（申請データ作成済）
-            ElseIf p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDisp Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & clsDefine._strTDFKCode & "'")
@@ -291,7 +291,7 @@ Partial Public Class frmPRMD010001
                 sbSelectCmd.AppendLine(" AND T_SHINSEIINFO.STATUS        = '2'")     '申請状態：2（申請データ作成済）
             End If
 
-            If p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDisp Then
                 sbSelectCmd.AppendLine("ORDER BY ")
                 sbSelectCmd.AppendLine("     T_STATE_MANAGE.SERIAL_NUMBER, T_JKSDAITYO_BASE.CERTIFICATION_ID")
             Else
@@ -378,7 +378,7 @@ Partial Public Class frmPRMD010001
             sbSelectCmd.AppendLine("    ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
             sbSelectCmd.AppendLine("FROM ")
             sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE ")
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("INNER JOIN ")
                 sbSelectCmd.AppendLine("     T_SHINSEIINFO ")
@@ -396,12 +396,12 @@ Partial Public Class frmPRMD010001
             sbSelectCmd.AppendLine(" ON ")
             sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID = T_GROUP_INFO.CERTIFICATION_ID ")
 
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
 
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & clsDefine._strTDFKCode & "'")
@@ -412,7 +412,7 @@ Partial Public Class frmPRMD010001
                 sbSelectCmd.AppendLine(" AND T_STATE_MANAGE.SERIAL_NUMBER    = '" & g_intStateSerialNo & "'")
                 sbSelectCmd.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '06'")    '申請区分：06（就学先連絡）
                 sbSelectCmd.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")     '申請状態：2（申請データ作成済）
-            ElseIf p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDisp Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & clsDefine._strTDFKCode & "'")
@@ -451,7 +451,7 @@ Partial Public Class frmPRMD010001
             sbSelectCmd.AppendLine("    ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
             sbSelectCmd.AppendLine("FROM ")
             sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE ")
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("INNER JOIN ")
                 sbSelectCmd.AppendLine("     T_SHINSEIINFO ")
@@ -470,12 +470,12 @@ Partial Public Class frmPRMD010001
             sbSelectCmd.AppendLine(" ON ")
             sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID = T_JKSDAITYO_UNITS.CERTIFICATION_ID ")
 
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
 
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & clsDefine._strTDFKCode & "'")
@@ -486,7 +486,7 @@ Partial Public Class frmPRMD010001
                 sbSelectCmd.AppendLine(" AND T_STATE_MANAGE.SERIAL_NUMBER    = '" & g_intStateSerialNo & "'")
                 sbSelectCmd.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '06'")    '申請区分：06（就学先連絡）
                 sbSelectCmd.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")     '申請状態：2（申請データ作成済）
-            ElseIf p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDisp Then
                 sbSelectCmd.AppendLine(" ")
                 sbSelectCmd.AppendLine("WHERE ")
                 sbSelectCmd.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & clsDefine._strTDFKCode & "'")

@@ -31,7 +31,7 @@ Partial Public Class frmPRMD010001
 
     Private g_dstData As DataSet
     Private g_dstCopy As DataSet
-    Private g_intDispMode As Integer = 0                 ' 起動モード
+    Private g_intDispMode As Integer = enDispMode.eDefault                 ' 起動モード
 
     Private g_drGendoMaster() As DataRow
 
