@@ -259,8 +259,8 @@ Partial Public Class frmPRMD020001
             strSQL.AppendLine("FROM ")
             strSQL.AppendLine("     T_JKSDAITYO_BASE ")
 
-            If p_intDispMode = 2 _
-            OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide _
+            OrElse p_intDispMode = enDispMode.eDisp Then
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("INNER JOIN ")
                 strSQL.AppendLine("     T_SHINSEIINFO ")
@@ -274,13 +274,13 @@ Partial Public Class frmPRMD020001
             End If
 
             '一括処理
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
 
                 '完了取り消し
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & clsDefine._strTDFKCode & "'")
@@ -293,7 +293,7 @@ Partial Public Class frmPRMD020001
                 strSQL.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")
 
                 '更新・照会
-            ElseIf p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDisp Then
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & clsDefine._strTDFKCode & "'")
@@ -335,8 +335,8 @@ Partial Public Class frmPRMD020001
             strSQL.AppendLine("FROM ")
             strSQL.AppendLine("     T_JKSDAITYO_BASE ")
 
-            If p_intDispMode = 2 _
-            OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide _
+            OrElse p_intDispMode = enDispMode.eDisp Then
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("INNER JOIN ")
                 strSQL.AppendLine("     T_SHINSEIINFO ")
@@ -356,13 +356,13 @@ Partial Public Class frmPRMD020001
             strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID = T_JKSDAITYO_STATE.CERTIFICATION_ID ")
 
             '一括処理
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
 
                 '完了取り消し
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & clsDefine._strTDFKCode & "'")
@@ -375,7 +375,7 @@ Partial Public Class frmPRMD020001
                 strSQL.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")
 
                 '更新・照会
-            ElseIf p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDisp Then
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & clsDefine._strTDFKCode & "'")

@@ -67,7 +67,7 @@ Partial Public Class frmPRMD020001
                 End If
 
                 '表示モード 支給停止（１）
-                g_intDispMode = 1
+                g_intDispMode = enDispMode.eCsvIn
 
                 '画面上のデータを全てクリアする
                 g_dstData.Clear()
@@ -129,7 +129,7 @@ Partial Public Class frmPRMD020001
                                     MessageBoxIcon.Exclamation, MessageBoxButtons.OK, _
                                     MessageBoxDefaultButton.Button1)
 
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     setDisplayMode(g_intDispMode)
 
                     Return False
@@ -203,7 +203,7 @@ Partial Public Class frmPRMD020001
                                         MessageBoxIcon.Exclamation, MessageBoxButtons.OK, _
                                         MessageBoxDefaultButton.Button1)
 
-                        g_intDispMode = 0
+                        g_intDispMode = enDispMode.eDefault
                         '画面上のデータを全てクリアする
                         g_dstData.Clear()
                         g_dstCopy.Clear()
@@ -406,7 +406,7 @@ Partial Public Class frmPRMD020001
                 g_dstCopy.Clear()
 
                 '表示モード 支給停止解除（２）
-                g_intDispMode = 2
+                g_intDispMode = enDispMode.eDecide
 
                 '指定された条件に一致するデータを取得する。
                 DataSearch(db, g_dstData, g_intDispMode, "0", "")

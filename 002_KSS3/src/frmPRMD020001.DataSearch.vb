@@ -243,7 +243,7 @@ Partial Public Class frmPRMD020001
                 ' Group and unit-total tables are loaded only when the credit flag is "1" and the
                 ' caller is not the list screen (mode 1).
                 If p_strCreditFlag = "1" Then
-                    If Not p_intDispMode = 1 Then
+                    If Not p_intDispMode = enDispMode.eCsvIn Then
 
                         'データ取得（[支給停止登録]２単位以上の事業所分算定のグループテーブル）
                         dbAcr.Fill(CreateSQL_SelectGroupInfo(p_intDispMode, p_strCertificationIdList), _
@@ -256,7 +256,7 @@ Partial Public Class frmPRMD020001
                 End If
 
                 ' The amounts-before-change table is needed only by the content screen (mode 2).
-                If p_intDispMode = 2 Then
+                If p_intDispMode = enDispMode.eDecide Then
 
                     'データ取得（[支給停止登録]金額変更前申請情報テーブル）
                     dbAcr.Fill(CreateSQL_SelectShinseiInfo_BefKingaku(p_intDispMode, p_strCertificationIdList), _
@@ -265,8 +265,8 @@ Partial Public Class frmPRMD020001
                 End If
 
                 '「内容または訂正画面への移動」時のみ
-                If p_intDispMode = 2 OrElse _
-                    p_intDispMode = 3 Then
+                If p_intDispMode = enDispMode.eDecide OrElse _
+                    p_intDispMode = enDispMode.eDisp Then
 
                     For Each drTmpShinsei In p_dstData.Tables("T_SHINSEIINFO").Rows
 

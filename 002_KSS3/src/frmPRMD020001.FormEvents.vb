@@ -43,7 +43,7 @@ Partial Public Class frmPRMD020001
             subInit()
 
             '表示モードの設定
-            g_intDispMode = 0
+            g_intDispMode = enDispMode.eDefault
             setDisplayMode(g_intDispMode)
 
             'DataGridView初期化
@@ -112,13 +112,13 @@ Partial Public Class frmPRMD020001
 
                 '【CSV入力パス】フォルダが存在する場合
                 If clsCommon.funcCheckFolder(g_strCsvInputPath) = False Then
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     setDisplayMode(g_intDispMode)
                     Exit Sub
                 End If
                 '【取込済みCSV保存パス】フォルダが存在する場合
                 If clsCommon.funcCheckFolder(IO.Path.Combine(g_strCsvInputPath, "99_取込済みCSV")) = False Then
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     setDisplayMode(g_intDispMode)
                     Exit Sub
                 End If
@@ -139,21 +139,21 @@ Partial Public Class frmPRMD020001
                 If IO.File.Exists(strFilePath) = False Then
                     ' 対象ファイルが存在しない場合
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_002", "", "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     setDisplayMode(g_intDispMode)
                     Exit Sub
                 Else
                     ' 上記以外
                     If CsvFileInput(strFilePath) = True Then
                         ' 全件エラーチェック成功した場合
-                        g_intDispMode = 1
+                        g_intDispMode = enDispMode.eCsvIn
                         ' Mode 1 is reached only when every row passed the import checks. It is
                         ' the only mode that shows the Decide button.
                         setDisplayMode(g_intDispMode)
                         clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_003", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     Else
                         ' 全件エラーチェック成功しなかった場合
-                        g_intDispMode = 0
+                        g_intDispMode = enDispMode.eDefault
                         setDisplayMode(g_intDispMode)
                         clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_017", "", "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     End If
@@ -189,7 +189,7 @@ Partial Public Class frmPRMD020001
                 g_dstData.Clear()
                 ' DataSearch receives the mode as an argument, so the mode must be 3 before the
                 ' call. If the search finds nothing, the mode falls back to 0 below.
-                g_intDispMode = 3       'モード（3：検索後）設定
+                g_intDispMode = enDispMode.eDisp       'モード（3：検索後）設定
                 ' データを取得
                 Call DataSearch(g_dstData, g_intDispMode, g_strCreditFlag, "")
 
@@ -198,7 +198,7 @@ Partial Public Class frmPRMD020001
                     clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_005", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     ' With no results, the mode returns to 0, which hides both Decide and output.
                     ' The grid is still refreshed below, so it shows empty.
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                 End If
 
                 ' データグリッドビュー設定
@@ -317,7 +317,7 @@ Partial Public Class frmPRMD020001
             ' the decision is already stored, so the preview opens directly. Answering No or a
             ' failed UpdateShinseiInfo still reaches the preview below. Only a failed input check
             ' returns early, and then no preview opens.
-            If g_intDispMode = 3 Then
+            If g_intDispMode = enDispMode.eDisp Then
 
                 'メッセージ表示
                 If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_011", "", "", ""), MessageBoxIcon.Question, MessageBoxButtons.YesNo, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
@@ -354,11 +354,11 @@ Partial Public Class frmPRMD020001
             End If
 
             '支給停止一覧表示データ指定
-            If g_intDispMode = 2 Then
+            If g_intDispMode = enDispMode.eDecide Then
                 ' True previews the decided data from mode 2, and False previews the searched data
                 ' from mode 3. In any other mode the flag keeps its initial True.
                 bolKakuteiFlg = True
-            ElseIf g_intDispMode = 3 Then
+            ElseIf g_intDispMode = enDispMode.eDisp Then
                 bolKakuteiFlg = False
             End If
 
@@ -425,7 +425,7 @@ Partial Public Class frmPRMD020001
 
             ' A value outside 0 to 3 leaves the buttons and frozen column as they were.
             Select Case p_intDispMode
-                Case 0
+                Case enDispMode.eDefault
                     '初期
                     btnDecide.Hide()
                     btnFileOut.Hide()
@@ -435,19 +435,19 @@ Partial Public Class frmPRMD020001
                     ' dgvInitialize, so those columns must already exist by then.
                     dgvList.Columns(3).Frozen = True
 
-                Case 1
+                Case enDispMode.eCsvIn
                     'CSV入力後
                     btnDecide.Show()
                     btnFileOut.Hide()
                     dgvList.Columns(3).Frozen = True
 
-                Case 2
+                Case enDispMode.eDecide
                     '決定後
                     btnDecide.Hide()
                     btnFileOut.Show()
                     dgvList.Columns(3).Frozen = True
 
-                Case 3
+                Case enDispMode.eDisp
                     '検索後
                     btnDecide.Hide()
                     btnFileOut.Show()

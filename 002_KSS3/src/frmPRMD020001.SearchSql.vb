@@ -40,7 +40,7 @@ Partial Public Class frmPRMD020001
             'FROM句セット
             '--------------------------------------------------
             '表示モードが、2:状況参照から、または3:選択リスト から呼ばれた場合
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("INNER JOIN ")
                 sql_sb.AppendLine("     T_SHINSEIINFO ")
@@ -61,12 +61,12 @@ Partial Public Class frmPRMD020001
 
             'WHERE句セット
             '表示モードが、1:印刷押下から呼ばれた場合
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
                 '表示モードが、2:状況参照から呼ばれた場合
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & _strTDFKCode & "'")
@@ -78,7 +78,7 @@ Partial Public Class frmPRMD020001
                 sql_sb.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '02'")
                 sql_sb.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")
                 '表示モードが、3:選択リストから呼ばれた場合
-            ElseIf p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDisp Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & _strTDFKCode & "'")
@@ -123,7 +123,7 @@ Partial Public Class frmPRMD020001
             'FROM句セット
             '--------------------------------------------------
             '表示モードが、2:状況参照から、または3:選択リスト から呼ばれた場合
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("INNER JOIN ")
                 sql_sb.AppendLine("     T_SHINSEIINFO ")
@@ -143,12 +143,12 @@ Partial Public Class frmPRMD020001
 
             'WHERE句セット
             '表示モードが、1:印刷押下から呼ばれた場合
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
                 '表示モードが、2:状況参照から呼ばれた場合
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & _strTDFKCode & "'")
@@ -160,7 +160,7 @@ Partial Public Class frmPRMD020001
                 sql_sb.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '02'")
                 sql_sb.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")
                 '表示モードが、3:選択リストから呼ばれた場合
-            ElseIf p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDisp Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & _strTDFKCode & "'")
@@ -205,7 +205,7 @@ Partial Public Class frmPRMD020001
             'FROM句セット
             '--------------------------------------------------
             '表示モードが、2:状況参照から、または3:選択リスト から呼ばれた場合
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("INNER JOIN ")
                 sql_sb.AppendLine("     T_SHINSEIINFO ")
@@ -226,12 +226,12 @@ Partial Public Class frmPRMD020001
 
             'WHERE句セット
             '表示モードが、1:印刷押下から呼ばれた場合
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
                 '表示モードが、2:状況参照から呼ばれた場合
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & _strTDFKCode & "'")
@@ -243,7 +243,7 @@ Partial Public Class frmPRMD020001
                 sql_sb.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '02'")
                 sql_sb.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")
                 '表示モードが、3:選択リストから呼ばれた場合
-            ElseIf p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDisp Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & _strTDFKCode & "'")
@@ -279,14 +279,14 @@ Partial Public Class frmPRMD020001
 
             'SELECT句、FROM句セット
             '表示モードが、1:印刷押下から呼ばれた場合
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 sql_sb.AppendLine("SELECT ")
                 sql_sb.AppendLine("  T_JKSDAITYO_BASE.CERTIFICATION_ID ")
                 sql_sb.AppendLine("     ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
                 sql_sb.AppendLine("FROM ")
                 sql_sb.AppendLine("     T_JKSDAITYO_BASE ")
                 '表示モードが、2:状況参照から、または3:選択リスト から呼ばれた場合
-            ElseIf p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 sql_sb.AppendLine("SELECT ")
                 sql_sb.AppendLine("     T_SHINSEIINFO.* ")
                 sql_sb.AppendLine("     ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
@@ -306,12 +306,12 @@ Partial Public Class frmPRMD020001
 
             'WHERE句セット
             '表示モードが、1:印刷押下から呼ばれた場合
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
                 '表示モードが、2:状況参照から呼ばれた場合
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & _strTDFKCode & "'")
@@ -323,7 +323,7 @@ Partial Public Class frmPRMD020001
                 sql_sb.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '02'")
                 sql_sb.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")
                 '表示モードが、3:選択リストから呼ばれた場合
-            ElseIf p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDisp Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & _strTDFKCode & "'")
@@ -336,7 +336,7 @@ Partial Public Class frmPRMD020001
             End If
 
             'ORDER BY句セット
-            If p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDisp Then
                 sql_sb.AppendLine("ORDER BY ")
                 sql_sb.AppendLine("     T_STATE_MANAGE.SERIAL_NUMBER, T_JKSDAITYO_BASE.CERTIFICATION_ID")
             Else
@@ -433,7 +433,7 @@ Partial Public Class frmPRMD020001
             'FROM句セット
             '--------------------------------------------------
             '表示モードが、2:状況参照から、または3:選択リスト から呼ばれた場合
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("INNER JOIN ")
                 sql_sb.AppendLine("     T_SHINSEIINFO ")
@@ -454,12 +454,12 @@ Partial Public Class frmPRMD020001
 
             'WHERE句セット
             '表示モードが、1:印刷押下から呼ばれた場合
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
                 '表示モードが、2:状況参照から呼ばれた場合
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & _strTDFKCode & "'")
@@ -471,7 +471,7 @@ Partial Public Class frmPRMD020001
                 sql_sb.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '02'")
                 sql_sb.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")
                 '表示モードが、3:選択リストから呼ばれた場合
-            ElseIf p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDisp Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & _strTDFKCode & "'")
@@ -516,7 +516,7 @@ Partial Public Class frmPRMD020001
             'FROM句セット
             '--------------------------------------------------
             '表示モードが、2:状況参照から、または3:選択リスト から呼ばれた場合
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("INNER JOIN ")
                 sql_sb.AppendLine("     T_SHINSEIINFO ")
@@ -537,12 +537,12 @@ Partial Public Class frmPRMD020001
 
             'WHERE句セット
             '表示モードが、1:印刷押下から呼ばれた場合
-            If p_intDispMode = 1 Then
+            If p_intDispMode = enDispMode.eCsvIn Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
                 '表示モードが、2:状況参照から呼ばれた場合
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & _strTDFKCode & "'")
@@ -554,7 +554,7 @@ Partial Public Class frmPRMD020001
                 sql_sb.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '02'")
                 sql_sb.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")
                 '表示モードが、3:選択リストから呼ばれた場合
-            ElseIf p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDisp Then
                 sql_sb.AppendLine(" ")
                 sql_sb.AppendLine("WHERE ")
                 sql_sb.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & _strTDFKCode & "'")

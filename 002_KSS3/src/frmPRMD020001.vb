@@ -34,7 +34,7 @@ Partial Public Class frmPRMD020001
     ''' </summary>
     Dim g_dstCopy As DataSet
     '画面モード
-    Dim g_intDispMode As Integer = 0
+    Dim g_intDispMode As Integer = enDispMode.eDefault
     '限度額マスタデータ
     Dim g_drGendoMaster As DataRow()
 
