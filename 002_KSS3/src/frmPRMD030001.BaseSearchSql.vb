@@ -256,7 +256,7 @@ Partial Public Class frmPRMD030001
             strSQL.AppendLine("FROM ")
             strSQL.AppendLine("     T_JKSDAITYO_BASE ")
 
-            If (p_intDispMode = 2) OrElse (p_intDispMode = 3) Then
+            If (p_intDispMode = enDispMode.eDecide) OrElse (p_intDispMode = enDispMode.eDisp) Then
                 '画面上の条件を元に対象者を絞込む為、共済加入者情報・処理対象テーブルで対象者を絞り込む
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("INNER JOIN ")
@@ -271,12 +271,12 @@ Partial Public Class frmPRMD030001
                 strSQL.AppendLine("     T_SHINSEIINFO.SCHOOL_SERIAL_NUMBER = T_STATE_MANAGE.SERIAL_NUMBER")
             End If
 
-            If (p_intDispMode = 1) Then
+            If (p_intDispMode = enDispMode.eCsvIn) Then
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
 
-            ElseIf (p_intDispMode = 2) Then '学校番号表示時
+            ElseIf (p_intDispMode = enDispMode.eDecide) Then '学校番号表示時
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & clsDefine._strTDFKCode & "'")
@@ -288,7 +288,7 @@ Partial Public Class frmPRMD030001
                 strSQL.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '03'")
                 strSQL.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")
 
-            ElseIf (p_intDispMode = 3) Then '学校番号非表示
+            ElseIf (p_intDispMode = enDispMode.eDisp) Then '学校番号非表示
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & clsDefine._strTDFKCode & "'")
@@ -331,7 +331,7 @@ Partial Public Class frmPRMD030001
             strSQL.AppendLine("FROM ")
             strSQL.AppendLine("     T_JKSDAITYO_BASE ")
 
-            If (p_intDispMode = 2) OrElse (p_intDispMode = 3) Then
+            If (p_intDispMode = enDispMode.eDecide) OrElse (p_intDispMode = enDispMode.eDisp) Then
                 '画面上の条件を元に対象者を絞込む為、共済加入者情報・処理対象テーブルで対象者を絞り込む
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("INNER JOIN ")
@@ -352,12 +352,12 @@ Partial Public Class frmPRMD030001
             strSQL.AppendLine(" ON ")
             strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID = T_JKSDAITYO_STATE.CERTIFICATION_ID ")
 
-            If (p_intDispMode = 1) Then
+            If (p_intDispMode = enDispMode.eCsvIn) Then
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & p_strCertificationIdList & ")")
 
-            ElseIf (p_intDispMode = 2) Then '学校番号表示時
+            ElseIf (p_intDispMode = enDispMode.eDecide) Then '学校番号表示時
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_STATE_MANAGE.TDFK_ID          = '" & clsDefine._strTDFKCode & "'")
@@ -369,7 +369,7 @@ Partial Public Class frmPRMD030001
                 strSQL.AppendLine(" AND T_SHINSEIINFO.APPLY_KUBUN       = '03'")
                 strSQL.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")
 
-            ElseIf (p_intDispMode = 3) Then '学校番号非表示
+            ElseIf (p_intDispMode = enDispMode.eDisp) Then '学校番号非表示
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_STATE_MANAGE.TDFK_ID      = '" & clsDefine._strTDFKCode & "'")

@@ -50,7 +50,7 @@ Partial Public Class frmPRMD030001
                     Return False
                 End If
 
-                g_intDispMode = 1
+                g_intDispMode = enDispMode.eCsvIn
                 g_dstData.Clear()
 
                 con = arrString(0)
@@ -104,7 +104,7 @@ Partial Public Class frmPRMD030001
                     'メッセージ出力
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_014", arrSemiferous.Item(0), "", ""),
                             MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     setDisplayMode(g_intDispMode)
                     Return False
                 End If
@@ -172,7 +172,7 @@ Partial Public Class frmPRMD030001
                                                     MessageBoxIcon.Exclamation, _
                                                     MessageBoxButtons.OK, _
                                                     MessageBoxDefaultButton.Button1)
-                        g_intDispMode = 0
+                        g_intDispMode = enDispMode.eDefault
                         g_dstData.Clear()
                         g_dstCopy.Clear()
                         blnBreak = True
@@ -350,7 +350,7 @@ Partial Public Class frmPRMD030001
                 g_dstData.Clear()
                 g_dstCopy.Clear()
 
-                g_intDispMode = 2
+                g_intDispMode = enDispMode.eDecide
 
                 DataSearch(cDB, g_dstData, g_intDispMode, "0", "")
 

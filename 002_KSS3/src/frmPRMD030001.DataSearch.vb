@@ -206,7 +206,7 @@ Partial Public Class frmPRMD030001
 
                 ' Group and unit tables are read only when the credit flag is exactly "1" and the
                 ' mode is not 1. In every other case they stay unfilled.
-                If p_strCreditFlag = "1" AndAlso p_intDispMode <> 1 Then        '単位利用処理対応
+                If p_strCreditFlag = "1" AndAlso p_intDispMode <> enDispMode.eCsvIn Then        '単位利用処理対応
                     'グループ情報を取得
                     With dbAcr
                         .Fill(CreateSQL_SelectGroupInfo(p_intDispMode, p_strCertificationIdList), p_dstData.Tables("T_GROUP_INFO"))
@@ -220,14 +220,14 @@ Partial Public Class frmPRMD030001
                 ' 再支給前請求情報(金額単位)の検索
 
                 '単位利用時に、ワークテーブルの初期化でエラーとなるため、当該箇所を修正
-                If p_intDispMode = 2 Then
+                If p_intDispMode = enDispMode.eDecide Then
                     With dbAcr
                         .Fill(CreateSQL_SelectShinseiInfo_BefKingaku(p_intDispMode, p_strCertificationIdList), p_dstData.Tables("T_SHINSEIINFO_BEF_KINGAKU"))
                     End With
                 End If
 
                 '再支給の場合、開始年月が9999/12/01の場合Nullに変更する
-                If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+                If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                     For Each drShinseiInfo As DataRow In p_dstData.Tables("T_SHINSEIINFO").Rows
                         ' The sentinel start month is matched by comparing the formatted text of
                         ' both dates. The match holds only while the column value formats the same

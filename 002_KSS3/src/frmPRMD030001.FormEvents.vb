@@ -97,7 +97,7 @@ Partial Public Class frmPRMD030001
 
             subInit()
 
-            g_intDispMode = 0
+            g_intDispMode = enDispMode.eDefault
             ' setDisplayMode touches dgvList.Columns(3), so the grid must already have at least
             ' four columns before this call, which comes ahead of dgvInitialize.
             setDisplayMode(g_intDispMode)
@@ -164,7 +164,7 @@ Partial Public Class frmPRMD030001
 
                 'CSV処理フォルダチェック
                 If Not funcCheckFolder(g_strCsvInputPath) Then
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     setDisplayMode(g_intDispMode)
                     ' Exit Sub inside Try still runs the Finally block, so the progress bar is
                     ' hidden and the end trace is written.
@@ -173,7 +173,7 @@ Partial Public Class frmPRMD030001
 
                 '取込済みCSVフォルダチェック
                 If Not funcCheckFolder(IO.Path.Combine(g_strCsvInputPath, "99_取込済みCSV")) Then
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     setDisplayMode(g_intDispMode)
                     Exit Sub
                 End If
@@ -189,7 +189,7 @@ Partial Public Class frmPRMD030001
                 If Not System.IO.File.Exists(strCsvFileName) Then
                     funcShowMsgWarning(GetMessage(FRM_ID, "MSG_002"), _
                                 MessageBoxIcon.Warning, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     setDisplayMode(g_intDispMode)
                     Exit Sub
                 End If
@@ -198,7 +198,7 @@ Partial Public Class frmPRMD030001
                 If CsvFileInput(strCsvFileName) Then
                     ' Mode 1 shows the decide button and keeps file output hidden until a decision
                     ' is made.
-                    g_intDispMode = 1
+                    g_intDispMode = enDispMode.eCsvIn
                     'ボタンの表示/非表示
                     setDisplayMode(g_intDispMode)
 
@@ -206,7 +206,7 @@ Partial Public Class frmPRMD030001
                     funcShowMsgInformation(GetMessage(FRM_ID, "MSG_003"), _
                                 MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 Else
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     'ボタンの表示/非表示
                     setDisplayMode(g_intDispMode)
 
@@ -246,7 +246,7 @@ Partial Public Class frmPRMD030001
                 g_dstData.Clear()
 
                 ' The mode is set before the search because DataSearch takes it as an argument.
-                g_intDispMode = 3
+                g_intDispMode = enDispMode.eDisp
 
                 ' 表示データ検索
                 DataSearch(g_dstData, g_intDispMode, g_strCreditFlag, "")
@@ -259,7 +259,7 @@ Partial Public Class frmPRMD030001
                                     MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     ' Mode 0 hides both the decide and file output buttons, so an empty result can
                     ' be neither decided nor output.
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                 End If
 
                 '支給再開情報を表示する
@@ -376,7 +376,7 @@ Partial Public Class frmPRMD030001
             subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             'ファイル出力
-            If g_intDispMode = 3 Then
+            If g_intDispMode = enDispMode.eDisp Then
                 '確認メッセージ
                 If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_011"), _
                                     MessageBoxIcon.Question, MessageBoxButtons.YesNo, MessageBoxDefaultButton.Button2) _
@@ -412,9 +412,9 @@ Partial Public Class frmPRMD030001
 
             ' The output dialog gets True after a decision (mode 2) and False after display (mode
             ' 3). Any other mode keeps the initial True.
-            If g_intDispMode = 2 Then
+            If g_intDispMode = enDispMode.eDecide Then
                 blnChk = True
-            ElseIf g_intDispMode = 3 Then
+            ElseIf g_intDispMode = enDispMode.eDisp Then
                 blnChk = False
             End If
 
@@ -469,24 +469,24 @@ Partial Public Class frmPRMD030001
             WriteLog(enmLogType.LOG_TRACE, "[frmPRMD030001][支給再開登録]setDisplayMode：開始")
 
             Select Case p_intDispMode
-                Case 0  '初期化時
+                Case enDispMode.eDefault  '初期化時
                     btnDecide.Hide()
                     btnFileOut.Hide()
                     ' Freezing column 3 keeps columns 0 to 3 (ID, application kind, status, name)
                     ' fixed during horizontal scrolling. Every mode sets it.
                     dgvList.Columns(3).Frozen = True
 
-                Case 1  'ＣＳＶ取込後
+                Case enDispMode.eCsvIn  'ＣＳＶ取込後
                     btnDecide.Show()
                     btnFileOut.Hide()
                     dgvList.Columns(3).Frozen = True
 
-                Case 2  '決定後
+                Case enDispMode.eDecide  '決定後
                     btnDecide.Hide()
                     btnFileOut.Show()
                     dgvList.Columns(3).Frozen = True
 
-                Case 3  '表示後
+                Case enDispMode.eDisp  '表示後
                     btnDecide.Hide()
                     btnFileOut.Show()
                     dgvList.Columns(3).Frozen = True

@@ -36,8 +36,8 @@ Partial Public Class frmPRMD030001
             strSQL.AppendLine("     T_JKSDAITYO_BASE ")
 
             'MOD 2015.11.13 #3340
-            If p_intDispMode = 2 _
-            OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide _
+            OrElse p_intDispMode = enDispMode.eDisp Then
 
                 'MOD 2015.09.14 #3177_【KSS】再送起案（未済）と（済）が1枚の起案書で出力されている（障害要望一覧No22の不具合の再度の確認）
                 'SELECT対象のT_STATE_MANAGEがあるレコードを抽出する。
@@ -64,14 +64,14 @@ Partial Public Class frmPRMD030001
             strSQL.AppendLine(" ON ")
             strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID = T_JKSDAITYO_DETAIL.CERTIFICATION_ID ")
 
-            If p_intDispMode = 1 Then   '単票
+            If p_intDispMode = enDispMode.eCsvIn Then   '単票
 
 
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" + p_strCertificationIdList + ")")
 
-            ElseIf p_intDispMode = 2 Then   '一覧（理由入力で処理済を処理対象にするため）
+            ElseIf p_intDispMode = enDispMode.eDecide Then   '一覧（理由入力で処理済を処理対象にするため）
 
                 'MOD 2015.09.14 #3177_【KSS】再送起案（未済）と（済）が1枚の起案書で出力されている（障害要望一覧No22の不具合の再度の確認）
                 '申請状態管理テーブルのシリアル番号は一覧の単票No.を表し、認定ID、申請回数、起案書ステータス、理由入力者 ”は一覧のデータを表す。
@@ -91,7 +91,7 @@ Partial Public Class frmPRMD030001
                 strSQL.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")	                                                'ADD 2015.09.14 #3177
                 'END MOD 2015.09.14 #3177
 
-            ElseIf p_intDispMode = 3 Then   '一括
+            ElseIf p_intDispMode = enDispMode.eDisp Then   '一括
 
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
@@ -137,8 +137,8 @@ Partial Public Class frmPRMD030001
             strSQL.AppendLine("     T_JKSDAITYO_BASE ")
 
             'MOD 2015.11.13 #3340
-            If p_intDispMode = 2 _
-            OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide _
+            OrElse p_intDispMode = enDispMode.eDisp Then
 
                 'MOD 2015.09.14 #3177_【KSS】再送起案（未済）と（済）が1枚の起案書で出力されている（障害要望一覧No22の不具合の再度の確認）
                 'SELECT対象のT_STATE_MANAGEがあるレコードを抽出する。
@@ -164,13 +164,13 @@ Partial Public Class frmPRMD030001
             strSQL.AppendLine(" ON ")
             strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID = T_JKSDAITYO_TEISHI.CERTIFICATION_ID ")
 
-            If p_intDispMode = 1 Then   '単票
+            If p_intDispMode = enDispMode.eCsvIn Then   '単票
 
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" + p_strCertificationIdList + ")")
 
-            ElseIf p_intDispMode = 2 Then   '一覧（理由入力で処理済を処理対象にするため）
+            ElseIf p_intDispMode = enDispMode.eDecide Then   '一覧（理由入力で処理済を処理対象にするため）
 
                 'MOD 2015.09.14 #3177_【KSS】再送起案（未済）と（済）が1枚の起案書で出力されている（障害要望一覧No22の不具合の再度の確認）
                 '申請状態管理テーブルのシリアル番号は一覧の単票No.を表し、認定ID、申請回数、起案書ステータス、理由入力者 ”は一覧のデータを表す。
@@ -190,7 +190,7 @@ Partial Public Class frmPRMD030001
                 strSQL.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")	                                                'ADD 2015.09.14 #3177
                 'END MOD 2015.09.14 #3177
 
-            ElseIf p_intDispMode = 3 Then   '一括
+            ElseIf p_intDispMode = enDispMode.eDisp Then   '一括
 
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
@@ -236,8 +236,8 @@ Partial Public Class frmPRMD030001
             strSQL.AppendLine("     T_JKSDAITYO_BASE ")
 
             'MOD 2015.11.13 #3340
-            If p_intDispMode = 2 _
-            OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide _
+            OrElse p_intDispMode = enDispMode.eDisp Then
 
                 'MOD 2015.09.14 #3177_【KSS】再送起案（未済）と（済）が1枚の起案書で出力されている（障害要望一覧No22の不具合の再度の確認）
                 'SELECT対象のT_STATE_MANAGEがあるレコードを抽出する。
@@ -264,13 +264,13 @@ Partial Public Class frmPRMD030001
             strSQL.AppendLine(" ON ")
             strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID = T_JKSDAITYO_KASAN.CERTIFICATION_ID ")
 
-            If p_intDispMode = 1 Then   '単票
+            If p_intDispMode = enDispMode.eCsvIn Then   '単票
 
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" + p_strCertificationIdList + ")")
 
-            ElseIf p_intDispMode = 2 Then   '一覧（理由入力で処理済を処理対象にするため）
+            ElseIf p_intDispMode = enDispMode.eDecide Then   '一覧（理由入力で処理済を処理対象にするため）
 
                 'MOD 2015.09.14 #3177_【KSS】再送起案（未済）と（済）が1枚の起案書で出力されている（障害要望一覧No22の不具合の再度の確認）
                 '申請状態管理テーブルのシリアル番号は一覧の単票No.を表し、認定ID、申請回数、起案書ステータス、理由入力者 ”は一覧のデータを表す。
@@ -290,7 +290,7 @@ Partial Public Class frmPRMD030001
                 strSQL.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")	                                                'ADD 2015.09.14 #3177
                 'END MOD 2015.09.14 #3177
 
-            ElseIf p_intDispMode = 3 Then   '一括
+            ElseIf p_intDispMode = enDispMode.eDisp Then   '一括
 
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
@@ -328,14 +328,14 @@ Partial Public Class frmPRMD030001
 
             Dim strSQL As New System.Text.StringBuilder
 
-            If p_intDispMode = 1 Then   '単票
+            If p_intDispMode = enDispMode.eCsvIn Then   '単票
                 strSQL.AppendLine("SELECT ")
                 strSQL.AppendLine("  T_JKSDAITYO_BASE.CERTIFICATION_ID ")
                 strSQL.AppendLine("     ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
                 strSQL.AppendLine("FROM ")
                 strSQL.AppendLine("     T_JKSDAITYO_BASE ")
-            ElseIf p_intDispMode = 2 _
-            OrElse p_intDispMode = 3 Then
+            ElseIf p_intDispMode = enDispMode.eDecide _
+            OrElse p_intDispMode = enDispMode.eDisp Then
 
                 'MOD 2015.09.14 #3177_【KSS】再送起案（未済）と（済）が1枚の起案書で出力されている（障害要望一覧No22の不具合の再度の確認）
                 '再送の起案一覧、起案書出力にT_SHINSEIINFOが必要のためJOIN。
@@ -362,11 +362,11 @@ Partial Public Class frmPRMD030001
 
             End If
 
-            If p_intDispMode = 1 Then   '単票
+            If p_intDispMode = enDispMode.eCsvIn Then   '単票
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" + p_strCertificationIdList + ")")
-            ElseIf p_intDispMode = 2 Then
+            ElseIf p_intDispMode = enDispMode.eDecide Then
 
                 'MOD 2015.09.14 #3177_【KSS】再送起案（未済）と（済）が1枚の起案書で出力されている（障害要望一覧No22の不具合の再度の確認）
                 '申請状態管理テーブルのシリアル番号は一覧の単票No.を表し、認定ID、申請回数、起案書ステータス、理由入力者 ”は一覧のデータを表す。
@@ -386,7 +386,7 @@ Partial Public Class frmPRMD030001
                 strSQL.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")	                                                'ADD 2015.09.14 #3177
                 'END MOD 2015.09.14 #3177
 
-            ElseIf p_intDispMode = 3 Then   '一括
+            ElseIf p_intDispMode = enDispMode.eDisp Then   '一括
 
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
@@ -401,7 +401,7 @@ Partial Public Class frmPRMD030001
 
             End If
 
-            If p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDisp Then
                 strSQL.AppendLine("ORDER BY ")
                 strSQL.AppendLine("     T_STATE_MANAGE.SERIAL_NUMBER, T_JKSDAITYO_BASE.CERTIFICATION_ID")
             Else
@@ -507,8 +507,8 @@ Partial Public Class frmPRMD030001
             strSQL.AppendLine("     T_JKSDAITYO_BASE ")
 
             'MOD 2015.11.13 #3340
-            If p_intDispMode = 2 _
-            OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide _
+            OrElse p_intDispMode = enDispMode.eDisp Then
 
                 'MOD 2015.09.14 #3177_【KSS】再送起案（未済）と（済）が1枚の起案書で出力されている（障害要望一覧No22の不具合の再度の確認）
                 'SELECT対象のT_STATE_MANAGEがあるレコードを抽出する。
@@ -535,13 +535,13 @@ Partial Public Class frmPRMD030001
             strSQL.AppendLine(" ON ")
             strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID = T_GROUP_INFO.CERTIFICATION_ID ")
 
-            If p_intDispMode = 1 Then   '単票
+            If p_intDispMode = enDispMode.eCsvIn Then   '単票
 
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" + p_strCertificationIdList + ")")
 
-            ElseIf p_intDispMode = 2 Then   '一覧（理由入力で処理済を処理対象にするため）
+            ElseIf p_intDispMode = enDispMode.eDecide Then   '一覧（理由入力で処理済を処理対象にするため）
 
                 'MOD 2015.09.14 #3177_【KSS】再送起案（未済）と（済）が1枚の起案書で出力されている（障害要望一覧No22の不具合の再度の確認）
                 '申請状態管理テーブルのシリアル番号は一覧の単票No.を表し、認定ID、申請回数、起案書ステータス、理由入力者 ”は一覧のデータを表す。
@@ -561,7 +561,7 @@ Partial Public Class frmPRMD030001
                 strSQL.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")	                                                'ADD 2015.09.14 #3177
                 'END MOD 2015.09.14 #3177
 
-            ElseIf p_intDispMode = 3 Then   '一括
+            ElseIf p_intDispMode = enDispMode.eDisp Then   '一括
 
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
@@ -607,8 +607,8 @@ Partial Public Class frmPRMD030001
             strSQL.AppendLine("     T_JKSDAITYO_BASE ")
 
             'MOD 2015.11.13 #3340
-            If p_intDispMode = 2 _
-            OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide _
+            OrElse p_intDispMode = enDispMode.eDisp Then
 
                 'MOD 2015.09.14 #3177_【KSS】再送起案（未済）と（済）が1枚の起案書で出力されている（障害要望一覧No22の不具合の再度の確認）
                 'SELECT対象のT_STATE_MANAGEがあるレコードを抽出する。
@@ -635,13 +635,13 @@ Partial Public Class frmPRMD030001
             strSQL.AppendLine(" ON ")
             strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID = T_JKSDAITYO_UNITS.CERTIFICATION_ID ")
 
-            If p_intDispMode = 1 Then   '単票
+            If p_intDispMode = enDispMode.eCsvIn Then   '単票
 
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")
                 strSQL.AppendLine("     T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" + p_strCertificationIdList + ")")
 
-            ElseIf p_intDispMode = 2 Then   '一覧（理由入力で処理済を処理対象にするため）
+            ElseIf p_intDispMode = enDispMode.eDecide Then   '一覧（理由入力で処理済を処理対象にするため）
 
                 'MOD 2015.09.14 #3177_【KSS】再送起案（未済）と（済）が1枚の起案書で出力されている（障害要望一覧No22の不具合の再度の確認）
                 '申請状態管理テーブルのシリアル番号は一覧の単票No.を表し、認定ID、申請回数、起案書ステータス、理由入力者 ”は一覧のデータを表す。
@@ -661,7 +661,7 @@ Partial Public Class frmPRMD030001
                 strSQL.AppendLine(" AND T_SHINSEIINFO.STATUS            = '2'")	                                                'ADD 2015.09.14 #3177
                 'END MOD 2015.09.14 #3177
 
-            ElseIf p_intDispMode = 3 Then   '一括
+            ElseIf p_intDispMode = enDispMode.eDisp Then   '一括
 
                 strSQL.AppendLine(" ")
                 strSQL.AppendLine("WHERE ")

@@ -26,7 +26,7 @@ Partial Public Class frmPRMD030001
 
     Private g_dstData As DataSet        'データ表示用データセット
     Private g_dstCopy As DataSet        'データコピー用データセット
-    Private g_intDispMode As Integer = 0
+    Private g_intDispMode As Integer = enDispMode.eDefault
     Private g_drGendoMaster As DataRow()
     ''' <summary>
     ''' Field initializers run on every construction, before InitializeComponent, so these paths are
