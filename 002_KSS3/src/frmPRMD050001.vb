@@ -571,7 +571,7 @@ Public Class frmPRMD050001
                 dbAcr.Fill(CreateSQL_SelectJksDaityo_Kasan(p_intDispMode, p_strCertificationIdList), p_dstData.Tables("T_JKSDAITYO_KASAN"))
                 ' Group and unit tables are read only when the flag is "1" and the mode is not 1
                 ' (eCsvIn). During an import they come from the file alone.
-                If p_strCreditFlag = "1" AndAlso Not p_intDispMode = 1 Then
+                If p_strCreditFlag = "1" AndAlso Not p_intDispMode = enDispMode.eCsvIn Then
                     dbAcr.Fill(CreateSQL_SelectGroupInfo(p_intDispMode, p_strCertificationIdList), p_dstData.Tables("T_GROUP_INFO"))
                     dbAcr.Fill(CreateSQL_SelectJksDaityo_Tanni(p_intDispMode, p_strCertificationIdList), p_dstData.Tables("T_JKSDAITYO_UNITS"))
                 End If
@@ -1510,7 +1510,7 @@ Public Class frmPRMD050001
             strBUF.AppendLine("FROM ")
             strBUF.AppendLine("     T_JKSDAITYO_BASE ")
             '表示からの場合仮データが無いので
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 strBUF.AppendLine(" ")
                 strBUF.AppendLine("INNER JOIN ")
                 strBUF.AppendLine("     T_SHINSEIINFO ")
@@ -1581,7 +1581,7 @@ Public Class frmPRMD050001
             strBUF.AppendLine("FROM ")
             strBUF.AppendLine("     T_JKSDAITYO_BASE ")
             '表示からの場合仮データが無いので
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 strBUF.AppendLine(" ")
                 strBUF.AppendLine("INNER JOIN ")
                 strBUF.AppendLine("     T_SHINSEIINFO ")
@@ -1658,7 +1658,7 @@ Public Class frmPRMD050001
             strBUF.AppendLine("FROM ")
             strBUF.AppendLine("     T_JKSDAITYO_BASE ")
             '表示からの場合仮データが無いので
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 strBUF.AppendLine(" ")
                 strBUF.AppendLine("INNER JOIN ")
                 strBUF.AppendLine("     T_SHINSEIINFO ")
@@ -1733,7 +1733,7 @@ Public Class frmPRMD050001
             strBUF.AppendLine("FROM ")
             strBUF.AppendLine("     T_JKSDAITYO_BASE ")
             '表示からの場合仮データが無いので
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 strBUF.AppendLine(" ")
                 strBUF.AppendLine("INNER JOIN ")
                 strBUF.AppendLine("     T_SHINSEIINFO ")
@@ -1808,7 +1808,7 @@ Public Class frmPRMD050001
             strBUF.AppendLine("FROM ")
             strBUF.AppendLine("     T_JKSDAITYO_BASE ")
             '表示からの場合仮データが無いので
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 strBUF.AppendLine(" ")
                 strBUF.AppendLine("INNER JOIN ")
                 strBUF.AppendLine("     T_SHINSEIINFO ")
@@ -1965,7 +1965,7 @@ Public Class frmPRMD050001
             strBUF.AppendLine("FROM ")
             strBUF.AppendLine("     T_JKSDAITYO_BASE ")
             '表示からの場合仮データが無いので
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 strBUF.AppendLine(" ")
                 strBUF.AppendLine("INNER JOIN ")
                 strBUF.AppendLine("     T_SHINSEIINFO ")
@@ -2042,7 +2042,7 @@ Public Class frmPRMD050001
             strBUF.AppendLine("FROM ")
             strBUF.AppendLine("     T_JKSDAITYO_BASE ")
             '表示からの場合仮データが無いので
-            If p_intDispMode = 2 OrElse p_intDispMode = 3 Then
+            If p_intDispMode = enDispMode.eDecide OrElse p_intDispMode = enDispMode.eDisp Then
                 strBUF.AppendLine(" ")
                 strBUF.AppendLine("INNER JOIN ")
                 strBUF.AppendLine("     T_SHINSEIINFO ")
