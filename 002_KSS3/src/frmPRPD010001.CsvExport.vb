@@ -230,7 +230,7 @@ Partial Public Class frmPRPD010001
 
                 ' The mode is set before the save. A failed save returns before SetDisplayMode, so
                 ' the screen mode is not changed.
-                g_intDispMode = 2
+                g_intDispMode = enDispMode.eDecide
 
                 'データベースを更新
                 If DataInsert() = True Then
@@ -249,7 +249,7 @@ Partial Public Class frmPRPD010001
 
                 ' If the refreshed grid has no applications, mode 0 is applied instead of 2.
                 If g_dstData.Tables("T_SHINSEIINFO").Rows.Count = 0 Then
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                 End If
 
                 'データがある場合の表示モードを設定する

@@ -46,7 +46,7 @@ Partial Public Class frmPRPD010001
             'CSVデータを取得
             If (clsCsvCommon.InputCSV(7, strFileName, csvAryOutData, 0, "")) Then
                 '認定結果モード(1)に設定
-                g_intDispMode = 1
+                g_intDispMode = enDispMode.eCsvIn
 
                 '読込データを初期化
                 g_dstData.Clear()
@@ -233,7 +233,7 @@ Partial Public Class frmPRPD010001
                                                         MessageBoxIcon.Warning, _
                                                         MessageBoxButtons.OK, _
                                                         MessageBoxDefaultButton.Button1)
-                                    g_intDispMode = 0
+                                    g_intDispMode = enDispMode.eDefault
                                     g_dstData.Clear()
                                     g_dstCopy.Clear()
                                     Return False
@@ -395,9 +395,9 @@ Partial Public Class frmPRPD010001
                     ' and 3 it is derived from JUKYU_SERIAL_NUMBER: nonzero gives "01", zero gives
                     ' "00". The loop reads g_dstData, not pDstData.
                     Select Case pIntDisp
-                        Case 1
+                        Case enDispMode.eCsvIn
 
-                        Case 2, 3
+                        Case enDispMode.eDecide, enDispMode.eDisp
                             '旧申請区分に取得したデータをセット
                             If drTemp.Item("JUKYU_SERIAL_NUMBER") <> 0 Then
                                 drTemp.Item("CURRENT_APPLY_KUBUN") = "01"
@@ -411,7 +411,7 @@ Partial Public Class frmPRPD010001
                 pDbAcr.Fill(CreateSQL_SearchJksSyunyu(pIntDisp, pStrCertificationIdList), pDstData.Tables("T_JKSDAITYO_SYUNYU"))
 
                 'DispModeが1の場合に取得
-                If pIntDisp = 1 Then
+                If pIntDisp = enDispMode.eCsvIn Then
                     'T_JKSDAITYO_STATE
                     pDbAcr.Fill(CreateSQL_SearchJksState(pIntDisp, pStrCertificationIdList), pDstData.Tables("T_JKSDAITYO_STATE"))
                     'T_JKSDAITYO_KASAN
@@ -509,7 +509,7 @@ Partial Public Class frmPRPD010001
             clsLogCommon.WriteLog(clsDefine.enmLogType.LOG_TRACE, "[frmPRPD010001][収入状況審査画面]SetDisplayMode：開始", Nothing)
 
             Select Case iDispMode
-                Case 0
+                Case enDispMode.eDefault
                     '初期クリア
                     Me.btnDecide.Hide()
                     Me.btnFileOut.Hide()
@@ -520,7 +520,7 @@ Partial Public Class frmPRPD010001
                     Me.dtpCertificateDay.Text = ""
                     Me.dtpNoticeDay.Text = ""
 
-                Case 1
+                Case enDispMode.eCsvIn
                     '確定モード
                     Me.btnDecide.Show()
                     Me.btnFileOut.Hide()
@@ -532,13 +532,13 @@ Partial Public Class frmPRPD010001
 
                 ' Unlike modes 0, 1 and 3, mode 2 keeps the document numbers and dates already
                 ' entered. Values outside 0 to 3 change nothing.
-                Case 2
+                Case enDispMode.eDecide
                     '確定後モード
                     Me.btnDecide.Hide()
                     Me.btnFileOut.Show()
                     Me.dgvRegister.Columns(1).Visible = False
 
-                Case 3
+                Case enDispMode.eDisp
                     '配信データ作成モード
                     Me.btnDecide.Hide()
                     Me.btnFileOut.Show()

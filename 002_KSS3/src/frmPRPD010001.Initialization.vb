@@ -21,7 +21,7 @@ Partial Public Class frmPRPD010001
                                   "[収入状況審査画面]frmPRPD010001_Load：開始")
 
             '画面モードに初期値を設定
-            g_intDispMode = 0
+            g_intDispMode = enDispMode.eDefault
             'ボタン、グリッドを非表示に設定
             Call SubInit()
 
@@ -225,7 +225,7 @@ Partial Public Class frmPRPD010001
                     ' The grid and the tables were already emptied above, so mode 0 matches the
                     ' empty screen. The Finally block still resets the progress display after Exit
                     ' Sub.
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     Call SetDisplayMode(g_intDispMode)
                     Exit Sub
                 End If
@@ -235,7 +235,7 @@ Partial Public Class frmPRPD010001
                 ' The folder for processed CSVs must exist before any reading starts, so a missing
                 ' folder stops the import here with nothing loaded.
                 If clsCommon.funcCheckFolder(strSaveCSVPath) = False Then
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     Call SetDisplayMode(g_intDispMode)
                     Exit Sub
                 End If
@@ -255,7 +255,7 @@ Partial Public Class frmPRPD010001
                 If Not System.IO.File.Exists(FileName) Then
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_003", "", "", ""), MessageBoxIcon.Exclamation,
                                            MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     Call SetDisplayMode(g_intDispMode)
                     Exit Sub
                 End If
@@ -268,11 +268,11 @@ Partial Public Class frmPRPD010001
                                            MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     ' Mode 1 is set only here, after a successful load; every other path sets mode
                     ' 0.
-                    g_intDispMode = 1
+                    g_intDispMode = enDispMode.eCsvIn
                 Else
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_005", "", "", ""), MessageBoxIcon.Exclamation,
                                            MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                 End If
 
                 '画面モードより各項目使用可否設定

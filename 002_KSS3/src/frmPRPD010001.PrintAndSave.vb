@@ -47,7 +47,7 @@ Partial Public Class frmPRPD010001
             blnSyneinFlg = True
 
             '申請者一覧・不一致一覧押下の場合
-            If g_intDispMode = 3 Then
+            If g_intDispMode = enDispMode.eDisp Then
                 blnSyneinFlg = False
             End If
 
@@ -193,7 +193,7 @@ Partial Public Class frmPRPD010001
             If funcShowMsgQuestion(GetMessage(FRM_ID, "MSG_007"), MessageBoxIcon.Question, MessageBoxButtons.OKCancel, MessageBoxDefaultButton.Button2) = DialogResult.OK Then
 
                 '表示形式フラグに３(申請者一覧)を設定
-                g_intDispMode = 3
+                g_intDispMode = enDispMode.eDisp
 
                 'データグリットビュークリア
                 Me.dgvRegister.Rows.Clear()
@@ -221,7 +221,7 @@ Partial Public Class frmPRPD010001
                     'メッセージ表示
                     funcShowMsgWarning(GetMessage(FRM_ID, "MSG_008"))
                     ' When there are no rows, mode 0 goes to SetDisplayMode instead of 3.
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                 End If
 
                 'ボタン設定処理

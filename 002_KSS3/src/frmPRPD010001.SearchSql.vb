@@ -134,8 +134,8 @@ Partial Public Class frmPRPD010001
             ' no join. Every search below repeats this block, and it must stay in step with
             ' CreateSQL_SearchCommonCondition.
             Select Case pIntDispMode
-                Case 1      '出力対象表示選択                  1:承認済のもの
-                Case 2, 3   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
+                Case enDispMode.eCsvIn      '出力対象表示選択                  1:承認済のもの
+                Case enDispMode.eDecide, enDispMode.eDisp   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
                     dbSb.AppendLine("INNER JOIN ")
                     dbSb.AppendLine("  T_SHINSEIINFO ")
                     dbSb.AppendLine("ON ")
@@ -175,10 +175,10 @@ Partial Public Class frmPRPD010001
             ' Mode 1 returns only the ID and ROW_ID, because the income table is not joined in
             ' that mode and no income columns come back.
             Select Case pIntDispMode
-                Case 1      '出力対象表示選択                  1:承認済のもの
+                Case enDispMode.eCsvIn      '出力対象表示選択                  1:承認済のもの
                     dbSb.AppendLine("   T_JKSDAITYO_BASE.CERTIFICATION_ID ")
                     dbSb.AppendLine("  ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
-                Case 2, 3   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
+                Case enDispMode.eDecide, enDispMode.eDisp   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
                     dbSb.AppendLine("   T_JKSDAITYO_SYUNYU.* ")
                     dbSb.AppendLine("  ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
             End Select
@@ -187,8 +187,8 @@ Partial Public Class frmPRPD010001
             dbSb.AppendLine("FROM ")
             dbSb.AppendLine("  T_JKSDAITYO_BASE ")
             Select Case pIntDispMode
-                Case 1      '出力対象表示選択                  1:承認済のもの
-                Case 2, 3   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
+                Case enDispMode.eCsvIn      '出力対象表示選択                  1:承認済のもの
+                Case enDispMode.eDecide, enDispMode.eDisp   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
                     dbSb.AppendLine("INNER JOIN ")
                     dbSb.AppendLine("  T_SHINSEIINFO ")
                     dbSb.AppendLine("ON ")
@@ -239,8 +239,8 @@ Partial Public Class frmPRPD010001
             dbSb.AppendLine("  T_JKSDAITYO_BASE ")
 
             Select Case pIntDispMode
-                Case 1      '出力対象表示選択                  1:承認済のもの
-                Case 2, 3   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
+                Case enDispMode.eCsvIn      '出力対象表示選択                  1:承認済のもの
+                Case enDispMode.eDecide, enDispMode.eDisp   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
                     dbSb.AppendLine("INNER JOIN ")
                     dbSb.AppendLine("  T_SHINSEIINFO ")
                     dbSb.AppendLine("ON ")
@@ -290,8 +290,8 @@ Partial Public Class frmPRPD010001
             dbSb.AppendLine("  T_JKSDAITYO_BASE ")
 
             Select Case pIntDispMode
-                Case 1      '出力対象表示選択                  1:承認済のもの
-                Case 2, 3   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
+                Case enDispMode.eCsvIn      '出力対象表示選択                  1:承認済のもの
+                Case enDispMode.eDecide, enDispMode.eDisp   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
                     dbSb.AppendLine("INNER JOIN ")
                     dbSb.AppendLine("  T_SHINSEIINFO ")
                     dbSb.AppendLine("ON ")
@@ -339,8 +339,8 @@ Partial Public Class frmPRPD010001
             dbSb.AppendLine("  T_JKSDAITYO_BASE ")
 
             Select Case pIntDispMode
-                Case 1      '出力対象表示選択                  1:承認済のもの
-                Case 2, 3   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
+                Case enDispMode.eCsvIn      '出力対象表示選択                  1:承認済のもの
+                Case enDispMode.eDecide, enDispMode.eDisp   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
                     dbSb.AppendLine("INNER JOIN ")
                     dbSb.AppendLine("  T_SHINSEIINFO ")
                     dbSb.AppendLine("ON ")
@@ -389,8 +389,8 @@ Partial Public Class frmPRPD010001
             dbSb.AppendLine("  T_JKSDAITYO_BASE ")
 
             Select Case pIntDispMode
-                Case 1      '出力対象表示選択                  1:承認済のもの
-                Case 2, 3   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
+                Case enDispMode.eCsvIn      '出力対象表示選択                  1:承認済のもの
+                Case enDispMode.eDecide, enDispMode.eDisp   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
                     dbSb.AppendLine("INNER JOIN ")
                     dbSb.AppendLine("  T_SHINSEIINFO ")
                     dbSb.AppendLine("ON ")
@@ -440,8 +440,8 @@ Partial Public Class frmPRPD010001
             dbSb.AppendLine("  T_JKSDAITYO_BASE ")
 
             Select Case pIntDispMode
-                Case 1      '出力対象表示選択                  1:承認済のもの
-                Case 2, 3   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
+                Case enDispMode.eCsvIn      '出力対象表示選択                  1:承認済のもの
+                Case enDispMode.eDecide, enDispMode.eDisp   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
                     dbSb.AppendLine("INNER JOIN ")
                     dbSb.AppendLine("  T_SHINSEIINFO ")
                     dbSb.AppendLine("ON ")
@@ -491,8 +491,8 @@ Partial Public Class frmPRPD010001
 
 
             Select Case pIntDispMode
-                Case 1      '出力対象表示選択                  1:承認済のもの
-                Case 2, 3   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
+                Case enDispMode.eCsvIn      '出力対象表示選択                  1:承認済のもの
+                Case enDispMode.eDecide, enDispMode.eDisp   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
                     dbSb.AppendLine("INNER JOIN ")
                     dbSb.AppendLine("  T_SHINSEIINFO ")
                     dbSb.AppendLine("ON ")
@@ -534,7 +534,7 @@ Partial Public Class frmPRPD010001
         Try
             Dim dbSb As New StringBuilder
             Select Case pIntDispMode
-                Case 1      '出力対象表示選択                  1:承認済のもの
+                Case enDispMode.eCsvIn      '出力対象表示選択                  1:承認済のもの
                     dbSb.AppendLine("SELECT ")
                     dbSb.AppendLine("  T_JKSDAITYO_BASE.CERTIFICATION_ID ")
                     dbSb.AppendLine(" ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
@@ -542,7 +542,7 @@ Partial Public Class frmPRPD010001
                     ' JUKYU_SERIAL_NUMBER, so both branches expose the same column names.
                     dbSb.AppendLine(" ,'1' AS DGV_STATUS ")
                     dbSb.AppendLine("  , 0 AS JUKYU_SERIAL_NUMBER ")
-                Case 2, 3   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
+                Case enDispMode.eDecide, enDispMode.eDisp   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
                     dbSb.AppendLine("SELECT ")
                     dbSb.AppendLine("  T_SHINSEIINFO.* ")
                     dbSb.AppendLine(" ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
@@ -556,8 +556,8 @@ Partial Public Class frmPRPD010001
 
 
             Select Case pIntDispMode
-                Case 1      '出力対象表示選択                  1:承認済のもの
-                Case 2, 3   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
+                Case enDispMode.eCsvIn      '出力対象表示選択                  1:承認済のもの
+                Case enDispMode.eDecide, enDispMode.eDisp   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
                     dbSb.AppendLine("INNER JOIN ")
                     dbSb.AppendLine("  T_SHINSEIINFO ")
                     dbSb.AppendLine("ON ")
@@ -587,12 +587,12 @@ Partial Public Class frmPRPD010001
             dbSb.AppendLine("WHERE ")
             CreateSQL_SearchCommonCondition(dbSb, pIntDispMode, pStrCertificationIdList)
             Select Case pIntDispMode
-                Case 1      '出力対象表示選択                  1:承認済のもの
+                Case enDispMode.eCsvIn      '出力対象表示選択                  1:承認済のもの
                     dbSb.AppendLine("ORDER BY ")
                     dbSb.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID")
                 ' Modes 2 and 3 order by state serial first, so in mode 3, which can span several
                 ' serial numbers, each serial's records come out together.
-                Case 2, 3   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
+                Case enDispMode.eDecide, enDispMode.eDisp   '出力対象表示選択                　2:要件確認済のもの 3:要件確認していないもの
                     dbSb.AppendLine("ORDER BY ")
                     dbSb.AppendLine("    T_STATE_MANAGE.SERIAL_NUMBER")
                     dbSb.AppendLine("  , T_JKSDAITYO_BASE.CERTIFICATION_ID")
@@ -619,9 +619,9 @@ Partial Public Class frmPRPD010001
         Try
 
             Select Case pIntDispMode
-                Case 0      '出力対象表示選択                  0:（デバッグ用）
+                Case enDispMode.eDefault      '出力対象表示選択                  0:（デバッグ用）
                     '何もしない
-                Case 1      '出力対象表示選択                  1:承認済のもの
+                Case enDispMode.eCsvIn      '出力対象表示選択                  1:承認済のもの
                     ' The ID list is placed inside IN (...) exactly as given, so the caller must
                     ' pass IDs already quoted, escaped and joined by commas, for example
                     ' 'A001','A002'. Mode 1 adds no joins, so this predicate may name only
@@ -629,7 +629,7 @@ Partial Public Class frmPRPD010001
                     pStbSQL.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & pStrCertificationIdList & ") ")
                 ' Mode 2 narrows the search to the single state record numbered
                 ' g_intSchoolSerialNo, so that field must be set before the search is built.
-                Case 2      '出力対象表示選択                　2:要件確認済のもの
+                Case enDispMode.eDecide      '出力対象表示選択                　2:要件確認済のもの
                     pStbSQL.AppendLine("        T_STATE_MANAGE.TDFK_ID = '" & clsDBCommon.RpKg(clsDefine._strTDFKCode) & "' ")
                     pStbSQL.AppendLine("    AND T_STATE_MANAGE.SCHOOL_SYU = '" & clsDBCommon.RpKg(clsDefine._strSchoolShu) & "' ")
                     pStbSQL.AppendLine("    AND T_STATE_MANAGE.SCHOOL_ID = '" & clsDBCommon.RpKg(clsDefine._strSchoolCode) & "' ")
@@ -645,7 +645,7 @@ Partial Public Class frmPRPD010001
                 ' Unlike mode 2, mode 3 does not filter on the school serial number. It takes
                 ' every state record of this school and year whose SYORI_KBN is '04' and STATUS is
                 ' '2', the same values CreateSQL_InsertStateManage writes.
-                Case 3      '出力対象表示選択                　3:要件確認していないもの
+                Case enDispMode.eDisp      '出力対象表示選択                　3:要件確認していないもの
                     pStbSQL.AppendLine("        T_STATE_MANAGE.TDFK_ID = '" & clsDBCommon.RpKg(clsDefine._strTDFKCode) & "' ")
                     pStbSQL.AppendLine("    AND T_STATE_MANAGE.SCHOOL_SYU = '" & clsDBCommon.RpKg(clsDefine._strSchoolShu) & "' ")
                     pStbSQL.AppendLine("    AND T_STATE_MANAGE.SCHOOL_ID = '" & clsDBCommon.RpKg(clsDefine._strSchoolCode) & "' ")

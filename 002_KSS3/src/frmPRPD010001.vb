@@ -145,7 +145,7 @@ Partial Public Class frmPRPD010001
     ''' <summary>
     ''' Only 0 and 1 are given a meaning here.
     ''' </summary>
-    Private g_intDispMode As Integer = 0                                                        '表示モード 0:全員表示 1:要検討フラグ= 1のみ表示する
+    Private g_intDispMode As Integer = enDispMode.eDefault                                                        '表示モード 0:全員表示 1:要検討フラグ= 1のみ表示する
     Private g_strSinseibi As String
     Private g_intSchoolSerialNo As Integer = 0                                                  '学校区分管理マスタへのデータ参照の為の番号
     Private g_intModifyNo As Integer = 0                                                        '学生マスタの更新処理中に、一致した学生が存在するかの判定に使用する 0:新規 0より大きい:更新
