@@ -47,7 +47,7 @@ Public Class frmSCGD040001
             Call subInit()
 
             '初期表示モード(0:初期状態)
-            g_iDispMode = 0
+            g_iDispMode = enDispMode.eDefault
 
             'フォーム共通処理
             Call clsCommon.sysInitialize(Me)
@@ -152,7 +152,7 @@ Public Class frmSCGD040001
                 ' 1 is enDispMode.eCsvIn. The search runs before the file is read, so a school
                 ' with no matching students stops at MSG_012 and the file is neither opened nor
                 ' set aside.
-                Call dataSearch(g_dstData, 1)
+                Call dataSearch(g_dstData, enDispMode.eCsvIn)
 
                 'データ対象なしの場合
                 If g_dstData.Tables("T_JKSDAITYO_BASE").Rows.Count = 0 Then
@@ -312,7 +312,7 @@ Public Class frmSCGD040001
                 Call clearDispData()
 
                 ' 3 is enDispMode.eDisp.
-                Call dataSearch(g_dstData, 3)
+                Call dataSearch(g_dstData, enDispMode.eDisp)
 
                 ' Both the student rows and the individual grant rows must be present; if either
                 ' is empty, MSG_007 is shown.
