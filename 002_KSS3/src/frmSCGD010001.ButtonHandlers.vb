@@ -14,7 +14,7 @@ Partial Public Class frmSCGD010001
             '初期処理
             subInit()
             '表示モードを設定（0：新規登録）
-            g_iDispMode = 0
+            g_iDispMode = enDispMode.eDefault
 
             Call clsCommon.sysInitialize(Me)
 
@@ -85,7 +85,7 @@ Partial Public Class frmSCGD010001
 
                 ' With no base rows nothing is written, and the mode falls back to 0 (new
                 ' registration).
-                g_iDispMode = 0
+                g_iDispMode = enDispMode.eDefault
             End If
 
         Catch ex As Exception
@@ -128,7 +128,7 @@ Partial Public Class frmSCGD010001
             If iResult = 0 Then
                 ' The local mode 1 reaches g_iDispMode only when restored rows exist. Otherwise
                 ' the mode falls back to 0.
-                iDispMode = 1
+                iDispMode = enDispMode.eSearch
                 ' Restore checks only T_KOJINKOUFUINFO. The sum and display paths also require
                 ' rows in T_JKSDAITYO_BASE.
                 If g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Count > 0 Then
@@ -140,7 +140,7 @@ Partial Public Class frmSCGD010001
                     '対象データ無し
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_005", "", "", ""), MessageBoxIcon.Warning, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     '表示モード設定
-                    g_iDispMode = 0
+                    g_iDispMode = enDispMode.eDefault
                 End If
                 '部品制御
                 dispParts(g_iDispMode)
@@ -179,7 +179,7 @@ Partial Public Class frmSCGD010001
 
             '表示データクリア
             '表示モードを設定（0：新規登録）
-            g_iDispMode = 0
+            g_iDispMode = enDispMode.eDefault
             ' Clear sets the mode to 0 before clearing the data. Unlike the other buttons it has
             ' no progress bar step, so its Finally has nothing to stop.
             Call clearDispData()
@@ -223,7 +223,7 @@ Partial Public Class frmSCGD010001
                 clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_017", "", "", ""), MessageBoxIcon.Warning, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
 
                 '表示モード設定
-                g_iDispMode = 0
+                g_iDispMode = enDispMode.eDefault
                 'パーツ制御
                 Call dispParts(Me.g_iDispMode)
                 Exit Sub
@@ -231,20 +231,20 @@ Partial Public Class frmSCGD010001
 
             ' The search mode passed here is 1, the same value put into g_iDispMode on success.
             ' The display button uses 3 for both.
-            Call dataSearch(g_dstData, 1)
+            Call dataSearch(g_dstData, enDispMode.eSearch)
 
             ' Both the base and the state tables must have rows. If either is empty, the mode
             ' falls back to 0 and the no-data message is shown.
             If g_dstData.Tables("T_JKSDAITYO_BASE").Rows.Count > 0 AndAlso g_dstData.Tables("T_JKSDAITYO_STATE").Rows.Count > 0 Then
                 '表示モード設定
-                g_iDispMode = 1
+                g_iDispMode = enDispMode.eSearch
                 'DB設定
                 Call setDispData(Me.g_iDispMode, True)
             Else
                 '対象データ無し
                 clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_013", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 '表示モード設定
-                g_iDispMode = 0
+                g_iDispMode = enDispMode.eDefault
             End If
             'パーツ制御
             Call dispParts(Me.g_iDispMode)
@@ -279,19 +279,19 @@ Partial Public Class frmSCGD010001
             g_alCertification.Clear()
 
             '集計処理
-            Call dataSearch(g_dstData, 3)
+            Call dataSearch(g_dstData, enDispMode.eDisp)
             ' Display needs rows in both T_JKSDAITYO_BASE and T_KOJINKOUFUINFO. Otherwise the mode
             ' falls back to 0.
             If g_dstData.Tables("T_JKSDAITYO_BASE").Rows.Count > 0 AndAlso g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Count > 0 Then
                 '表示モード設定
-                g_iDispMode = 3
+                g_iDispMode = enDispMode.eDisp
                 'DB設定
                 Call setDispData(g_iDispMode, True)
             Else
                 '対象データ無し
                 clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_007", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 '表示モード設定
-                g_iDispMode = 0
+                g_iDispMode = enDispMode.eDefault
             End If
 
             'パーツ制御

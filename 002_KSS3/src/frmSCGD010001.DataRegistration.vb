@@ -50,7 +50,7 @@ Partial Public Class frmSCGD010001
             'ヘッダ情報作成
             Dim p_CsvArray As ArrayList = clsCsvCommon.getCsvHeaderInfoArray(g_strCsvFileName, CDate(dtpApplyDay.Text), _intShoriNendo, g_iSchoolSerialNo, g_iModifyNo)
             ' Mode 5 writes the header only, with no detail rows.
-            If p_intDispMode = 5 Then
+            If p_intDispMode = enDispMode.eCancel Then
             Else
                 '明細情報作成
                 '1行目はデータ行固定
@@ -665,7 +665,7 @@ Partial Public Class frmSCGD010001
                     myDbAccess.Execute(createSQL_InsertKoufuInfo(g_dstData.Tables("T_KOUFUINFO").Rows(0), koufuAPPLY_TIMES))
                     myDbAccess.Execute(createSQL_InsertKanendoSikyuInfo(g_dstData.Tables("T_KANENDO_SIKYU_INFO").Rows(0), koufuAPPLY_TIMES))
                     '更新後のデータを取得する
-                    g_iDispMode = 2
+                    g_iDispMode = enDispMode.eDecide
                     ' The new school serial is passed on so later screen reads use the record just
                     ' stored.
                     g_arReportsParam(4) = g_iSchoolSerialNo
@@ -678,7 +678,7 @@ Partial Public Class frmSCGD010001
                     dataSearch(myDbAccess, g_dstData, g_iDispMode)
 
                     'csv作成処理
-                    csvFileOut(2)
+                    csvFileOut(enDispMode.eDecide)
 
                     'ワークデータ削除
                     workDataDelete(myDbAccess)

@@ -61,7 +61,7 @@ Partial Public Class frmSCGD010001
 
                     Next
 
-                    g_iDispMode = 5
+                    g_iDispMode = enDispMode.eCancel
 
                     'CSV出力
                     Call csvFileOut(g_iDispMode)
@@ -105,7 +105,7 @@ Partial Public Class frmSCGD010001
             Dim strSQL As New System.Text.StringBuilder
 
             '表示モードに応じて、取得するデータを決定する
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
                 '入力モード
                 strSQL.AppendLine("SELECT ")
                 strSQL.AppendLine("  T_JKSDAITYO_BASE.* ")
@@ -189,7 +189,7 @@ Partial Public Class frmSCGD010001
                 strSQL.AppendLine("  ) ")
                 strSQL.AppendLine("ORDER BY ")
                 strSQL.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID")
-            ElseIf iDispMode = 2 OrElse iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide OrElse iDispMode = enDispMode.eDisp Then
                 '確認モード、取消モード
                 strSQL.AppendLine("SELECT ")
                 strSQL.AppendLine("  T_JKSDAITYO_BASE.* ")
@@ -245,7 +245,7 @@ Partial Public Class frmSCGD010001
             Dim strSQL As New System.Text.StringBuilder
 
             '表示モードに応じて、取得するデータを決定する
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
                 '入力モード
                 strSQL.AppendLine("SELECT ")
                 strSQL.AppendLine("  T_JKSDAITYO_STATE.* ")
@@ -328,7 +328,7 @@ Partial Public Class frmSCGD010001
                 strSQL.AppendLine("  ) ")
                 strSQL.AppendLine("ORDER BY ")
                 strSQL.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID ")
-            ElseIf iDispMode = 2 OrElse iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide OrElse iDispMode = enDispMode.eDisp Then
                 '確認モード、取消モード
                 strSQL.AppendLine("SELECT ")
                 strSQL.AppendLine("  T_JKSDAITYO_STATE.* ")
@@ -388,7 +388,7 @@ Partial Public Class frmSCGD010001
             Dim strSQL As New System.Text.StringBuilder
 
             '表示モードに応じて、取得するデータを決定する
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
                 '入力モード
                 strSQL.AppendLine("SELECT ")
                 strSQL.AppendLine("  T_JKSDAITYO_DETAIL.* ")
@@ -475,7 +475,7 @@ Partial Public Class frmSCGD010001
                 strSQL.AppendLine("  ) ")
                 strSQL.AppendLine("ORDER BY ")
                 strSQL.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID ")
-            ElseIf iDispMode = 2 OrElse iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide OrElse iDispMode = enDispMode.eDisp Then
                 '確認モード、取消モード
                 strSQL.AppendLine("SELECT ")
                 strSQL.AppendLine("  T_JKSDAITYO_DETAIL.* ")

@@ -551,7 +551,7 @@ Partial Public Class frmSCGD010001
             ' number, or 0, even when a mode 2 or 3 search returns early.
             g_arReportsParam(4) = g_iSchoolSerialNo
             '状態チェック
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
                 If g_iSchoolSerialNo > 0 Then
                     'ステータスが"1"の申請が存在する場合、メッセージを表示(MSG_022)
                     If strStatus = "1" Then
@@ -561,7 +561,7 @@ Partial Public Class frmSCGD010001
                         clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_023", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     End If
                 End If
-            ElseIf iDispMode = 3 OrElse iDispMode = 2 Then
+            ElseIf iDispMode = enDispMode.eDisp OrElse iDispMode = enDispMode.eDecide Then
                 '過年度、解充辞の検索で該当データが存在しない場合には
                 '以降の処理を行わない。
                 If g_iSchoolSerialNo = 0 Then
@@ -595,7 +595,7 @@ Partial Public Class frmSCGD010001
                 pDbAcr.Fill(createSQL_SelectJksDaityo_Kasan(iDispMode), dstData.Tables("T_JKSDAITYO_KASAN"))
 
                 '花マル改修No66
-                If iDispMode = 1 Then
+                If iDispMode = enDispMode.eSearch Then
 
                     '個人交付情報の登録
                     createKojinInfoTable()
@@ -603,7 +603,7 @@ Partial Public Class frmSCGD010001
                     '個人交付合計情報の登録
                     createKojinGokeiInfoTable()
 
-                ElseIf iDispMode = 3 OrElse iDispMode = 2 Then
+                ElseIf iDispMode = enDispMode.eDisp OrElse iDispMode = enDispMode.eDecide Then
 
                     '学校シリアル申請情報データの取得
                     pDbAcr.Fill(createSQL_SelectShinseiInfoBySchoolSerialNo(g_iSchoolSerialNo), dstData.Tables("T_SHINSEIINFO"))
@@ -626,7 +626,7 @@ Partial Public Class frmSCGD010001
                 pDbAcr.Fill(createSQL_SelectKanendoSikyuInfo(iBunsyoNo), dstData.Tables("T_KANENDO_SIKYU_INFO"))
                 If dstData.Tables("T_KANENDO_SIKYU_INFO").Rows.Count = 0 Then
                     createkanendoSikyuInfo()
-                ElseIf iDispMode = 1 AndAlso strStatus = "3" Then
+                ElseIf iDispMode = enDispMode.eSearch AndAlso strStatus = "3" Then
                     '決定済みの場合、請求額に決定額を設定
                     dstData.Tables("T_KANENDO_SIKYU_INFO").Rows(0).Item("APPLY_KINGAKU") = dstData.Tables("T_KANENDO_SIKYU_INFO").Rows(0).Item("DECIDE_KINGAKU")
                 End If

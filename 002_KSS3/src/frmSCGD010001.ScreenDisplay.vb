@@ -477,7 +477,7 @@ Partial Public Class frmSCGD010001
             ' shown.
             Select Case iDispMode
 
-                Case 0, 5
+                Case enDispMode.eDefault, enDispMode.eCancel
                     ''登録ﾎﾞﾀﾝ 無
                     ''決定ﾎﾞﾀﾝ 無
                     btnStore.Hide()
@@ -494,7 +494,7 @@ Partial Public Class frmSCGD010001
                     txtCBunSyoNo.Enabled = False
                     dtpApplyDay.Enabled = False
 
-                Case 1
+                Case enDispMode.eSearch
 
                     ''登録ﾎﾞﾀﾝ 有
                     ''決定ﾎﾞﾀﾝ 有
@@ -511,7 +511,7 @@ Partial Public Class frmSCGD010001
                     txtCBunSyoNo.Enabled = True
                     dtpApplyDay.Enabled = True
 
-                Case 2
+                Case enDispMode.eDecide
                     ''登録ﾎﾞﾀﾝ 無
                     ''決定ﾎﾞﾀﾝ 無
                     btnStore.Hide()
@@ -528,7 +528,7 @@ Partial Public Class frmSCGD010001
                     txtCBunSyoNo.Enabled = False
                     dtpApplyDay.Enabled = False
 
-                Case 3
+                Case enDispMode.eDisp
 
                     btnStore.Show()
                     btnDecide.Show()
@@ -595,7 +595,7 @@ Partial Public Class frmSCGD010001
 
                 ' The header fields are loaded only in modes 1, 2 and 3. In mode 0 they stay
                 ' cleared and the yearly amount counts as 0 in the total.
-                If iDispMode = 2 OrElse iDispMode = 3 OrElse iDispMode = 1 Then
+                If iDispMode = enDispMode.eDecide OrElse iDispMode = enDispMode.eDisp OrElse iDispMode = enDispMode.eSearch Then
                     ''T_KOUFUINFOデータを取得
 
                     If g_dstData.Tables("T_KOUFUINFO").Rows.Count > 0 Then

@@ -142,7 +142,7 @@ Partial Public Class frmSCGD010001
                     If pData.Rows.Count > 0 Then
 
                         '概要情報 の振り込み先情報の取得
-                        dataSearch(pDb, pDstData, 1)
+                        dataSearch(pDb, pDstData, enDispMode.eSearch)
 
 
                         '対象者  の過年度請求情報の取得

@@ -13,7 +13,7 @@ Partial Public Class frmSCGD010001
             Dim strSQL As New System.Text.StringBuilder
 
             '申請情報検索
-            If (iDispMode = 1) Then
+            If (iDispMode = enDispMode.eSearch) Then
                 '新版
 
                 strSQL.AppendLine("SELECT ")
@@ -118,7 +118,7 @@ Partial Public Class frmSCGD010001
                 strSQL.AppendLine("ORDER BY ")
                 strSQL.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID")
 
-            ElseIf (iDispMode = 2) OrElse (iDispMode = 3) Then
+            ElseIf (iDispMode = enDispMode.eDecide) OrElse (iDispMode = enDispMode.eDisp) Then
                 '追加入力or申請情報更新
 
                 strSQL.AppendLine("SELECT ")
@@ -194,7 +194,7 @@ Partial Public Class frmSCGD010001
             Dim strSQL As New System.Text.StringBuilder
 
             '申請情報検索
-            If (iDispMode = 1) Then
+            If (iDispMode = enDispMode.eSearch) Then
                 '新版
 
                 strSQL.AppendLine("SELECT ")
@@ -286,7 +286,7 @@ Partial Public Class frmSCGD010001
                 strSQL.AppendLine("ORDER BY ")
                 strSQL.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID, T_JKSDAITYO_KASAN.TARGET_YEAR")
 
-            ElseIf (iDispMode = 2) OrElse (iDispMode = 3) Then
+            ElseIf (iDispMode = enDispMode.eDecide) OrElse (iDispMode = enDispMode.eDisp) Then
                 '追加入力or申請情報更新
 
                 strSQL.AppendLine("SELECT ")
