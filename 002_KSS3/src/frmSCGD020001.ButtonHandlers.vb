@@ -19,7 +19,7 @@ Partial Public Class frmSCGD020001
 
             ' The screen starts in mode 0 with no data displayed. dispParts at the end of Load
             ' applies this mode to the controls.
-            g_iDispMode = 0
+            g_iDispMode = enDispMode.eDefault
 
             ''コントロールEnable設定
             Call clsCommon.sysInitialize(Me)
@@ -143,7 +143,7 @@ Partial Public Class frmSCGD020001
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_021", "", "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     ' The mode goes back to 0 when there is nothing to save, but dispParts is not
                     ' called here, so control availability only changes on its next call.
-                    g_iDispMode = 0
+                    g_iDispMode = enDispMode.eDefault
                 End If
             End If
         Catch ex As Exception
@@ -192,12 +192,12 @@ Partial Public Class frmSCGD020001
                     If (g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Count > 0) Then
                         ' Mode 1 marks that saved data is on screen. dispParts below uses this
                         ' mode to decide which controls can be used.
-                        g_iDispMode = 1
+                        g_iDispMode = enDispMode.eSearch
                         'データ表示
                         Call setDispData(g_iDispMode, True)
                     Else
                         clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_005", "", "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                        g_iDispMode = 0
+                        g_iDispMode = enDispMode.eDefault
                     End If
 
                     'パーツの利用可否制御

@@ -221,7 +221,7 @@ Partial Public Class frmSCGD020001
 
                     ' After saving, the screen switches to reference mode. The report parameter at
                     ' index 4 takes the saved school serial.
-                    g_iDispMode = 2
+                    g_iDispMode = enDispMode.eDecide
                     g_arReportsParam(4) = g_iSchoolSerialNo
 
 
@@ -234,7 +234,7 @@ Partial Public Class frmSCGD020001
                     ' The CSV file is written before the commit. If anything from here through the
                     ' commit throws, the catch deletes the file and rolls back, so no file is left
                     ' without saved data.
-                    csvFileOut(2)
+                    csvFileOut(enDispMode.eDecide)
 
                     '20140219 ダブルインタラプト対策追加
                     Call workDataDelete(clsDBC)
@@ -400,7 +400,7 @@ Partial Public Class frmSCGD020001
                     ' Mode 4 is passed to csvFileOut so the exported file reflects the cancel. As
                     ' in dataInsert, it is written before the commit and deleted if the commit
                     ' fails.
-                    g_iDispMode = 4
+                    g_iDispMode = enDispMode.eCancel
                     '20140108 CSVファイル出力文字コード対応
                     csvFileOut(g_iDispMode)
 
@@ -453,7 +453,7 @@ Partial Public Class frmSCGD020001
 
             ' Mode 1 lists staff of this school, course and year who are not yet in the request.
             ' iSchoolSerialNo is not used here.
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
 
                 sbSelect.AppendLine("SELECT ")
                 sbSelect.AppendLine("  T_JKSDAITYO_BASE.* ")
@@ -541,7 +541,7 @@ Partial Public Class frmSCGD020001
                 sbSelect.AppendLine("ORDER BY ")
                 sbSelect.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID")
 
-            ElseIf iDispMode = 2 OrElse iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide OrElse iDispMode = enDispMode.eDisp Then
 
                 sbSelect.AppendLine("SELECT ")
                 sbSelect.AppendLine("  T_JKSDAITYO_BASE.* ")

@@ -73,14 +73,14 @@ Partial Public Class frmSCGD020001
 
             ' Mode 1 only warns on state "1" and still loads the data; modes 2 and 3 stop with 3
             ' when there is no ledger serial or the state is "3".
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
                 If g_iSchoolSerialNo > 0 Then
                     If strStatus = "1" Then
                         'Ａ－１）ＤＢ.状態管理.交付状態により、表示可否を判断
                         clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_022", "", "", ""), MessageBoxIcon.Asterisk, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     End If
                 End If
-            ElseIf iDispMode = 3 OrElse iDispMode = 2 Then
+            ElseIf iDispMode = enDispMode.eDisp OrElse iDispMode = enDispMode.eDecide Then
                 '交付台帳が取得できない場合
                 If g_iSchoolSerialNo = 0 Then
                     Return 3
@@ -107,14 +107,14 @@ Partial Public Class frmSCGD020001
                 '交付台帳月状態情報（加算情報）を取得する
                 pDbAcr.Fill(createSQL_SelectJksDaityo_Kasan(iDispMode, g_iSchoolSerialNo), dstData.Tables("T_JKSDAITYO_KASAN"))
 
-                If iDispMode = 1 Then
+                If iDispMode = enDispMode.eSearch Then
                     '交付台帳年度状態管理情報.月別交付情報より、障害児情報テーブルと障害児毎交付月情報テーブルの作成
 
                     '個人別交付情報テーブルを作成
                     createKojinInfoTable()
                     '個人別交付額合計情報テーブルを作成
                     createKojinGokeiInfoTable()
-                ElseIf iDispMode = 3 OrElse iDispMode = 2 Then
+                ElseIf iDispMode = enDispMode.eDisp OrElse iDispMode = enDispMode.eDecide Then
 
                     '申請情報を取得する
                     pDbAcr.Fill(createSQL_SelectShinseiInfoBySchoolSerialNo(g_iSchoolSerialNo), dstData.Tables("T_SHINSEIINFO"))
@@ -176,7 +176,7 @@ Partial Public Class frmSCGD020001
                         ' Only in display mode 1 with a state other than "1" are the carry-over
                         ' amount and remark replaced by the decided values; other modes keep what
                         ' was loaded or auto-created.
-                        If iDispMode = 1 AndAlso strStatus <> "1" Then
+                        If iDispMode = enDispMode.eSearch AndAlso strStatus <> "1" Then
                             'iDispMode = 1で状態管理の交付状態が"1"ではない場合、決定時の金額を表示する。
                             dstData.Tables("T_KANENDO_SIKYU_INFO").Rows(0)("APPLY_KINGAKU") = dtDecodeAmount.Rows(0)("KANENDO_DECIDE_KINGAKU")
                             dstData.Tables("T_KANENDO_SIKYU_INFO").Rows(0)("BIKOU") = dtDecodeAmount.Rows(0)("KANENDO_BIKOU")  '（決定時のDBから備考を読み込んで設定）
@@ -232,7 +232,7 @@ Partial Public Class frmSCGD020001
 
             '---------------
             '学校情報の設定
-            If Not (p_intDispMode = 4) Then
+            If Not (p_intDispMode = enDispMode.eCancel) Then
 
                 ' Both tables are read from row 0 only; dataSearch makes sure each has a row.
                 l_objKaikeiInfoRow = g_dstData.Tables("T_KOUFUINFO").Rows(0)

@@ -32,7 +32,7 @@ Partial Public Class frmSCGD020001
             ' ビジネスロジック
             '----------------------------------------------------------------------------------
 
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
                 stringBuilder.AppendLine("SELECT ")
                 stringBuilder.AppendLine("  T_JKSDAITYO_STATE.* ")
                 ' ROW_ID is the SQLite rowid of T_JKSDAITYO_BASE, not of the selected table. Every
@@ -132,7 +132,7 @@ Partial Public Class frmSCGD020001
                 ' have no fixed order among themselves.
                 stringBuilder.AppendLine("ORDER BY ")
                 stringBuilder.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID ")
-            ElseIf iDispMode = 2 Or iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide Or iDispMode = enDispMode.eDisp Then
                 stringBuilder.AppendLine("SELECT ")
                 stringBuilder.AppendLine("  T_JKSDAITYO_STATE.* ")
                 stringBuilder.AppendLine("  ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
@@ -231,7 +231,7 @@ Partial Public Class frmSCGD020001
             ' ビジネスロジック
             '----------------------------------------------------------------------------------
 
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
                 stringBuilder.AppendLine("SELECT ")
                 stringBuilder.AppendLine("  T_JKSDAITYO_DETAIL.* ")
                 ' ROW_ID comes from T_JKSDAITYO_BASE. If T_JKSDAITYO_DETAIL holds several rows for
@@ -324,7 +324,7 @@ Partial Public Class frmSCGD020001
                 stringBuilder.AppendLine("  ) ")
                 stringBuilder.AppendLine("ORDER BY ")
                 stringBuilder.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID ")
-            ElseIf iDispMode = 2 Or iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide Or iDispMode = enDispMode.eDisp Then
                 stringBuilder.AppendLine("SELECT ")
                 stringBuilder.AppendLine("  T_JKSDAITYO_DETAIL.* ")
                 stringBuilder.AppendLine("  ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
@@ -405,7 +405,7 @@ Partial Public Class frmSCGD020001
             '----------------------------------------------------------------------------------
             ' ビジネスロジック
             '----------------------------------------------------------------------------------
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
                 stringBuilder.AppendLine("SELECT ")
                 stringBuilder.AppendLine("  T_JKSDAITYO_TEISHI.* ")
                 stringBuilder.AppendLine("  ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
@@ -498,7 +498,7 @@ Partial Public Class frmSCGD020001
                 ' This ORDER BY must stay the same as in the state and detail builders so that all
                 ' three results keep the same student order.
                 stringBuilder.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID")
-            ElseIf iDispMode = 2 Or iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide Or iDispMode = enDispMode.eDisp Then
                 stringBuilder.AppendLine("SELECT ")
                 stringBuilder.AppendLine("  T_JKSDAITYO_TEISHI.* ")
                 stringBuilder.AppendLine("  ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")

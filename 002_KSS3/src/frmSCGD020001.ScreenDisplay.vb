@@ -28,20 +28,20 @@ Partial Public Class frmSCGD020001
                 g_alCertification.Clear()
 
                 '一覧表示モードを取得
-                Dim iDispMode As Integer = dataSearch(g_dstData, 1)
+                Dim iDispMode As Integer = dataSearch(g_dstData, enDispMode.eSearch)
                 ' Only return values 0, 3 and 5 are handled. Any other value leaves g_iDispMode
                 ' unchanged, and the buttons are set for the previous mode.
                 If iDispMode = 0 Then
-                    Me.g_iDispMode = 1
-                    setDispData(1)
+                    Me.g_iDispMode = enDispMode.eSearch
+                    setDispData(enDispMode.eSearch)
                 ElseIf iDispMode = 3 Then
                     'メッセージボックス表示()
                     clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_013"))
-                    g_iDispMode = 0
+                    g_iDispMode = enDispMode.eDefault
                 ElseIf iDispMode = 5 Then
                     'メッセージボックス表示()
                     clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_019"))
-                    g_iDispMode = 0
+                    g_iDispMode = enDispMode.eDefault
                 End If
 
                 'ボタン制御
@@ -81,19 +81,19 @@ Partial Public Class frmSCGD020001
                 g_alCertification.Clear()
 
                 'データサーチ処理
-                iDispMode = dataSearch(g_dstData, 3)
+                iDispMode = dataSearch(g_dstData, enDispMode.eDisp)
 
                 'エラーなし
                 If iDispMode = 0 Then
                     'グリッドビューの再作成
-                    Me.g_iDispMode = 3
+                    Me.g_iDispMode = enDispMode.eDisp
                     'データセット
                     setDispData(g_iDispMode)
                     '変更一覧0件
                 ElseIf iDispMode = 3 OrElse iDispMode = 5 Then
                     'メッセージボックス表示(T_KOUFUINFO0件時)
                     clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_007"))
-                    g_iDispMode = 0
+                    g_iDispMode = enDispMode.eDefault
                 End If
 
                 'ボタン制御
@@ -203,7 +203,7 @@ Partial Public Class frmSCGD020001
             'Return値によって処理を分岐
             If clsMsgCommon.funcShowMsgQuestion(clsMsgCommon.GetMessage(FRM_ID, "MSG_014")) = DialogResult.OK Then
                 '一覧表示モードをもとに戻す
-                Me.g_iDispMode = 0
+                Me.g_iDispMode = enDispMode.eDefault
 
                 '基本表示データを格納するクラスの定義をクリア
                 clearDispData()
@@ -421,7 +421,7 @@ Partial Public Class frmSCGD020001
             Select Case iDispMode
                 ' Modes 0 and 4 show only the fixed buttons and lock the input fields. Mode 2 also
                 ' hides the detail column, and mode 3 enables everything.
-                Case 0, 4
+                Case enDispMode.eDefault, enDispMode.eCancel
                     Me.btnStore.Hide()
                     Me.btnDecide.Hide()                                     '決定
                     Me.btnFileOut.Hide()                                    'ファイル出力
@@ -431,7 +431,7 @@ Partial Public Class frmSCGD020001
                     Me.txtCBunSyoNo.Enabled = False                                     'C分掌課
                     Me.dtpApplyDay.Enabled = False                                      '日付
 
-                Case 1                                                      '変更あり
+                Case enDispMode.eSearch                                                      '変更あり
                     Me.btnStore.Show()
                     Me.btnDecide.Show()                                     '決定
                     Me.btnFileOut.Hide()                                    'ファイル出力
@@ -441,7 +441,7 @@ Partial Public Class frmSCGD020001
                     Me.txtCBunSyoNo.Enabled = True                                     'C分掌課
                     Me.dtpApplyDay.Enabled = True                                      '日付
 
-                Case 2                                                      '出力あり
+                Case enDispMode.eDecide                                                      '出力あり
                     Me.btnStore.Hide()
                     Me.btnDecide.Hide()                                     '決定
                     Me.btnFileOut.Show()                                    'ファイル出力
@@ -451,7 +451,7 @@ Partial Public Class frmSCGD020001
                     Me.txtCBunSyoNo.Enabled = False                                     'C分掌課
                     Me.dtpApplyDay.Enabled = False                                      '日付
 
-                Case 3
+                Case enDispMode.eDisp
                     Me.btnStore.Show()
                     Me.btnDecide.Show()                                     '決定
                     Me.btnFileOut.Show()                                    'ファイル出力
@@ -486,9 +486,9 @@ Partial Public Class frmSCGD020001
             ' prior-year amount and remark are cleared first, so modes 0 and 4 show them blank.
             ' dtpApplyDay is not cleared and keeps its last date.
             If bSet = True Then
-                If iDispMode = 2 OrElse _
-                   iDispMode = 3 OrElse _
-                   iDispMode = 1 Then
+                If iDispMode = enDispMode.eDecide OrElse _
+                   iDispMode = enDispMode.eDisp OrElse _
+                   iDispMode = enDispMode.eSearch Then
                     txtModifyKbn.Text = GetModifyKbnStr()
                 Else
                     txtModifyKbn.Text = String.Empty
@@ -499,7 +499,7 @@ Partial Public Class frmSCGD020001
                 Me.txtBikou.Text = String.Empty
                 ' Only mode 2 fills the applicant number and date, and it reads just the first row
                 ' of T_KOUFUINFO.
-                If iDispMode = 2 _
+                If iDispMode = enDispMode.eDecide _
                        AndAlso g_dstData.Tables("T_KOUFUINFO").Rows.Count > 0 Then
                     Dim drSet As DataRow = g_dstData.Tables("T_KOUFUINFO").Rows(0)
 
@@ -513,9 +513,9 @@ Partial Public Class frmSCGD020001
 
                 ' Outside modes 1, 2 and 3, lKanendo stays 0, so the combined total equals the
                 ' individual amount.
-                If (iDispMode = 2 OrElse
-                    iDispMode = 3 OrElse
-                    iDispMode = 1) Then
+                If (iDispMode = enDispMode.eDecide OrElse
+                    iDispMode = enDispMode.eDisp OrElse
+                    iDispMode = enDispMode.eSearch) Then
                     If g_dstData.Tables("T_KANENDO_SIKYU_INFO").Rows.Count > 0 Then
                         Dim drSet As DataRow = g_dstData.Tables("T_KANENDO_SIKYU_INFO").Rows(0)
 

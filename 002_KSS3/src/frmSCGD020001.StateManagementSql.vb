@@ -22,7 +22,7 @@ Partial Public Class frmSCGD020001
         Try
             Dim strSQL As New StringBuilder
 
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
 
                 strSQL.AppendLine("SELECT ")
                 strSQL.AppendLine("  T_JKSDAITYO_KASAN.* ")
@@ -117,8 +117,8 @@ Partial Public Class frmSCGD020001
                 strSQL.AppendLine("  ) ")
                 strSQL.AppendLine("ORDER BY ")
                 strSQL.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID, T_JKSDAITYO_KASAN.TARGET_YEAR")
-            ElseIf iDispMode = 2 _
-             Or iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide _
+             Or iDispMode = enDispMode.eDisp Then
                 strSQL.AppendLine("SELECT ")
                 strSQL.AppendLine("  T_JKSDAITYO_KASAN.* ")
                 strSQL.AppendLine("  ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")

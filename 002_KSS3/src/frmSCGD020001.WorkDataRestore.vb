@@ -71,7 +71,7 @@ Partial Public Class frmSCGD020001
                     If dtT_WORK_APPLY.Rows.Count > 0 Then
 
                         '変更交付申請情報を取得
-                        dataSearch(clsDB, pDstData, 1)
+                        dataSearch(clsDB, pDstData, enDispMode.eSearch)
 
                         '共済年度申請情報の取得
                         Dim dtT_KANENDO_SIKYU_INFO As New DataTable
