@@ -19,7 +19,7 @@ Partial Public Class frmSCPR010001
             SubInit()
 
             '明細の色
-            g_iDispMode = 0
+            g_iDispMode = enDispMode.eDefault
 
             'フォーム設定
             frm = Me
@@ -194,7 +194,7 @@ Partial Public Class frmSCPR010001
                     Call funcShowMsgWarning(sBuff, MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     ' Mode 0 is the same state set by Load, and by Sum and Restore when they find
                     ' nothing.
-                    g_iDispMode = 0
+                    g_iDispMode = enDispMode.eDefault
                 End If
             End If
 
@@ -257,14 +257,14 @@ Partial Public Class frmSCPR010001
                     ' 4.
                     If g_dstData.Tables("T_KOJINKOUFUINFO").Rows.Count > 0 Then
                         '処理区分毎
-                        g_iDispMode = 4
+                        g_iDispMode = enDispMode.eRestore
                         '明細部設定
                         setDispData(g_iDispMode, True)
                     Else
                         sMsgid = FRM_ID
                         sBuff = GetMessage(sMsgid, "MSG_005", "", "", "")
                         Call funcShowMsgWarning(sBuff, MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                        g_iDispMode = 0
+                        g_iDispMode = enDispMode.eDefault
                     End If
 
                     'コントロールの表示
@@ -318,14 +318,14 @@ Partial Public Class frmSCPR010001
                 g_alCertification.Clear()
 
                 '一覧読込
-                int_res = DataSearch(g_dstData, 1)
+                int_res = DataSearch(g_dstData, enDispMode.eSearch)
 
                 ' A result of 0 shows the totals in mode 1. A result of 3 resets to mode 0. Any
                 ' other result keeps the previous mode, but the controls below are still redrawn
                 ' with it.
                 If int_res = 0 Then
 
-                    g_iDispMode = 1
+                    g_iDispMode = enDispMode.eSearch
                     '明細部設定
                     setDispData(g_iDispMode, True)
                 ElseIf int_res = 3 Then
@@ -335,7 +335,7 @@ Partial Public Class frmSCPR010001
                     ' Unlike Restore's empty case, "nothing to total" is shown as information
                     ' rather than as a warning.
                     Call funcShowMsgInformation(sBuff, MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                    g_iDispMode = 0
+                    g_iDispMode = enDispMode.eDefault
                 End If
 
                 'コントロールの表示

@@ -244,7 +244,7 @@ Partial Public Class frmSCPR010001
                     cls_DB.Execute(CreateSQL_InsertKanendoSikyuInfo(g_dstData.Tables("T_KANENDO_SIKYU_INFO").Rows(0)))
 
                     '表示モード変更（データ登録済）
-                    g_iDispMode = 2
+                    g_iDispMode = enDispMode.eDecide
 
                     '作成した台帳管理マスタのシリアルを帳票パラメータに割り当てる
                     g_arReportsParam.Item(4) = g_iSchoolSerialNo
@@ -259,7 +259,7 @@ Partial Public Class frmSCPR010001
                     Call DataSearch(cls_DB, g_dstData, g_iDispMode)
 
                     'CSV出力
-                    Call CsvFileOut(2)
+                    Call CsvFileOut(enDispMode.eDecide)
 
 
                     'クリア処理
@@ -382,7 +382,7 @@ Partial Public Class frmSCPR010001
 
 
                     '画面クリア
-                    g_iDispMode = 5
+                    g_iDispMode = enDispMode.eCancel
 
                     ' The screen is cleared and the CSV written for mode 5 before Commit, so a
                     ' failure in either undoes the deletions.
@@ -441,7 +441,7 @@ Partial Public Class frmSCPR010001
 
             ' Mode 1 lists the school's students for the processing year before a report is saved.
             ' Modes 2 and 3 list only the students of the saved report given by iSchoolSerialNo.
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
                 'データない時
 
                 sb.AppendLine("SELECT ")
@@ -532,8 +532,8 @@ Partial Public Class frmSCPR010001
                 sb.AppendLine("ORDER BY ")
                 sb.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID")
         
-            ElseIf iDispMode = 2 OrElse _
-                iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide OrElse _
+                iDispMode = enDispMode.eDisp Then
                 'データ有、更新可、更新不可
 
                 sb.AppendLine("SELECT ")
@@ -600,7 +600,7 @@ Partial Public Class frmSCPR010001
         Try
             Dim sb As New StringBuilder
 
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
 
                 sb.AppendLine("SELECT ")
                 sb.AppendLine("  T_JKSDAITYO_STATE.* ")
@@ -688,8 +688,8 @@ Partial Public Class frmSCPR010001
                 sb.AppendLine("ORDER BY ")
                 sb.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID ")
         
-            ElseIf iDispMode = 2 OrElse _
-                iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide OrElse _
+                iDispMode = enDispMode.eDisp Then
 
                 sb.AppendLine("SELECT ")
                 sb.AppendLine("  T_JKSDAITYO_STATE.* ")

@@ -81,7 +81,7 @@ Partial Public Class frmSCPR010001
 
             ' In mode 1 both messages are informational only, and loading continues whichever is
             ' shown.
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
                 '審査状態の取得
                 'STATUS取得処理変更
                 If Me.g_iSchoolSerialNo > 0 Then
@@ -92,7 +92,7 @@ Partial Public Class frmSCPR010001
                         funcShowMsgInformation(GetMessage(FRM_ID, "MSG_023", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     End If
                 End If
-            ElseIf iDispMode = 3 OrElse iDispMode = 2 Then
+            ElseIf iDispMode = enDispMode.eDisp OrElse iDispMode = enDispMode.eDecide Then
                 'データ読込確定直後であれば、必ずデータがある。
                 '作業データがないか、確定データの場合は次頁へ
                 If Me.g_iSchoolSerialNo = 0 OrElse strStatus = "3" Then
@@ -117,14 +117,14 @@ Partial Public Class frmSCPR010001
                 pDbAcr.Fill(CreateSQL_SelectGroupInfo(iDispMode, Me.g_iSchoolSerialNo), dstData.Tables("T_GROUP_INFO"))
 
                 'ADD 2013/06/22 詳細情報取得に１回目チェック条件を追加 -------------
-                If iDispMode = 1 Then
+                If iDispMode = enDispMode.eSearch Then
 
                     '実績情報テーブル作成処理
                     CreateKojinInfoTable()
                     '申請合計情報の作成
                     CreateKojinGokeiInfoTable()
 
-                ElseIf iDispMode = 3 OrElse iDispMode = 2 Then
+                ElseIf iDispMode = enDispMode.eDisp OrElse iDispMode = enDispMode.eDecide Then
                     '個人合計情報の取得（作業データ）
 
                     '申請情報の取得
@@ -156,7 +156,7 @@ Partial Public Class frmSCPR010001
                     CreatekanendoSikyuInfoTable()
                 Else
                     'データありの場合で確定済みの場合には、申請金額＝決定金額に
-                    If iDispMode = 1 AndAlso strStatus = "3" Then
+                    If iDispMode = enDispMode.eSearch AndAlso strStatus = "3" Then
                         ' This overwrites the display copy only. The change reaches the database
                         ' only if the work data is saved later.
                         dstData.Tables("T_KANENDO_SIKYU_INFO").Rows(0)("APPLY_KINGAKU") = dstData.Tables("T_KANENDO_SIKYU_INFO").Rows(0)("DECIDE_KINGAKU")
@@ -222,7 +222,7 @@ Partial Public Class frmSCPR010001
 
             objSet = getCsvHeaderInfoArray(g_strCsvFileName, CDate(Me.dtpReportDay.Text), _intShoriNendo, Me.g_iSchoolSerialNo, Me.g_iModifyNo)
             ''確定ボタン押下時にCSV出力
-            If p_intDispMode <> 5 Then
+            If p_intDispMode <> enDispMode.eCancel Then
                 'メインデータが一行なので、直接データをとる
                 drHeader = Me.g_dstData.Tables("T_JISSEIKIINFO").Rows(0)
                 drArray.Add("1")

@@ -16,7 +16,7 @@ Partial Public Class frmSCPR010001
 
             ' Mode 1 is the school-wide view. Modes 2 and 3 build the same single-batch query. Any
             ' other value leaves the builder empty, so an empty string is returned.
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
 
                 stSQL.AppendLine("SELECT ")
                 stSQL.AppendLine("  T_JKSDAITYO_DETAIL.* ")
@@ -124,7 +124,7 @@ Partial Public Class frmSCPR010001
                 stSQL.AppendLine("ORDER BY ")
                 stSQL.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID ")
 
-            ElseIf iDispMode = 2 OrElse iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide OrElse iDispMode = enDispMode.eDisp Then
 
                 stSQL.AppendLine("SELECT ")
                 stSQL.AppendLine("  T_JKSDAITYO_DETAIL.* ")
@@ -200,7 +200,7 @@ Partial Public Class frmSCPR010001
         Try
             Dim stSQL As New StringBuilder
 
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
 
                 stSQL.AppendLine("SELECT ")
                 stSQL.AppendLine("  T_JKSDAITYO_TEISHI.* ")
@@ -291,7 +291,7 @@ Partial Public Class frmSCPR010001
                 stSQL.AppendLine("  ) ")
                 stSQL.AppendLine("ORDER BY ")
                 stSQL.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID")
-            ElseIf iDispMode = 2 OrElse iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide OrElse iDispMode = enDispMode.eDisp Then
                 stSQL.AppendLine("SELECT ")
                 stSQL.AppendLine("  T_JKSDAITYO_TEISHI.* ")
                 stSQL.AppendLine("  ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
@@ -355,7 +355,7 @@ Partial Public Class frmSCPR010001
         Try
             Dim stSQL As New StringBuilder
 
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
                 stSQL.AppendLine("SELECT ")
                 stSQL.AppendLine("  T_JKSDAITYO_KASAN.* ")
                 stSQL.AppendLine("  ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
@@ -448,7 +448,7 @@ Partial Public Class frmSCPR010001
                 ' second sort key never separates rows. Rows sharing a CERTIFICATION_ID still come
                 ' back in no guaranteed order.
                 stSQL.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID, T_JKSDAITYO_KASAN.TARGET_YEAR")
-            ElseIf iDispMode = 2 OrElse iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide OrElse iDispMode = enDispMode.eDisp Then
                 stSQL.AppendLine("SELECT ")
                 stSQL.AppendLine("  T_JKSDAITYO_KASAN.* ")
                 stSQL.AppendLine("  ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")

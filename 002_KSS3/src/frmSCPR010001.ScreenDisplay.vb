@@ -50,19 +50,19 @@ Partial Public Class frmSCPR010001
                 g_alCertification.Clear()
 
                 ' データ抽出処理
-                iResult = Me.DataSearch(g_dstData, 3)
+                iResult = Me.DataSearch(g_dstData, enDispMode.eDisp)
 
                 ' 処理結果の判定
                 If iResult = 0 Then
                     ' Only result 0 moves to reference mode, and only result 3 resets to 0. Any
                     ' other result keeps the current mode, which DispParts then reapplies.
-                    g_iDispMode = 3
+                    g_iDispMode = enDispMode.eDisp
                     ' データ表示
                     setDispData(g_iDispMode)
                 ElseIf iResult = 3 Then
                     ' データ無し
                     clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_007", "", "", ""), MessageBoxIcon.Asterisk, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                    g_iDispMode = 0
+                    g_iDispMode = enDispMode.eDefault
                 End If
 
                 ' 初期状態表示処理
@@ -243,7 +243,7 @@ Partial Public Class frmSCPR010001
 
                 ' Clear does not switch to the busy cursor. It sets mode 0 before DispParts hides
                 ' the editing buttons.
-                g_iDispMode = 0
+                g_iDispMode = enDispMode.eDefault
 
                 ' データクリア
                 ClearDispData()
@@ -497,7 +497,7 @@ Partial Public Class frmSCPR010001
             ' of them and leaves the previous state.
             Select Case iDispMode
 
-                Case 0
+                Case enDispMode.eDefault
                     Me.pnlKanendo.Enabled = False
                     btnStore.Hide()
                     btnDecide.Hide()
@@ -506,7 +506,7 @@ Partial Public Class frmSCPR010001
                     dgvList.Columns(0).Visible = True
                     Me.dtpReportDay.Enabled = False
 
-                Case 1
+                Case enDispMode.eSearch
                     Me.pnlKanendo.Enabled = True
                     btnStore.Show()
                     btnDecide.Show()
@@ -515,7 +515,7 @@ Partial Public Class frmSCPR010001
                     dgvList.Columns(0).Visible = True
 
                     Me.dtpReportDay.Enabled = True
-                Case 4
+                Case enDispMode.eRestore
                     Me.pnlKanendo.Enabled = True
                     btnStore.Show()
                     btnDecide.Show()
@@ -524,7 +524,7 @@ Partial Public Class frmSCPR010001
                     dgvList.Columns(0).Visible = True
 
                     Me.dtpReportDay.Enabled = True
-                Case 2
+                Case enDispMode.eDecide
                     Me.pnlKanendo.Enabled = False
                     btnStore.Show()
                     btnDecide.Hide()
@@ -534,7 +534,7 @@ Partial Public Class frmSCPR010001
 
                     Me.dtpReportDay.Enabled = False
                 ' Reference mode is the only one that shows confirm and cancel together.
-                Case 3
+                Case enDispMode.eDisp
                     Me.pnlKanendo.Enabled = True
                     btnStore.Show()
                     btnDecide.Show()
@@ -543,7 +543,7 @@ Partial Public Class frmSCPR010001
                     dgvList.Columns(0).Visible = True
 
                     Me.dtpReportDay.Enabled = True
-                Case 5
+                Case enDispMode.eCancel
                     Me.pnlKanendo.Enabled = False
                     btnStore.Hide()
                     btnDecide.Hide()
@@ -603,7 +603,7 @@ Partial Public Class frmSCPR010001
                 ' hold: the mode is 1, the latest grant-state serial is above the school master
                 ' serial, and the decided table has a row. In every other case the first row of
                 ' g_dstData's table supplies APPLY_KINGAKU and BIKOU. Only row 0 is ever read.
-                If iDispMode = 1 AndAlso g_iLatestKoufuStateSerialNo > g_iSchoolSerialNo AndAlso g_dstDecide.Tables("T_KANENDO_SIKYU_INFO").Rows.Count > 0 Then
+                If iDispMode = enDispMode.eSearch AndAlso g_iLatestKoufuStateSerialNo > g_iSchoolSerialNo AndAlso g_dstDecide.Tables("T_KANENDO_SIKYU_INFO").Rows.Count > 0 Then
                     ' 交付による承諾　かつ　交付以降の処理をしている　であれば、年度額は交付分を表示
                     row = g_dstDecide.Tables("T_KANENDO_SIKYU_INFO").Rows(0)
                     strSagen = "DECIDE_KINGAKU"

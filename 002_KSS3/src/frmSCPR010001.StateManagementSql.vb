@@ -28,7 +28,7 @@ Partial Public Class frmSCPR010001
             Dim sql_txt As New StringBuilder
 
             '画面表示モードによってＳＱＬを作成
-            If iDispMode = 1 Then
+            If iDispMode = enDispMode.eSearch Then
                 '新規渇望追加の場合
                 sql_txt.AppendLine("SELECT ")
                 ' One row comes back per group, so a certification with several groups appears
@@ -123,7 +123,7 @@ Partial Public Class frmSCPR010001
                 sql_txt.AppendLine("  ) ")
                 sql_txt.AppendLine("ORDER BY ")
                 sql_txt.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID, T_GROUP_INFO.GROUP_ID")
-            ElseIf iDispMode = 2 OrElse iDispMode = 3 Then
+            ElseIf iDispMode = enDispMode.eDecide OrElse iDispMode = enDispMode.eDisp Then
                 '2:確定後訂正,3過去渇望訂正追加の場合
                 sql_txt.AppendLine("SELECT ")
                 sql_txt.AppendLine("  T_GROUP_INFO.* ")
@@ -344,7 +344,7 @@ Partial Public Class frmSCPR010001
             sql_txt.AppendLine("                               '09' ")
             sql_txt.AppendLine("         )")
 
-            If iDispMode = 2 OrElse iDispMode = 3 Then
+            If iDispMode = enDispMode.eDecide OrElse iDispMode = enDispMode.eDisp Then
                 ' For corrections, only runs numbered below the serial being corrected count, so
                 ' the run that preceded it is found rather than a later one. In mode 1 the newest
                 ' '08' or '09' run of the year is taken. The value is appended unquoted as a

@@ -54,7 +54,7 @@ Partial Public Class frmSCPR010001
 
                         ' DataSearch must fill pDstData before the draft values are merged, so
                         ' that the draft overwrites the loaded values and not the reverse.
-                        DataSearch(cDBCmn, pDstData, 1)
+                        DataSearch(cDBCmn, pDstData, enDispMode.eSearch)
 
                         Dim dtWorkKanendoSikyuInfo As New DataTable
                         ' Only the first key row is used, for both APPLY_TIMES and
