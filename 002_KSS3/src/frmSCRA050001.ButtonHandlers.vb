@@ -52,7 +52,7 @@ Partial Public Class frmSCRA050001
             g_dstData.AcceptChanges()
 
             '表示モードをデータ作成中にする
-            g_intDispMode = 3
+            g_intDispMode = C_DispMode.MOD
 
             ' 画面出力用データの検索
             ' Daitaiテーブル　又　【申請しない人（希望しない人）】の必須フィールドのみを取得
@@ -76,7 +76,7 @@ Partial Public Class frmSCRA050001
                 ' 対象データ
                 clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_008", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 ' 表示モードを「処理無し」
-                g_intDispMode = 0
+                g_intDispMode = enDispMode.eDefault
             End If
 
             ' 表示モード設定（処理前）
@@ -127,7 +127,7 @@ Partial Public Class frmSCRA050001
             g_strCSVFullFileName = g_strCSVFileName & "_A-15.csv"
 
             '表示モードを更新中にする
-            g_intDispMode = 2
+            g_intDispMode = C_DispMode.UPD
 
             '登録処理
             If DataInsert() Then
@@ -141,12 +141,12 @@ Partial Public Class frmSCRA050001
                 ' 進捗終了
                 clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_HIDE)
                 ' After a failed insert the display goes back to mode 0, no processing.
-                g_intDispMode = 0
+                g_intDispMode = enDispMode.eDefault
                 Exit Sub
             End If
             'データが残っていなければ処理選択に戻す
             If g_dstData.Tables("T_SHINSEIINFO").Rows.Count = 0 Then
-                g_intDispMode = 0
+                g_intDispMode = enDispMode.eDefault
             End If
 
             ' 表示モード設定（処理前）
@@ -186,7 +186,7 @@ Partial Public Class frmSCRA050001
 
             'グリッドデータ検索
             '表示モードを検索中にする
-            g_intDispMode = 1
+            g_intDispMode = C_DispMode.INS
 
 
             ' データグリッドをクリア
@@ -246,7 +246,7 @@ Partial Public Class frmSCRA050001
                 ' 対象データ
                 clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_008", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 ' 表示モードを「処理無し」
-                g_intDispMode = 0
+                g_intDispMode = enDispMode.eDefault
             End If
 
             ' 表示モード設定
@@ -385,7 +385,7 @@ Partial Public Class frmSCRA050001
             End If
 
             '表示モードをＣSV取込中にする
-            g_intDispMode = 5
+            g_intDispMode = C_DispMode.MOD_SUP
 
             ' グリッドビュー・データセットをクリア
             dgvRegister.Rows.Clear()
@@ -401,14 +401,14 @@ Partial Public Class frmSCRA050001
             '対象フォルダの存在チェック
             If clsCommon.funcCheckFolder(strPath) = False Then
                 ' 表示モードを処理無しにする
-                g_intDispMode = 0
+                g_intDispMode = enDispMode.eDefault
                 setDisplayMode(g_intDispMode)
                 Exit Sub
             End If
             '取込済みフォルダの存在チェック
             If (clsCommon.funcCheckFolder(System.IO.Path.Combine(strPath, "99_取込済みCSV"))) = False Then
                 ' 表示モードを処理無しにする
-                g_intDispMode = 0
+                g_intDispMode = enDispMode.eDefault
                 setDisplayMode(g_intDispMode)
                 Exit Sub
             End If
@@ -422,7 +422,7 @@ Partial Public Class frmSCRA050001
             If System.IO.File.Exists(strFullPath) = False Then
                 ' 対象ファイルがありません
                 clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_024", "", "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                g_intDispMode = 0
+                g_intDispMode = enDispMode.eDefault
                 ' 表示モード設定
                 setDisplayMode(g_intDispMode)
                 Exit Sub
@@ -434,12 +434,12 @@ Partial Public Class frmSCRA050001
                 ' 処理が終了しました
                 clsMsgCommon.funcShowMsgInformation(clsMsgCommon.GetMessage(FRM_ID, "MSG_025", "", "", ""), MessageBoxIcon.Information, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 ' Mode 5 is kept after a successful import, so the grid stays in import state.
-                g_intDispMode = 5
+                g_intDispMode = C_DispMode.MOD_SUP
             Else      ' CSV取込に失敗
                 ' 取込が失敗しました
                 clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_026", "", "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 ' A failed import returns the screen to mode 0.
-                g_intDispMode = 0
+                g_intDispMode = enDispMode.eDefault
             End If
 
             ' 表示モード設定
@@ -567,7 +567,7 @@ Partial Public Class frmSCRA050001
             ' DropDownList allows only listed status codes and no typed text.
             cmbCertificateStatus.DropDownStyle = ComboBoxStyle.DropDownList     ' 申請状況コードを初期化
 
-            g_intDispMode = 0    '表示モードを処理無し　にする
+            g_intDispMode = enDispMode.eDefault    '表示モードを処理無し　にする
 
             ' ForeColor is set equal to BackColor so that each legend label shows only as a solid
             ' swatch of its row colour.

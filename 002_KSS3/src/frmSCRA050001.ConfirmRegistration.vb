@@ -52,7 +52,7 @@ Partial Public Class frmSCRA050001
                 ' DataInsert and the group lines in the CSV find nothing to read.
                 Select Case pIntDisp
                     '未決定・不承認の場合のみ以下を検索する
-                    Case 1, 4, 5
+                    Case C_DispMode.INS, C_DispMode.NEW, C_DispMode.MOD_SUP
                         ' 収入状況届出_状態（T_JKSDAITYO_STATE）
                         pDbAcr.Fill(CreateSQL_SearchJksState(pIntDisp, pStrCertificationIdList), pDstData.Tables("T_JKSDAITYO_STATE"))
                         ' 収入状況届出_減免（T_JKSDAITYO_KASAN）
@@ -522,7 +522,7 @@ Partial Public Class frmSCRA050001
             Select Case dispMode
 
                 '新規モード
-                Case 0
+                Case enDispMode.eDefault
 
                     btnStore.Show()
                     btnDelete.Hide()
@@ -537,7 +537,7 @@ Partial Public Class frmSCRA050001
                     dgvRegister.Columns(1).Visible = True
 
                     '未決定モード
-                Case 1
+                Case C_DispMode.INS
 
                     btnStore.Show()
                     btnDelete.Show()
@@ -551,7 +551,7 @@ Partial Public Class frmSCRA050001
                     dgvRegister.Columns(1).Visible = True
 
                     '不承認
-                Case 4
+                Case C_DispMode.NEW
 
                     btnStore.Show()
                     btnDelete.Show()
@@ -568,7 +568,7 @@ Partial Public Class frmSCRA050001
                     dgvRegister.Columns(1).Visible = True
 
                     '決定
-                Case 2
+                Case C_DispMode.UPD
 
                     btnStore.Hide()
                     btnDelete.Hide()
@@ -584,7 +584,7 @@ Partial Public Class frmSCRA050001
                     dgvRegister.Columns(0).Visible = False
                     dgvRegister.Columns(1).Visible = False
 
-                Case 3
+                Case C_DispMode.MOD
 
                     btnStore.Hide()
                     btnDelete.Hide()
@@ -600,7 +600,7 @@ Partial Public Class frmSCRA050001
                     dgvRegister.Columns(0).Visible = False
                     dgvRegister.Columns(1).Visible = False
 
-                Case 5
+                Case C_DispMode.MOD_SUP
 
                     btnStore.Show()
                     btnDelete.Show()

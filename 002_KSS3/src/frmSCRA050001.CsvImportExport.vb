@@ -625,7 +625,7 @@ Partial Public Class frmSCRA050001
                         ' One unknown ID aborts the whole import. The mode goes back to 0, both
                         ' datasets are emptied, and rows already applied from earlier CSV lines
                         ' are discarded.
-                        g_intDispMode = 0
+                        g_intDispMode = enDispMode.eDefault
                         g_dstData.Clear()
                         g_dstCopy.Clear()
 

@@ -16,7 +16,7 @@ Partial Public Class frmSCRA050001
             '各種項目の初期化処理
             subInit()
             '画面モードを初期化(0:登録前)
-            g_intDispMode = 0
+            g_intDispMode = enDispMode.eDefault
             '表示モードの設定
             setDisplayMode(g_intDispMode)
             'データグリッドビューの初期化
@@ -88,7 +88,7 @@ Partial Public Class frmSCRA050001
             clsCommon.subProgress(Me, clsCommon.C_PROGRESSBAR.ST_SHOW)
 
             '帳票出力可能フラグを取得
-            If g_intDispMode = 3 Then
+            If g_intDispMode = C_DispMode.MOD Then
                 'パラメータ上書き：帳票出力不可能（ロジックで判定済み）
                 bln印刷可能 = False
             Else
@@ -162,7 +162,7 @@ Partial Public Class frmSCRA050001
 
                 ' The mode is set before the search because WorkDataSearch receives it as an
                 ' argument.
-                g_intDispMode = 4
+                g_intDispMode = C_DispMode.NEW
 
                 WorkDataSearch(g_dstData, g_intDispMode)
 
@@ -172,7 +172,7 @@ Partial Public Class frmSCRA050001
                     'レコードなし
                     clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_005", "", "", ""), MessageBoxIcon.Warning, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     '画面モードを更新
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     setDisplayMode(g_intDispMode)
                     ' Exit Sub still runs Finally; the mode goes back to 0 and the display is
                     ' set to match it on this path.
@@ -215,7 +215,7 @@ Partial Public Class frmSCRA050001
                 dgvRegister.Rows.Clear()
 
                 '画面モードを更新(0:登録前)
-                g_intDispMode = 0
+                g_intDispMode = enDispMode.eDefault
 
                 '表示モードの設定
                 setDisplayMode(g_intDispMode)

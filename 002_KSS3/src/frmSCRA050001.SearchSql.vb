@@ -291,11 +291,11 @@ Partial Public Class frmSCRA050001
                 ' condition. Modes 2 and 3 join the live application and state tables, and mode 4
                 ' joins the W_ working tables. In modes 2 to 4, a ledger row appears once per
                 ' matching application.
-                Case 1, 5
+                Case C_DispMode.INS, C_DispMode.MOD_SUP
 
                     '条件なし
 
-                Case 2, 3
+                Case C_DispMode.UPD, C_DispMode.MOD
 
                     sb.AppendLine("INNER JOIN ")
                     sb.AppendLine("  T_SHINSEIINFO ")
@@ -306,7 +306,7 @@ Partial Public Class frmSCRA050001
                     sb.AppendLine("ON ")
                     sb.AppendLine("  T_SHINSEIINFO.SCHOOL_SERIAL_NUMBER = T_STATE_MANAGE.SERIAL_NUMBER ")
 
-                Case 4
+                Case C_DispMode.NEW
 
                     '申請管理テーブルと施設管理テーブルに接続する
                     sb.AppendLine("      INNER JOIN ")
@@ -359,12 +359,12 @@ Partial Public Class frmSCRA050001
             ' the ID and row key, with no income columns.
             Select Case iDispMode
 
-                Case 1, 5
+                Case C_DispMode.INS, C_DispMode.MOD_SUP
 
                     sb.AppendLine("   T_JKSDAITYO_BASE.CERTIFICATION_ID ")
                     sb.AppendLine("  ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
 
-                Case 2, 3
+                Case C_DispMode.UPD, C_DispMode.MOD
 
                     '収入状況等情報の検索
                     sb.AppendLine("   T_JKSDAITYO_SYUNYU.* ")
@@ -378,11 +378,11 @@ Partial Public Class frmSCRA050001
             ' 表示モードにより結合する表を変更()
             Select Case iDispMode
 
-                Case 1, 5
+                Case C_DispMode.INS, C_DispMode.MOD_SUP
 
                     '条件なし
 
-                Case 2, 3
+                Case C_DispMode.UPD, C_DispMode.MOD
 
                     sb.AppendLine("INNER JOIN ")
                     sb.AppendLine("  T_SHINSEIINFO ")
@@ -444,11 +444,11 @@ Partial Public Class frmSCRA050001
             ' 表示モードにより結合する表を変更()
             Select Case iDispMode
 
-                Case 1, 5
+                Case C_DispMode.INS, C_DispMode.MOD_SUP
 
                     '条件なし
 
-                Case 2, 3
+                Case C_DispMode.UPD, C_DispMode.MOD
 
                     sb.AppendLine("INNER JOIN ")
                     sb.AppendLine("  T_SHINSEIINFO ")
@@ -459,7 +459,7 @@ Partial Public Class frmSCRA050001
                     sb.AppendLine("ON ")
                     sb.AppendLine("  T_SHINSEIINFO.SCHOOL_SERIAL_NUMBER = T_STATE_MANAGE.SERIAL_NUMBER ")
 
-                Case 4
+                Case C_DispMode.NEW
 
                     '申請管理テーブルと施設管理テーブルに接続する
                     sb.AppendLine("      INNER JOIN ")
@@ -525,11 +525,11 @@ Partial Public Class frmSCRA050001
             ' 表示モードにより結合する表を変更()
             Select Case iDispMode
 
-                Case 1, 5
+                Case C_DispMode.INS, C_DispMode.MOD_SUP
 
                     '条件なし
 
-                Case 2, 3
+                Case C_DispMode.UPD, C_DispMode.MOD
 
                     sb.AppendLine("INNER JOIN ")
                     sb.AppendLine("  T_SHINSEIINFO ")
@@ -540,7 +540,7 @@ Partial Public Class frmSCRA050001
                     sb.AppendLine("ON ")
                     sb.AppendLine("  T_SHINSEIINFO.SCHOOL_SERIAL_NUMBER = T_STATE_MANAGE.SERIAL_NUMBER ")
 
-                Case 4
+                Case C_DispMode.NEW
 
                     '申請管理テーブルと施設管理テーブルに接続する
                     sb.AppendLine("      INNER JOIN ")
@@ -603,11 +603,11 @@ Partial Public Class frmSCRA050001
             ' 表示モードにより結合する表を変更()
             Select Case iDispMode
 
-                Case 1, 5
+                Case C_DispMode.INS, C_DispMode.MOD_SUP
 
                     '条件なし
 
-                Case 2, 3
+                Case C_DispMode.UPD, C_DispMode.MOD
 
                     sb.AppendLine("INNER JOIN ")
                     sb.AppendLine("  T_SHINSEIINFO ")
@@ -618,7 +618,7 @@ Partial Public Class frmSCRA050001
                     sb.AppendLine("ON ")
                     sb.AppendLine("  T_SHINSEIINFO.SCHOOL_SERIAL_NUMBER = T_STATE_MANAGE.SERIAL_NUMBER ")
 
-                Case 4
+                Case C_DispMode.NEW
 
                     '申請管理テーブルと施設管理テーブルに接続する
                     sb.AppendLine("      INNER JOIN ")
@@ -682,11 +682,11 @@ Partial Public Class frmSCRA050001
             ' 表示モードにより結合する表を変更()
             Select Case iDispMode
 
-                Case 1, 5
+                Case C_DispMode.INS, C_DispMode.MOD_SUP
 
                     '条件なし
 
-                Case 2, 3
+                Case C_DispMode.UPD, C_DispMode.MOD
 
                     sb.AppendLine("INNER JOIN ")
                     sb.AppendLine("  T_SHINSEIINFO ")
@@ -697,7 +697,7 @@ Partial Public Class frmSCRA050001
                     sb.AppendLine("ON ")
                     sb.AppendLine("  T_SHINSEIINFO.SCHOOL_SERIAL_NUMBER = T_STATE_MANAGE.SERIAL_NUMBER ")
 
-                Case 4
+                Case C_DispMode.NEW
 
                     '申請管理テーブルと施設管理テーブルに接続する
                     sb.AppendLine("      INNER JOIN ")
@@ -751,7 +751,7 @@ Partial Public Class frmSCRA050001
         Try
 
             Select Case iDispMode
-                Case 1, 4, 5
+                Case C_DispMode.INS, C_DispMode.NEW, C_DispMode.MOD_SUP
                     ' 申請情報の検索
                     sb.AppendLine("SELECT DISTINCT ")
                     sb.AppendLine("  T_JKSDAITYO_BASE.CERTIFICATION_ID ")
@@ -770,7 +770,7 @@ Partial Public Class frmSCRA050001
                     sb.AppendLine("  T_SHINSEIINFO_SHINSEI_EXISTS.CERTIFICATION_ID = T_JKSDAITYO_BASE.CERTIFICATION_ID ")
                     sb.AppendLine("  AND T_SHINSEIINFO_SHINSEI_EXISTS.STATUS = '1' ")
 
-                Case 2, 3
+                Case C_DispMode.UPD, C_DispMode.MOD
                     sb.AppendLine("SELECT ")
                     sb.AppendLine("  T_SHINSEIINFO.* ")
                     sb.AppendLine(" ,T_JKSDAITYO_BASE.ROWID AS ROW_ID ")
@@ -815,12 +815,12 @@ Partial Public Class frmSCRA050001
             CreateSQL_SearchCommonCondition(sb, iDispMode, pStrCertificationIdList)
 
             Select Case iDispMode
-                Case 1, 4, 5
+                Case C_DispMode.INS, C_DispMode.NEW, C_DispMode.MOD_SUP
 
                     sb.AppendLine("ORDER BY ")
                     sb.AppendLine("    T_JKSDAITYO_BASE.CERTIFICATION_ID")
 
-                Case 2, 3
+                Case C_DispMode.UPD, C_DispMode.MOD
 
                     ' Modes 2 and 3 group rows by school serial before ID. The other modes sort by
                     ' ID only.
