@@ -18,7 +18,7 @@ Partial Public Class frmSCRA060001
                 ' load.
                 g_dstData.Clear()
                 g_dstData.AcceptChanges()
-                g_intDispMode = 3
+                g_intDispMode = enDispMode.eDisp
                 DataSearch(g_dstData, g_intDispMode, "")
                 setStatus()
                 ' Status values set by setStatus are accepted so they are not treated as unsaved
@@ -28,7 +28,7 @@ Partial Public Class frmSCRA060001
                 ' An empty result switches to mode 0 before setDisplayMode, so the screen returns
                 ' to its no-data layout.
                 If g_dstData.Tables("T_SHINSEIINFO").Rows.Count = 0 Then
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     Call clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "", "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 End If
                 setDisplayMode(g_intDispMode)
@@ -101,14 +101,14 @@ Partial Public Class frmSCRA060001
                     ' The ArrayList must already have at least five elements. Element 4 receives
                     ' the application round read from the imported file.
                     g_arReportsParam(4) = g_intSchoolSerialNo
-                    g_intDispMode = 2
+                    g_intDispMode = enDispMode.eDecide
                     ' After a successful save the screen reloads in mode 2 from storage instead of
                     ' keeping the edited dataset.
                     DataSearch(g_dstData, g_intDispMode, "")
                     setStatus()
                     setDataGridView()
                 Else
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     Call clsMsgCommon.funcShowMsgErr(clsMsgCommon.GetMessage(FRM_ID, "MSG_009", "", "", ""), MessageBoxIcon.Error, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                     ' On failure the mode is set to 0 but this returns before setDisplayMode, so
                     ' the current layout stays on screen.
@@ -247,7 +247,7 @@ Partial Public Class frmSCRA060001
 
             bolTemp = clsCsvCommon.InputCSV(7, strFileName, arCsv, 0, "")
             If bolTemp = True Then
-                g_intDispMode = 1
+                g_intDispMode = enDispMode.eCsvIn
                 ' The dataset is emptied and mode 1 is set before the serial check, so a failed
                 ' check leaves an empty dataset in mode 1.
                 g_dstData.Clear()
@@ -411,7 +411,7 @@ Partial Public Class frmSCRA060001
                             ' One unmatched ID abandons the whole import: both datasets are
                             ' emptied, the screen drops to mode 0, and the CSV is not removed.
                             Call clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_016", strTEXT, "", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
-                            g_intDispMode = 0
+                            g_intDispMode = enDispMode.eDefault
                             g_dstData.Clear()
                             g_dstCopy.Clear()
                             Return False

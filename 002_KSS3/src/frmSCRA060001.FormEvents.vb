@@ -33,7 +33,7 @@ Partial Public Class frmSCRA060001
             subInit()
 
             '画面モードをラジオボタン表示に設定
-            g_intDispMode = 0
+            g_intDispMode = enDispMode.eDefault
             ' The screen starts in mode 0, so printing opens the selection screen with True until
             ' the mode becomes 3.
             Call setDisplayMode(g_intDispMode)
@@ -193,7 +193,7 @@ Partial Public Class frmSCRA060001
             ' Only mode 3 sends False to the selection screen and asks for the document-number
             ' checks and update. Every other mode opens the selection screen directly with True.
             Dim blnDispFormat As Boolean = True
-            If (g_intDispMode = 3) Then blnDispFormat = False
+            If (g_intDispMode = enDispMode.eDisp) Then blnDispFormat = False
 
             '確認メッセージ
             If blnDispFormat = False Then
@@ -350,7 +350,7 @@ Partial Public Class frmSCRA060001
                 If funcCheckFolder(strFldName) = False Then
 
                     '表示モードを「0」（ラジオボタン表示）に設定
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     '表示モード制御
                     setDisplayMode(g_intDispMode)
 
@@ -364,7 +364,7 @@ Partial Public Class frmSCRA060001
                 If funcCheckFolder(Path.Combine(strFldName, "99_取込済みCSV")) = False Then
 
                     '表示モードを「0」（ラジオボタン表示）に設定
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     '表示モード制御
                     setDisplayMode(g_intDispMode)
 
@@ -393,7 +393,7 @@ Partial Public Class frmSCRA060001
                                         MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
 
                     '表示モードを「0」（ラジオボタン表示）に設定
-                    g_intDispMode = 0
+                    g_intDispMode = enDispMode.eDefault
                     ' A missing file also resets the screen to mode 0, after the warning is shown.
                     Call setDisplayMode(g_intDispMode)
                 Else
@@ -409,7 +409,7 @@ Partial Public Class frmSCRA060001
                                                     MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
 
                         '表示モードを「1」（CSV表示）に設定
-                        g_intDispMode = 1
+                        g_intDispMode = enDispMode.eCsvIn
                     Else
 
                         ' setCsv2DSet returning False means the data could not be loaded. The
@@ -418,7 +418,7 @@ Partial Public Class frmSCRA060001
                                                 MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
 
                         '表示モードを「0」（ラジオボタン表示）に設定
-                        g_intDispMode = 0
+                        g_intDispMode = enDispMode.eDefault
 
                     End If
 

@@ -30,12 +30,12 @@ Partial Public Class frmSCRA060001
             stbSQL.AppendLine(" ,'1' AS DGV_STATUS ")
 
             Select Case pIntDispMode
-                Case 1 ' 新規モード
+                Case enDispMode.eCsvIn ' 新規モード
                     ' Mode 1 still returns a JUKYU_SERIAL_NUMBER column, fixed at 0, so the filled
                     ' table has the same columns in every mode.
                     stbSQL.AppendLine("  , 0 AS JUKYU_SERIAL_NUMBER ")
 
-                Case 2, 3 ' 継続モード
+                Case enDispMode.eDecide, enDispMode.eDisp ' 継続モード
                     stbSQL.AppendLine("  ,ifnull(T_SHINSEIINFO_JUKYUSHINSEI.SERIAL_NUMBER , 0 ) AS JUKYU_SERIAL_NUMBER ")
 
             End Select
@@ -53,9 +53,9 @@ Partial Public Class frmSCRA060001
             stbSQL.AppendLine("  T_SHINSEIINFO.SCHOOL_SERIAL_NUMBER = T_STATE_MANAGE.SERIAL_NUMBER ")
 
             Select Case pIntDispMode
-                Case 1 ' 新規モード
+                Case enDispMode.eCsvIn ' 新規モード
 
-                Case 2, 3 ' 継続モード
+                Case enDispMode.eDecide, enDispMode.eDisp ' 継続モード
                     stbSQL.AppendLine("LEFT OUTER JOIN ")
                     stbSQL.AppendLine("  T_SHINSEIINFO AS T_SHINSEIINFO_JUKYUSHINSEI ")
                     stbSQL.AppendLine("ON ")
@@ -118,9 +118,9 @@ Partial Public Class frmSCRA060001
 
             Select Case pIntDispMode
                 ' Mode 0 applies only the common conditions.
-                Case 0
+                Case enDispMode.eDefault
 
-                Case 1 ' 新規モード
+                Case enDispMode.eCsvIn ' 新規モード
                     pStbSQL.AppendLine("    AND T_STATE_MANAGE.SERIAL_NUMBER = '" & g_intSchoolSerialNo.ToString & "' ")
                     pStbSQL.AppendLine("    AND T_STATE_MANAGE.STATUS = '1' ")
                     pStbSQL.AppendLine("    AND T_SHINSEIINFO.STATUS = '1' ")
@@ -128,14 +128,14 @@ Partial Public Class frmSCRA060001
                     ' list of SQL literals. Mode 1 depends on it to limit the rows.
                     pStbSQL.AppendLine("    AND T_JKSDAITYO_BASE.CERTIFICATION_ID IN (" & pStrCertificationIdList & ") ")
 
-                Case 2 ' 継続モード
+                Case enDispMode.eDecide ' 継続モード
                     pStbSQL.AppendLine("    AND T_STATE_MANAGE.SERIAL_NUMBER = '" & g_intSchoolSerialNo.ToString & "' ")
                     pStbSQL.AppendLine("    AND T_STATE_MANAGE.STATUS = '3' ")
                     pStbSQL.AppendLine("    AND T_SHINSEIINFO.STATUS = '3' ")
 
                 ' Mode 3 has no serial number filter, so it loads approved rows for every serial
                 ' of the school and year.
-                Case 3
+                Case enDispMode.eDisp
                     pStbSQL.AppendLine("    AND T_STATE_MANAGE.STATUS = '3' ")
                     pStbSQL.AppendLine("    AND T_SHINSEIINFO.STATUS = '3' ")
             End Select
@@ -193,8 +193,8 @@ Partial Public Class frmSCRA060001
                         For Each pDstData_row As DataRow In g_dstData.Tables("T_SHINSEIINFO").Rows
 
                             Select Case pIntDisp
-                                Case 1
-                                Case 2, 3
+                                Case enDispMode.eCsvIn
+                                Case enDispMode.eDecide, enDispMode.eDisp
                                     ' JUKYU_SERIAL_NUMBER is non-zero only when the left join
                                     ' found an approved '01' application for the same
                                     ' certification ID and school serial. Such rows get the report

@@ -144,7 +144,7 @@ Partial Public Class frmSCRA060001
             ' Mode 0 hides both buttons, mode 1 shows only Decide, and modes 2 and 3 show only
             ' Print. Any other value leaves the screen as it is.
             Select Case iDispMode
-                Case 0
+                Case enDispMode.eDefault
                     Me.btnDecide.Hide()
                     Me.btnPrint.Hide()
                     '文書番号をクリア(承認)
@@ -154,7 +154,7 @@ Partial Public Class frmSCRA060001
                     Me.dtpNoticeDay.Text = ""
                 ' Decide is offered only here, and the inputs start empty so numbers from an
                 ' earlier selection are not reused.
-                Case 1
+                Case enDispMode.eCsvIn
                     Me.btnDecide.Show()
                     Me.btnPrint.Hide()
                     '文書番号をクリア(承認)
@@ -164,11 +164,11 @@ Partial Public Class frmSCRA060001
                     Me.dtpNoticeDay.Text = ""
                 ' Only this mode keeps the document numbers and notice date as entered. Modes 0, 1
                 ' and 3 clear both numbers and reset the date text.
-                Case 2
+                Case enDispMode.eDecide
                     Me.btnDecide.Hide()
                     Me.btnPrint.Show()
                     '文書番号は更新しない
-                Case 3
+                Case enDispMode.eDisp
                     ' Print is shown as in mode 2, but the entered numbers and date are cleared.
                     Me.btnDecide.Hide()
                     Me.btnPrint.Show()
