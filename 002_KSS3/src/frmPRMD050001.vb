@@ -18,10 +18,6 @@ Public Class frmPRMD050001
 
     ''' <summary>表示モード</summary>
     Private Enum enDispMode As Integer
-        ''' <summary>
-        ''' These values also appear as bare literals 1, 2 and 3 in DataSearch and the SQL builders,
-        ''' so renumbering them breaks those checks.
-        ''' </summary>
         eDefault = 0                    '初期状態
         eCsvIn = 1                      'CSV取込み後
         eDecide = 2                     '確定後

@@ -149,7 +149,7 @@ Public Class frmSCGD040001
                     Exit Sub
                 End If
 
-                ' 1 is enDispMode.eCsvIn. The search runs before the file is read, so a school
+                ' The search runs before the file is read, so a school
                 ' with no matching students stops at MSG_012 and the file is neither opened nor
                 ' set aside.
                 Call dataSearch(g_dstData, enDispMode.eCsvIn)
@@ -311,7 +311,6 @@ Public Class frmSCGD040001
                 'これまで表示したデータを削除
                 Call clearDispData()
 
-                ' 3 is enDispMode.eDisp.
                 Call dataSearch(g_dstData, enDispMode.eDisp)
 
                 ' Both the student rows and the individual grant rows must be present; if either
@@ -2168,9 +2167,7 @@ Public Class frmSCGD040001
 
 #Region " 列挙体 "
     ''' <summary>
-    ''' The members count up from 0 in this order. Load stores 0, and btnCsvIn and btnDisp pass the
-    ''' literals 1 and 3 to dataSearch, so reordering or inserting members changes which mode those
-    ''' calls mean.
+    ''' The members count up from 0 in this order.
     ''' </summary>
     Private Enum enDispMode
         eDefault
