@@ -134,7 +134,7 @@ Public Class frmCMMM050001
         ' confirmation.
         If txtMonthFees.Text <> "" Then
             If IsNumeric(txtMonthFees.Text) = False Then
-                clsMsgCommon.funcShowMsgWarning("数値を入力してください。")
+                clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "月額授業料", "半角数字", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 Exit Sub
             End If
         End If
@@ -142,7 +142,7 @@ Public Class frmCMMM050001
 
         If txtUnitFees.Text <> "" Then
             If IsNumeric(txtUnitFees.Text) = False Then
-                clsMsgCommon.funcShowMsgWarning("数値を入力してください。")
+                clsMsgCommon.funcShowMsgWarning(clsMsgCommon.GetMessage(FRM_ID, "MSG_006", "単位授業料", "半角数字", ""), MessageBoxIcon.Exclamation, MessageBoxButtons.OK, MessageBoxDefaultButton.Button1)
                 Exit Sub
             End If
         End If
