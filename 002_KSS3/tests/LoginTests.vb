@@ -71,6 +71,23 @@ Public Class LoginTests
     End Sub
 
     <Fact>
+    Public Sub PrefectureLoginFormChecksTheUserIdAndPassword()
+        Dim frm As New frmCMLG020001
+        frm.Show()
+        Using msgs As New MsgCatcher
+            frm.TextBox1.Text = "pref"
+            frm.TextBox2.Text = "wrong"
+            frm.Button1.PerformClick()
+            Application.DoEvents()
+            Assert.Empty(Application.OpenForms.OfType(Of frmCMSR020001)())
+            Assert.Contains(Msg("MSG_002"), msgs.Texts.Single())
+            frm.TextBox2.Text = "pref"
+            frm.Button1.PerformClick()
+            Assert.Single(Application.OpenForms.OfType(Of frmCMSR020001)())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MissingWorkingFolderStopsTheLoginAndIsNamed()
         Dim missing = Path.Combine(clsDefine._strConfCsvInFolder, "05_変更", "99_取込済みCSV")
         Directory.Delete(missing)
