@@ -57,6 +57,24 @@ public class AnnotationTests
     }
 
     [Fact]
+    public void ReplacedItemViewModelsStopListeningToTheirItems()
+    {
+        var book = Book(1);
+        var item = book.Create(AnnotationKind.Square, new Rect(1, 1, 2, 1));
+        book.Pages[0].Items.Add(item);
+        var layer = new AnnotationBookViewModel(book, null)[0];
+        var old = layer.Items.Single();
+        var raised = 0;
+        old.PropertyChanged += (s, e) => raised++;
+
+        book.Pages[0].Items.Add(book.Create(AnnotationKind.Circle, new Rect(4, 4, 1, 1)));
+        item.Bounds = new Rect(1, 1, 3, 2);
+
+        Assert.Equal(0, raised);
+        Assert.Equal(2, layer.Items.Count);
+    }
+
+    [Fact]
     public void LayerHitTestsItemsAndTheHandlesOfTheSelection()
     {
         var book = Book(1);

@@ -57,7 +57,9 @@ namespace GrapeCity.Viewer.Common.ViewModel
                     this._page.ListenCollection(p => p.Items, args =>
                     {
                         // The item list is rebuilt as a new read-only list so that the Items
-                        // change is raised.
+                        // change is raised; the old item view models are disposed to release
+                        // their item listeners.
+                        this.Items.ForEach(i => i.Dispose());
                         this.Items = this._page.Items.Select(item =>  new AnnotationItemViewModel(item)).ToList().AsReadOnly();
                     })
                     );
@@ -148,6 +150,7 @@ namespace GrapeCity.Viewer.Common.ViewModel
             this._disposables.Dispose();
             if (this._adorners != null)
                 this._adorners.ForEach(a => a.Dispose());
+            this._items.ForEach(i => i.Dispose());
         }
     }
 }
