@@ -366,11 +366,11 @@ Partial Public Class clsReportcommon
                 End If
 
             Catch ex As Exception
-                ' Any error here is logged but not rethrown, and Detach is skipped. The caller
-                ' then gets a DataSet without SYUKEI_TABLE, so it should check that the table
-                ' exists.
+                ' Any error here is logged, the connection is closed without Detach, and the
+                ' error goes on to the caller, as in the other report fills.
                 clsLogCommon.WriteLog(enmLogType.LOG_TRACE, "[clsReportCommon] getNinzuSyukei(Exception)：" & ex.ToString, Nothing)
                 cDB.Close()
+                Throw
             End Try
 
         End Using
