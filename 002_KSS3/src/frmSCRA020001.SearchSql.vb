@@ -487,6 +487,7 @@ Partial Public Class frmSCRA020001
 
                 Catch ex As Exception
                     Call Ssdb.Rollback()
+                    Throw (ex)
 
                 Finally
                     Ssdb.Close()
@@ -536,6 +537,7 @@ Partial Public Class frmSCRA020001
 
                 Catch ex As Exception
                     Call Ssdb.Rollback()
+                    Throw (ex)
 
                 Finally
                     Ssdb.Close()

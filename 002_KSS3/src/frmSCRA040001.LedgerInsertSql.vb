@@ -440,6 +440,7 @@ Partial Public Class frmSCRA040001
 
                 Catch ex As Exception
                     clsDB.Rollback()
+                    Throw ex
                 Finally
                     clsDB.Close()
                 End Try
@@ -488,6 +489,7 @@ Partial Public Class frmSCRA040001
 
                 Catch ex As Exception
                     clsDB.Rollback()
+                    Throw ex
                 Finally
                     clsDB.Close()
                 End Try
