@@ -68,10 +68,6 @@ Partial Public Class frmPRRA020001
       strSqlSelect.AppendLine("      LEFT JOIN T_JKSDAITYO_STATE ")
       strSqlSelect.AppendLine("          ON ")
       strSqlSelect.AppendLine("            T_JKSDAITYO_BASE.CERTIFICATION_ID = T_JKSDAITYO_STATE.CERTIFICATION_ID ")
-      ' Because this condition sits in the ON clause of the LEFT JOIN rather than in WHERE, it
-      ' never removes a student. When the processing class is not '01', the row is still returned,
-      ' with every T_JKSDAITYO_STATE column null.
-      strSqlSelect.AppendLine("    AND ((T_STATE_MANAGE.SYORI_KBN)='01')")
       strSqlSelect.AppendLine(" ")
       strSqlSelect.AppendLine("WHERE ")
       strSqlSelect.AppendLine("  ( ")
@@ -85,6 +81,8 @@ Partial Public Class frmPRRA020001
       ' The year and the serial number are Integers and cannot contain a quote, so they are
       ' written without EscapeLiteral, though still inside quotes as text literals.
       strSqlSelect.AppendLine("    AND ((T_STATE_MANAGE.TARGET_YEAR)='" & clsDefine._intShoriNendo & "')")
+      ' As in the other queries, students under a processing class other than '01' are left out.
+      strSqlSelect.AppendLine("    AND ((T_STATE_MANAGE.SYORI_KBN)='01')")
       ' When bDisp is True, the result is narrowed to the one state record whose serial number is
       ' iSinseiNo, so iSinseiNo must be set first. As an Integer field it is 0 if never assigned.
       ' When False, every serial number for the selected prefecture, school, course and year is
